@@ -1,0 +1,2 @@
+Partial Class Form_NfBox
+End Class
