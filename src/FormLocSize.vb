@@ -81,7 +81,7 @@ Partial Public Module Genel
                                              If PencereDurumAyarla Then KaydetPencereDurum(Form, Key, Name)
                                          End Sub
         End Sub
-        Private Shared Sub Kaydet(Form As Form, Key As String, Name As String)
+        Friend Shared Sub Kaydet(Form As Form, Key As String, Name As String)
             'Maximize yada normal olanı hatırlıyor, minimize kaydetmiyor.
             If Form.MdiParent IsNot Nothing Then Exit Sub
             ' Bounds are saved only in Normal state, so closing while maximized keeps the last

@@ -54,6 +54,38 @@ Public Class Form_NfBox
         End If
         ' Add any initialization after the InitializeComponent() call.
     End Sub
+
+    Public Sub New(ByVal Owner As Form, ByVal Mesaj As String, ByVal Tur As Tur, ByVal Tip As Tip)
+        Me.New()
+        LBL_BASLIK.Text = {"Soru", "Uyarı", "Tamam", "Bilgi", "Hata"}(Tip)
+        LBL_MESAJ.Text = Mesaj
+        PE_ICON.Image = {My.Resources.Sor_42_V_R, My.Resources.Unlem_42_V_R, My.Resources.Tamam_42_V_R, My.Resources.Bilgi_42_V_R, My.Resources.Hata_42_V_R}(Tip)
+        btnTamam.Visible = (Tur = Form_NfBox.Tur.Tamam)
+        btnEvet.Visible = (Tur <> Form_NfBox.Tur.Tamam)
+        btnHayir.Visible = (Tur <> Form_NfBox.Tur.Tamam)
+        btnIptal.Visible = (Tur = Form_NfBox.Tur.EvetHayirIptal)
+    End Sub
+
+    Public Sub New(ByVal Owner As Form, ByVal Mesaj As String, ByVal Detay As String)
+        Me.New(Owner, Mesaj, Form_NfBox.Tur.Tamam, Form_NfBox.Tip.Hata)
+        DetayMesaji = Detay
+    End Sub
+
+    ''' <summary>
+    ''' Kontrolü DevexUI.UcUI ile bir diyalogda gösterir; butonlar diyaloğun DialogResult değerini verir.
+    ''' </summary>
+    Public Function ShowDialog(ByVal Owner As Form) As DialogResult
+        Return DevexUI.UcUI(Owner, Nothing, DevexUI.ETip.Yok, Me)
+    End Function
+
+    Public Shared Function SonucVer(ByVal Sonuc As DialogResult) As Sonuc
+        Select Case Sonuc
+            Case DialogResult.OK : Return Form_NfBox.Sonuc.Tamam
+            Case DialogResult.Yes : Return Form_NfBox.Sonuc.Evet
+            Case DialogResult.No : Return Form_NfBox.Sonuc.Hayir
+            Case Else : Return Form_NfBox.Sonuc.Iptal
+        End Select
+    End Function
 #End Region
 
 #Region "Public Functions"

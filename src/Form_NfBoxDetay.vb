@@ -33,7 +33,7 @@ Public Class Form_NfBoxDetay
             Catch ex As Exception
             End Try
         Else
-            Me.Parent.DialogResult = DialogResult.Cancel
+            CObj(Parent).DialogResult = DialogResult.Cancel
 
         End If
     End Sub

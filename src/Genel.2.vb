@@ -121,8 +121,7 @@ Partial Public Module Genel
 		AyarKontrol()
 		InvokeYap(If(Owner Is Nothing, AnaForm, Owner), Sub()
 															Dim frmNfBox As New Form_NfBox(Owner, Mesaj, Tur, Tip)
-															frmNfBox.ShowDialog(Owner)
-															Donen = frmNfBox.Sonuc
+															Donen = Form_NfBox.SonucVer(frmNfBox.ShowDialog(Owner))
 														End Sub)
 		' Donen is set only inside the delegate. If the delegate has not run by the time
 		' InvokeYap returns, this is Sonuc's default value.
@@ -162,7 +161,7 @@ Partial Public Module Genel
 	Public Function RehberAcSatirKisitli(ByVal Baslik As String, ByVal Sq As String, Optional ByVal DonenKod As Object = Nothing, Optional ByVal DonenText As Object = Nothing, Optional ByVal DonenKodSira As Byte = Nothing, Optional ByVal DonenTextSira As Byte = Nothing, Optional ByVal SelectedTextIndex As Byte = Nothing, Optional ByVal Grid As GridView = Nothing, Optional ByVal OpsiyonelSirket As String = Nothing, Optional MaxSatirSayisi As Integer = Nothing, Optional ByVal RehberForm As Form_Rehber = Nothing) As DialogResult
 		Return Rehber(Baslik, Sq, Nothing, DonenKod, DonenText, DonenKodSira, DonenTextSira, SelectedTextIndex, Grid, OpsiyonelSirket, MaxSatirSayisi, RehberForm)
 	End Function
-	Public Function RehberSq(ByVal Baslik As String, ByVal Sq As String, Optional ByVal DonenKod As Object = Nothing, Optional ByVal SelectedTextIndex As Byte = Nothing, Optional MaxSatirSayisi As Integer = Nothing, Optional ByVal RehberForm As Form_Rehber = Nothing) As DialogResult
+	Public Function RehberSq(ByVal Baslik As String, ByVal Sq As String, ByVal DonenKod As Object, ByVal SelectedTextIndex As Byte, Optional MaxSatirSayisi As Integer = Nothing, Optional ByVal RehberForm As Form_Rehber = Nothing) As DialogResult
 		Return Rehber(Baslik, Sq, Nothing, DonenKod, Nothing, Nothing, Nothing, SelectedTextIndex, Nothing, Nothing, MaxSatirSayisi, RehberForm)
 	End Function
 	Public Function RehberSq(ByVal Baslik As String, ByVal Sq As String, Optional ByVal DonenKod As Object = Nothing, Optional ByVal DonenText As Object = Nothing, Optional ByVal DonenKodSira As Byte = Nothing, Optional ByVal DonenTextSira As Byte = Nothing, Optional ByVal SelectedTextIndex As Byte = Nothing, Optional ByVal Grid As GridView = Nothing, Optional ByVal OpsiyonelSirket As String = Nothing, Optional MaxSatirSayisi As Integer = Nothing, Optional ByVal RehberForm As Form_Rehber = Nothing) As DialogResult

@@ -169,7 +169,7 @@ Partial Public Module Genel
         If Genel.MainThreadMi() = False Then
             ' Off the main thread the theme request is passed on through an event. On the main
             ' thread nothing is done here.
-            Genel.NFEvents.RaiseTemaAyarla()
+            NFEvents.RaiseTemaAyarla()
             Exit Sub
         End If
     End Sub

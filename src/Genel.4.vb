@@ -18,13 +18,12 @@ Partial Public Module Genel
         End Class
 
         Private Shared CryptoAnahtarCls As ClsAnahtar
-        Public Shared Property CryptoMetni As String
 
         Public Shared Function DeCrypto(ByVal cipherText As String) As String
             Return DeCrypto(CryptoAnahtarCls.Metin, cipherText)
         End Function
 
-        Public Shared Function ha(ByVal CryptoMetni As String, ByVal plainText As String) As String
+        Public Overloads Shared Function ha(ByVal CryptoMetni As String, ByVal plainText As String) As String
             Ayarlar.AyarKontrol()
             If String.IsNullOrEmpty(plainText) Then Return String.Empty
             Try

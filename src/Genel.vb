@@ -317,7 +317,7 @@ Partial Public Module Genel
         ' Hane beyond the length returns the whole text. Any Nerden other than Baştan takes from
         ' the end.
         If Deger = Nothing Then Return Nothing
-        If Nerden = KarakterAlSil.Baştan Then
+        If Nerden = KarakterAlSil.Bastan Then
             Deger = Left(Deger, Hane)
         Else
             Deger = Right(Deger, Hane)
@@ -430,7 +430,7 @@ Partial Public Module Genel
     ''' Verilen Metnin Buyuk, Kucuk, veya Yazı verilmişse baş harfleri buyuk olarak donderir.
     ''' </summary>
     Public Function MetniDegistir(ByVal Metin As String, ByVal Yontem As MetDegYontem) As String
-        If Yontem = MetDegYontem.Buyuk Then Return Metin.ToUpper
+        If Yontem = MetDegYontem.BuyukHarf Then Return Metin.ToUpper
         If Yontem = MetDegYontem.KucukHarf Then Return Metin.ToLower
         Dim Txt As Globalization.TextInfo = Threading.Thread.CurrentThread.CurrentCulture.TextInfo
         ' Lowering first lets ToTitleCase capitalise all-caps words, which it would otherwise
@@ -504,7 +504,7 @@ Partial Public Module Genel
     ''' </summary>
     Public Function ParaFormatla(ByVal Tutar As Double, ByVal Birim As ParaBirimleri,
                                  Optional ByVal HaneSayisi As Byte = 2) As String
-        If Birim = ParaBirimleri._TL Then
+        If Birim = ParaBirimleri.Dolar Then
             Return Tutar.ToString("c" & HaneSayisi, New Globalization.CultureInfo("en-US"))
         ElseIf Birim = ParaBirimleri.Euro Then
             ' The culture decides symbol, separators and placement, e.g. 1234.5 gives "1.234,50 €"

@@ -196,7 +196,7 @@ Partial Public Class NFWUP
         ' The lambda reads the fields when clicked, so it shows the latest values passed to
         ' kayitBilgi.
         Dim rtn As New clsButon(Me, Sub()
-                                        DevexUI.UcUI(Nothing, "Kayıt Bilgisi", DevexUI.ETip.bilgi, New Uc_KayitBilgisi(kayitYapanKullanici, kayitTarihi, duzeltmeYapanKullanici, duzeltmeTarihi))
+                                        DevexUI.UcUI(Nothing, "Kayıt Bilgisi", DevexUI.ETip.Tamam, New Uc_KayitBilgisi(kayitYapanKullanici, kayitTarihi, duzeltmeYapanKullanici, duzeltmeTarihi))
                                     End Sub) With {
         .adi = butonAdi.kayitYapan,
         .Caption = "Kayıt Bilgisi",

@@ -97,11 +97,12 @@ Partial Public Module Genel
 
         ''' <summary>
         ''' Every public entry point checks this first. A non-interactive process, or one whose
-        ''' settings are not loaded yet, logs nothing and reads all settings as False.
+        ''' settings are not loaded yet, logs nothing and reads all settings as False. Mono answers
+        ''' UserInteractive False in every process, so there a process with a display counts.
         ''' </summary>
         Private Shared Function LogKullanilabilir() As Boolean
 
-            Return Environment.UserInteractive AndAlso Ayarlar.AyarlarYuklendi
+            Return (Environment.UserInteractive OrElse Not String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY"))) AndAlso Ayarlar.AyarlarYuklendi
         End Function
 
 #Region "Log Ayarları"

@@ -1,0 +1,25 @@
+' Kütüphanenin kısa örneği: ev sahibi programın işini yapar (ayarları yükler, AnaForm'u verir) ve
+' ana penceresinden birkaç işi çağırır.
+Public Module Program
+    Public Sub Main()
+        Application.EnableVisualStyles()
+        AyarlarModulu.Ayarlar.AyarlariYukle()
+
+        Dim AnaPencere As New Form With {.Text = "TorriFen.v18 örneği", .Size = New Size(420, 200)}
+        Genel.AnaForm = AnaPencere
+
+        Dim Panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
+        Dim BtnMesaj As New Button With {.Text = "Mesaj", .AutoSize = True}
+        AddHandler BtnMesaj.Click, Sub() Genel.TorriFenBilgi(AnaPencere, "Merhaba! Ayarlar " & AyarlarModulu.Ayarlar.AyarYuklenmeZamani & " zamanında yüklendi.")
+        Dim BtnSorgu As New Button With {.Text = "Veritabanları", .AutoSize = True}
+        AddHandler BtnSorgu.Click, Sub() Genel.SqlSorguShowDialog("SELECT name FROM sys.databases")
+        Dim BtnGunluk As New Button With {.Text = "Günlük", .AutoSize = True}
+        AddHandler BtnGunluk.Click, Sub()
+                                        NetLog.Bilgi("Örnek program günlüğü açtı.")
+                                        NetLog.Ac()
+                                    End Sub
+        Panel.Controls.AddRange({BtnMesaj, BtnSorgu, BtnGunluk})
+        AnaPencere.Controls.Add(Panel)
+        Application.Run(AnaPencere)
+    End Sub
+End Module
