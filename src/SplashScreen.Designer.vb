@@ -24,7 +24,6 @@ Partial Class SplashScreen
     Private Sub InitializeComponent()
         Me.LBL_BASLIK = New System.Windows.Forms.Label()
         Me.LBL_METIN = New System.Windows.Forms.Label()
-        Me.PRG_BEKLE = New System.Windows.Forms.ProgressBar()
         Me.SuspendLayout()
         '
         'LBL_BASLIK
@@ -43,21 +42,11 @@ Partial Class SplashScreen
         Me.LBL_METIN.Size = New System.Drawing.Size(330, 34)
         Me.LBL_METIN.TabIndex = 1
         '
-        'PRG_BEKLE
-        '
-        Me.PRG_BEKLE.Location = New System.Drawing.Point(15, 80)
-        Me.PRG_BEKLE.MarqueeAnimationSpeed = 30
-        Me.PRG_BEKLE.Name = "PRG_BEKLE"
-        Me.PRG_BEKLE.Size = New System.Drawing.Size(330, 14)
-        Me.PRG_BEKLE.Style = System.Windows.Forms.ProgressBarStyle.Marquee
-        Me.PRG_BEKLE.TabIndex = 2
-        '
         'SplashScreen
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.Color.White
-        Me.ClientSize = New System.Drawing.Size(360, 108)
-        Me.Controls.Add(Me.PRG_BEKLE)
+        Me.ClientSize = New System.Drawing.Size(360, 86)
         Me.Controls.Add(Me.LBL_METIN)
         Me.Controls.Add(Me.LBL_BASLIK)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
@@ -72,5 +61,4 @@ Partial Class SplashScreen
 
     Friend WithEvents LBL_BASLIK As System.Windows.Forms.Label
     Friend WithEvents LBL_METIN As System.Windows.Forms.Label
-    Friend WithEvents PRG_BEKLE As System.Windows.Forms.ProgressBar
 End Class

@@ -1,5 +1,6 @@
 ' Stand-in for the maker's settings module netwb.dll (not to be had): the library's Ayarlar.AyarlariYukle
-' reads E1 and A1..D5 late-bound. The plain values come from netwb.ayar beside this DLL (KEY=value lines)
+' reads E1 and A1..D5 late-bound. The plain values come from netwb.ayar beside the library's DLL (KEY=value
+' lines; the library loads this module from its bytes, so it has no place of its own)
 ' and are handed out encrypted with the library's own Crypto.ha under E1. It holds no licence of any kind.
 Public Class Ayarlar
     Public ReadOnly Property E1 As String = "netwb yerine gecen ayar modulunun anahtar metni"
@@ -7,7 +8,7 @@ Public Class Ayarlar
     Public ReadOnly Property ListeLisans As New Dictionary(Of String, String)
 
     Private Function Deger(Ad As String) As String
-        Dim Dosya As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Ayarlar).Assembly.Location), "netwb.ayar")
+        Dim Dosya As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TorriFen.v18.Genel.Crypto).Assembly.Location), "netwb.ayar")
         For Each Satir As String In IO.File.ReadAllLines(Dosya)
             If Satir.StartsWith(Ad & "=") Then Return TorriFen.v18.Genel.Crypto.ha(E1, Satir.Substring(Ad.Length + 1))
         Next

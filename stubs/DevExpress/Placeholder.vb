@@ -1,0 +1,2 @@
+Namespace DevExpress.Utils
+End Namespace
