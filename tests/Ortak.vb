@@ -17,4 +17,23 @@ Public Module Ortak
         IO.Directory.CreateDirectory(Yol)
         Return Yol
     End Function
+
+    ''' <summary>
+    ''' Bundan sonra açılan ilk yeni görünür pencerede İşlem'i çalıştırır (modal diyalogları test içinden sürmek
+    ''' için); pencere 10 saniyede açılmazsa hiçbir şey yapmaz. Diyaloğu açan iş parçacığından çağrılmalıdır.
+    ''' </summary>
+    Public Sub AcilacakPencerede(Islem As Action(Of Form))
+        Dim Onceki As New List(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim Zamanlayici As New Timer With {.Interval = 100}
+        Dim Sayac As Integer
+        AddHandler Zamanlayici.Tick, Sub()
+                                         Sayac += 1
+                                         Dim Yeni As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not Onceki.Contains(f))
+                                         If Yeni Is Nothing AndAlso Sayac < 100 Then Return
+                                         Zamanlayici.Stop()
+                                         Zamanlayici.Dispose()
+                                         If Yeni IsNot Nothing Then Islem(Yeni)
+                                     End Sub
+        Zamanlayici.Start()
+    End Sub
 End Module
