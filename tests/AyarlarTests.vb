@@ -5,11 +5,106 @@ Public Class AyarlarTests
     End Sub
 
     <Fact>
+    Public Sub AyarlariYukle_NetwbDegerleriniCozerVeFabrikalaraVerir()
+        Assert.True(AyarlarModulu.Ayarlar.AyarlariYukle())
+        Assert.Equal("ftp://127.0.0.1:2121", AyarlarModulu.Ayarlar.NFFtp)
+        Assert.Equal("destek@localhost", AyarlarModulu.Ayarlar.NFDestekMail)
+        Assert.Equal("ftp://127.0.0.1:2121/depo", AyarlarModulu.Ayarlar.NFFtpDepo)
+        Assert.StartsWith(AyarlarModulu.Ayarlar.NFFtpDepo, AyarlarModulu.Ayarlar.YeniSunucuFtp(AyarlarModulu.Ayarlar.NFFtpDepo).FtpYolu)
+        Assert.NotNull(AyarlarModulu.Ayarlar.YeniDestekMaili())
+        ' Listede olmayan modül (test derlemesi) sunucu bağlantısı alamaz.
+        Dim Hata = Assert.ThrowsAny(Of Exception)(Function() AyarlarModulu.Ayarlar.YeniSunucuBaglantisi())
+        Assert.Contains("TorriFenTests.dll modülünden erişim yetkisi bulunmamaktadır", Hata.Message)
+    End Sub
+
+    <Fact>
+    Public Sub AyarlariYukle_NetwbYoksaHataVerirVeKapiKapanir()
+        Dim Dll As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Genel.Crypto).Assembly.Location), "netwb.dll")
+        IO.File.Move(Dll, Dll & ".yok")
+        Try
+            Dim Hata = Assert.ThrowsAny(Of Exception)(Function() AyarlarModulu.Ayarlar.AyarlariYukle())
+            Assert.Contains("Netwb kütüphanesi eksik", Hata.Message)
+            Assert.False(AyarlarModulu.Ayarlar.AyarlarYuklendi)
+            Assert.ThrowsAny(Of Exception)(Function() Genel.Crypto.ha("x"))
+        Finally
+            IO.File.Move(Dll & ".yok", Dll)
+            AyarlarModulu.Ayarlar.AyarlariYukle()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Sifreleme_AnahtarlaSifrelenenMetinGeriCozulur()
         Dim Sifreli As String = Genel.Crypto.ha("Gizli değer ğüşiöç")
         Assert.NotEqual("Gizli değer ğüşiöç", Sifreli)
         Assert.Equal("Gizli değer ğüşiöç", Genel.Crypto.DeCrypto(Sifreli))
         Assert.Equal("Gizli değer ğüşiöç", Genel.Crypto.DeCrypto("testlerin kendi anahtar metni 0123456789", Genel.Crypto.ha("testlerin kendi anahtar metni 0123456789", "Gizli değer ğüşiöç")))
         Assert.ThrowsAny(Of Exception)(Function() Genel.Crypto.CryptoMetni)
+    End Sub
+
+    <Fact>
+    Public Sub Sifreleme_BaskaAnahtarlaCozulemez()
+        Dim Sifreli As String = Genel.Crypto.ha("testlerin kendi anahtar metni 0123456789", "değer")
+        Assert.NotEqual("değer", Genel.Crypto.DeCrypto("baska bir anahtar metni ile 9876543210", Sifreli))
+    End Sub
+
+    <Fact>
+    Public Sub Regedit_YazilanOkunurBosYazmakSilerSifreliSifreliSaklanir()
+        RegeditIslemleri.OpsiyonelStr("Deger", "Test") = "bir"
+        Assert.Equal("bir", RegeditIslemleri.OpsiyonelStr("Deger", "Test", "yok"))
+        RegeditIslemleri.OpsiyonelStr("Deger", "Test") = String.Empty
+        Assert.Equal("yok", RegeditIslemleri.OpsiyonelStr("Deger", "Test", "yok"))
+        RegeditIslemleri.OpsiyonelInt("Sayi", "Test") = 42
+        RegeditIslemleri.OpsiyonelBool("Acik", "Test") = False
+        Assert.Equal(42, RegeditIslemleri.OpsiyonelInt("Sayi", "Test"))
+        Assert.False(RegeditIslemleri.OpsiyonelBool("Acik", "Test"))
+
+        RegeditIslemleri.OpsiyonelStrCrypto("Parola", "Test") = "gizli"
+        Assert.NotEqual("gizli", RegeditIslemleri.OpsiyonelStr("Parola", "Test"))
+        Assert.Equal("gizli", RegeditIslemleri.OpsiyonelStrCrypto("Parola", "Test"))
+
+        ' Ortak değerler alt uygulamadan bağımsızdır.
+        Dim Alt As String = RegeditIslemleri.AltAppName
+        RegeditIslemleri.OpsiyonelStrOrtak("OrtakDeger", "Test") = "ortak"
+        RegeditIslemleri.OpsiyonelStr("Ozel", "Test") = "ozel"
+        Try
+            RegeditIslemleri.AltAppName = "BaskaUygulama"
+            Assert.Equal("ortak", RegeditIslemleri.OpsiyonelStrOrtak("OrtakDeger", "Test"))
+            Assert.Null(RegeditIslemleri.OpsiyonelStr("Ozel", "Test"))
+        Finally
+            RegeditIslemleri.AltAppName = Alt
+        End Try
+        Assert.Equal("ozel", RegeditIslemleri.OpsiyonelStr("Ozel", "Test"))
+    End Sub
+
+    <Fact>
+    Public Sub Regedit_GorunumEntegrasyonVeRaporAyarlari()
+        RegeditIslemleri.Gorunum.FormSize = New Size(2500, 150)
+        Assert.Equal(New Size(2000, 200), RegeditIslemleri.Gorunum.FormSize)
+        RegeditIslemleri.Netsis.SubeKodu = 7
+        Assert.Equal(7, RegeditIslemleri.OpsiyonelInt("NetsisSubeKodu", "Netsis"))
+        RegeditIslemleri.Mikro.KullaniciAdi = "mikrokul"
+        Assert.Equal("mikrokul", RegeditIslemleri.Mikro.KullaniciAdi)
+        RegeditIslemleri.RaporReg("Satis") = "<xml/>"
+        Assert.Equal("<xml/>", RegeditIslemleri.RaporReg("Satis"))
+        RegeditIslemleri.RaporRegSil("Satis")
+        Assert.Null(RegeditIslemleri.RaporReg("Satis"))
+    End Sub
+
+    <Fact>
+    Public Sub FormLocSize_KapanirkenKaydedilenBoyutVeYerGeriGelir()
+        Using Pencere As New Form With {.StartPosition = FormStartPosition.Manual, .Location = New Point(120, 80), .ClientSize = New Size(333, 222)}
+            FormLocSize.Ayarla(Pencere, "TestPencere", "Yer")
+            Pencere.Show()
+            Pencere.Location = New Point(120, 80)
+            Pencere.ClientSize = New Size(333, 222)
+            Pencere.Close()
+        End Using
+        Using Pencere As New Form
+            FormLocSize.Ayarla(Pencere, "TestPencere", "Yer")
+            Assert.Equal(New Size(333, 222), Pencere.ClientSize)
+            Assert.Equal(New Point(120, 80), Pencere.Location)
+            Assert.Equal(FormStartPosition.Manual, Pencere.StartPosition)
+            Assert.Equal(FormWindowState.Normal, Pencere.WindowState)
+        End Using
     End Sub
 End Class

@@ -364,9 +364,11 @@ Namespace DevExpress.XtraGrid.Views.Grid
 #End Region
 
 #Region "Mouse and keys"
+        ''' <summary>Handlers get a DXMouseEventArgs; setting its Handled skips the grid's own processing.</summary>
         Friend Overrides Sub HandleMouseDown(ByVal e As MouseEventArgs)
-            MyBase.HandleMouseDown(e)
-            If e.Button <> MouseButtons.Left Then Return
+            Dim dx As DevExpress.Utils.DXMouseEventArgs = DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e)
+            MyBase.HandleMouseDown(dx)
+            If dx.Handled OrElse e.Button <> MouseButtons.Left Then Return
             Dim hi As GridHitInfo = CalcHitInfo(e.Location)
             If hi.InColumn AndAlso OptionsCustomization.AllowSort AndAlso hi.Column.OptionsColumn.AllowSort <> DevExpress.Utils.DefaultBoolean.False Then
                 Dim c As GridColumn = hi.Column
@@ -387,8 +389,13 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Sub
 
         Friend Overrides Sub HandleMouseUp(ByVal e As MouseEventArgs)
-            MyBase.HandleMouseUp(e)
-            If e.Button = MouseButtons.Right Then ShowPopupMenu(e.Location)
+            Dim dx As DevExpress.Utils.DXMouseEventArgs = DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e)
+            MyBase.HandleMouseUp(dx)
+            If Not dx.Handled AndAlso e.Button = MouseButtons.Right Then ShowPopupMenu(e.Location)
+        End Sub
+
+        Friend Overrides Sub HandleMouseMove(ByVal e As MouseEventArgs)
+            MyBase.HandleMouseMove(DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e))
         End Sub
 
         Friend Overrides Sub HandleMouseWheel(ByVal e As MouseEventArgs)
