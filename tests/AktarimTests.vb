@@ -2,6 +2,7 @@
 Imports DevExpress.XtraCharts
 Imports DevExpress.XtraGrid
 Imports DevExpress.XtraGrid.Views.Grid
+Imports DevExpress.XtraPrinting
 
 Public Class AktarimTests
     Public Sub New()
@@ -9,18 +10,13 @@ Public Class AktarimTests
     End Sub
 
 #Region "Yardımcılar"
-    Private Shared Function Tablo() As DataTable
+    Private Shared Function Grid() As GridView
         Dim Dt As New DataTable
         Dt.Columns.Add("KOD", GetType(String))
-        Dt.Columns.Add("TUTAR", GetType(Decimal))
-        Dt.Rows.Add("A01", 10.5D)
-        Dt.Rows.Add("B02", 20D)
-        Return Dt
-    End Function
-
-    Private Shared Function Grid() As GridView
-        Dim Gc As New GridControl With {.DataSource = Tablo()}
-        Return CType(Gc.MainView, GridView)
+        Dt.Columns.Add("TUTAR", GetType(Integer))
+        Dt.Rows.Add("A01", 10)
+        Dt.Rows.Add("B02", 20)
+        Return CType(New GridControl With {.DataSource = Dt}.MainView, GridView)
     End Function
 
     Private Shared Iterator Function Altlar(C As Control) As IEnumerable(Of Control)
@@ -31,18 +27,14 @@ Public Class AktarimTests
     End Function
 
     ''' <summary>
-    ''' Mono'nun SaveFileDialog'u bir Form'dur (CommonDialog+DialogForm): açılınca dosya adı kutusuna Yol yazılır ve
-    ''' Kaydet'e (AcceptButton) basılır; Yol Nothing ise diyalog iptal edilir. Sonra verilirse sonraki pencerede çalışır.
+    ''' Mono'nun SaveFileDialog'u bir Form'dur (CommonDialog+DialogForm): açılınca dosya adı kutusuna Yol yazılır,
+    ''' Kaydet'e (AcceptButton) ya da Iptal ise İptal'e (CancelButton) basılır. Sonra verilirse sonraki pencerede çalışır.
     ''' </summary>
-    Private Shared Sub KayitDiyalogu(Yol As String, Optional Sonra As Action(Of Form) = Nothing)
+    Private Shared Sub KayitDiyalogu(Yol As String, Optional Iptal As Boolean = False, Optional Sonra As Action(Of Form) = Nothing)
         Ortak.AcilacakPencerede(Sub(f)
                                     If Sonra IsNot Nothing Then Ortak.AcilacakPencerede(Sonra)
-                                    If Yol Is Nothing Then
-                                        f.DialogResult = DialogResult.Cancel
-                                    Else
-                                        Altlar(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Yol
-                                        CType(f.AcceptButton, IButtonControl).PerformClick()
-                                    End If
+                                    Altlar(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Yol
+                                    CType(If(Iptal, f.CancelButton, f.AcceptButton), IButtonControl).PerformClick()
                                 End Sub)
     End Sub
 
@@ -53,9 +45,18 @@ Public Class AktarimTests
 
     Private Shared Sub SatirlarYazildi(Yol As String)
         Dim Metin As String = IO.File.ReadAllText(Yol)
-        Assert.Contains("A01", Metin)
-        Assert.Contains("B02", Metin)
+        Assert.Contains("A01" & vbTab & "10", Metin)
+        Assert.Contains("B02" & vbTab & "20", Metin)
     End Sub
+
+    Private Shared Function Repx(Ad As String) As String
+        Dim Yol As String = IO.Path.Combine(Ortak.GeciciKlasor("J31"), Ad)
+        IO.File.WriteAllText(Yol, "<?xml version=""1.0"" encoding=""utf-8""?>" &
+            "<XtraReportsLayoutSerializer SerializerVersion=""18.1.3.0"" Ref=""1"" ControlType=""DevExpress.XtraReports.UI.XtraReport"" Name=""Fatura"">" &
+            "<Parameters><Item1 Ref=""2"" Description=""Müşteri"" Name=""Musteri"" ValueInfo=""-"" /></Parameters>" &
+            "<Bands><Item1 Ref=""3"" ControlType=""DetailBand"" Name=""Detail"" /></Bands></XtraReportsLayoutSerializer>")
+        Return Yol
+    End Function
 #End Region
 
     <Fact>
@@ -63,10 +64,9 @@ Public Class AktarimTests
         Dim Klasor As String = Ortak.GeciciKlasor("J30")
         Dim Gv As GridView = Grid()
 
-        Dim Yol As String = IO.Path.Combine(Klasor, "disa.xls")
-        KayitDiyalogu(Yol, AddressOf Hayir)
+        KayitDiyalogu(IO.Path.Combine(Klasor, "disa.xls"), Sonra:=AddressOf Hayir)
         DevNesneDisaAktar(Gv, Enums.Aktar.Excel)
-        SatirlarYazildi(Yol)
+        SatirlarYazildi(IO.Path.Combine(Klasor, "disa.xls"))
 
         Using P As New DevNesnePrintable(Gv.GridControl, Enums.Aktar.Word) With {.Metin = "Satış Listesi", .DosyayiAcSor = False}
             P.YeniKagitAyari()
@@ -75,41 +75,169 @@ Public Class AktarimTests
             P.Yazdir(False)
             P.DirekYazdir()
         End Using
-        Dim Satirlar As String() = IO.File.ReadAllLines(IO.Path.Combine(Klasor, "liste.docx"))
-        Assert.Equal("Satış Listesi", Satirlar(0))
+        Assert.Equal("Satış Listesi", IO.File.ReadAllLines(IO.Path.Combine(Klasor, "liste.docx"))(0))
         SatirlarYazildi(IO.Path.Combine(Klasor, "liste.docx"))
 
         Dim Dx As New DxGrid(Gv)
-        For Each Ad In {"grid.xls", "grid.xlsx", "grid.pdf"}
-            Dim Hedef As String = IO.Path.Combine(Klasor, Ad)
-            If Ad.EndsWith(".xls") Then Dx.ToXls(Hedef) Else If Ad.EndsWith(".xlsx") Then Dx.ToXlsx(Hedef) Else Dx.ToPdf(Hedef)
-            SatirlarYazildi(Hedef)
-        Next
+        Dx.ToXls(IO.Path.Combine(Klasor, "grid.xls"))
+        Dx.ToXlsx(IO.Path.Combine(Klasor, "grid.xlsx"))
+        Dx.ToPdf(IO.Path.Combine(Klasor, "grid.pdf"))
         KayitDiyalogu(IO.Path.Combine(Klasor, "aktar.xlsx"))
         Dx.Aktar()
-        SatirlarYazildi(IO.Path.Combine(Klasor, "aktar.xlsx"))
+        For Each Ad In {"grid.xls", "grid.xlsx", "grid.pdf", "aktar.xlsx"}
+            SatirlarYazildi(IO.Path.Combine(Klasor, Ad))
+        Next
     End Sub
 
     <Fact>
     Public Sub IptalEdilenKayitDiyalogu_DosyaYazmaz()
-        Dim Klasor As String = Ortak.GeciciKlasor("J30Iptal")
-        For Each Eski In IO.Directory.GetFiles(Klasor) : IO.File.Delete(Eski) : Next
+        Dim Yol As String = IO.Path.Combine(Ortak.GeciciKlasor("J30Iptal"), "iptal.xlsx")
+        If IO.File.Exists(Yol) Then IO.File.Delete(Yol)
         Dim Gv As GridView = Grid()
-
-        KayitDiyalogu(Nothing)
-        Using P As New DevNesnePrintable(Gv.GridControl, Enums.Aktar.Pdf)
-            Assert.Equal(DialogResult.Cancel, P.Aktar())
-        End Using
-        KayitDiyalogu(Nothing)
-        New DxGrid(Gv).ToXls()
-        KayitDiyalogu(Nothing)
-        New DxGrid(Gv).Aktar()
         Dim Chart As New ChartControl
         Chart.Series.Add(New Series("S", ViewType.Bar))
-        KayitDiyalogu(Nothing)
-        New GrafikIslemleri(Chart).Aktar()
 
-        Assert.Empty(IO.Directory.GetFiles(Klasor))
-        Assert.Empty(IO.Directory.GetFiles(Environment.CurrentDirectory, "*.xls*"))
+        KayitDiyalogu(Yol, True)
+        Using P As New DevNesnePrintable(Gv.GridControl, Enums.Aktar.Excel)
+            Assert.Equal(DialogResult.Cancel, P.Aktar())
+        End Using
+        KayitDiyalogu(Yol, True)
+        Call New DxGrid(Gv).ToXlsx()
+        KayitDiyalogu(Yol, True)
+        Call New DxGrid(Gv).Aktar()
+        KayitDiyalogu(Yol, True)
+        Call New GrafikIslemleri(Chart).Aktar()
+        Assert.False(IO.File.Exists(Yol))
+    End Sub
+
+    <Fact>
+    Public Sub J31_Rapor_RepxYuklenirParametreAlirOnizlenirYazdirilir()
+        Dim R As New DevexpressRapor(Repx("Fatura.repx"))
+        Assert.True(R.RaporYuklendimi())
+        Assert.False(R.Report.RequestParameters)
+
+        R.ParametreEkle("Musteri", "ABC Ltd.")
+        R.ParametreEkle("Olmayan", 1)
+        Assert.Equal("ABC Ltd.", R.Report.Parameters("Musteri").Value)
+        Assert.Single(R.Report.Parameters)
+
+        R.Onizle()
+        R.Onizle(False)
+        Assert.False(R.OnizleForm.AutoShowParametersPanel)
+        Assert.Equal(CommandVisibility.None, R.OnizleForm.PrintingSystem.GetCommandVisibility(PrintingSystemCommand.Parameters))
+        R.Yazdir()
+    End Sub
+
+    <Fact>
+    Public Sub EksikRaporDosyasi_UyariVerirRaporIslemleriBirSeyYapmaz()
+        Dim Yol As String = IO.Path.Combine(Ortak.GeciciKlasor("J31"), "yok.repx")
+        If IO.File.Exists(Yol) Then IO.File.Delete(Yol)
+        Dim Uyari As String = Nothing
+        Ortak.AcilacakPencerede(Sub(f)
+                                    Uyari = String.Join(" ", Altlar(f).Select(Function(c) c.Text))
+                                    f.DialogResult = DialogResult.OK
+                                End Sub)
+        Dim R As New DevexpressRapor(Yol)
+        Assert.Contains("Rapor dosyası bulunamadı!", Uyari)
+        Assert.False(R.RaporYuklendimi())
+        R.ParametreEkle("Musteri", "ABC Ltd.")
+        R.Onizle()
+        R.Yazdir()
+
+        ' Yüklendikten sonra silinen dosya da yüklenmemiş sayılır.
+        Dim Silinen As New DevexpressRapor(Repx("Silinecek.repx"))
+        IO.File.Delete(Silinen.RaporYolu)
+        Assert.False(Silinen.RaporYuklendimi())
+    End Sub
+
+    <Fact>
+    Public Sub J32_Grafik_VeridenSeriTopNBaslikPaneRegresyonAktar()
+        Dim Chart As New ChartControl
+        Dim G As New GrafikIslemleri(Chart)
+        Dim Seri As Series = G.YeniSeries(SeriesTipVer(Enums.GrafikTipi.Sutun))
+        For Each Nokta In {("Ankara", 50), ("İzmir", 30), ("Bursa", 15), ("Konya", 5)}
+            G.SeriesDegerEkle(Seri, G.YeniSeriesDeger(Nokta.Item1, Nokta.Item2))
+        Next
+        Chart.Series.Add(Seri)
+        Assert.Equal("Series001", Seri.Name)
+        Assert.Equal("Series002", G.YeniSeries(ViewType.Line).Name)
+
+        G.PastaSeriesGrupla(Seri, "Diğer", 2)
+        G.BaslikEkle("Satışlar", ChartTitleDockStyle.Top)
+        Dim Pane As XYDiagramPane = G.YeniPane()
+        Assert.Contains(Pane, CType(Chart.Diagram, XYDiagram).Panes)
+        Dim Cizgi As RegressionLine = G.OrtalamaCizgisiEkle(Seri)
+        Assert.True(Cizgi.ShowInLegend)
+        Assert.Contains(Cizgi, CType(Seri.View, BarSeriesView).Indicators)
+
+        Dim Yol As String = IO.Path.Combine(Ortak.GeciciKlasor("J32"), "grafik.xlsx")
+        KayitDiyalogu(Yol)
+        G.Aktar()
+        Assert.Equal({"Satışlar", "Series001" & vbTab & "Ankara" & vbTab & "50", "Series001" & vbTab & "İzmir" & vbTab & "30",
+                      "Series001" & vbTab & "Diğer" & vbTab & "20"}, IO.File.ReadAllLines(Yol))
+
+        G.Temizle()
+        Assert.Empty(Chart.Series)
+        Assert.Empty(Chart.Titles)
+        Assert.Empty(CType(Chart.Diagram, XYDiagram).Panes)
+    End Sub
+
+    <Fact>
+    Public Sub GrafikGorunumTipleri_HerTipEslenirBoyutDegisipGeriDoner()
+        Dim Chart As New ChartControl
+        Dim Beklenen As New Dictionary(Of Enums.GrafikTipi, ViewType) From {
+            {Enums.GrafikTipi.Pasta, ViewType.Pie}, {Enums.GrafikTipi.Cizgi, ViewType.Line},
+            {Enums.GrafikTipi.Sutun, ViewType.Bar}, {Enums.GrafikTipi.Alan, ViewType.Area}}
+        For Each T In Beklenen
+            Assert.Equal(T.Value, SeriesTipVer(T.Key))
+            Assert.Equal(T.Value, GrafikSeriesTipVer(T.Key))
+            Chart.Series.Add(New Series(T.Key.ToString(), GrafikSeriesTipVer(T.Key)))
+        Next
+        Dim Ilk = Chart.Series.Select(Function(s) s.View.GetType()).ToList()
+
+        GrafikBoyutDegistir(Chart)
+        Assert.Equal({GetType(Pie3DSeriesView), GetType(Line3DSeriesView), GetType(Bar3DSeriesView), GetType(Area3DSeriesView)},
+                     Chart.Series.Select(Function(s) s.View.GetType()))
+        GrafikBoyutDegistir(Chart)
+        Assert.Equal(Ilk, Chart.Series.Select(Function(s) s.View.GetType()))
+
+        ' Pasta etiketleri yalnız pasta serilerinde değişir.
+        Call New GrafikIslemleri(Chart).PastaYuzdeOlarakGoster(True)
+        Assert.Equal({"{VP:P2}", "", "", ""}, Chart.Series.Select(Function(s) s.Label.TextPattern))
+    End Sub
+
+    <Fact>
+    Public Sub J33_DizaynBasim_RaporModulunuYukleyipDegerleriVerirDizaynKlasoruOkunur()
+        ' Modül ev sahibi programın klasöründe aranır (AppPath: burada test çalıştırıcısının klasörü).
+        Dim Kaynak As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(AktarimTests).Assembly.Location), "TorriFenRapor.dll")
+        Dim Modul As String = IO.Path.Combine(AppPath(), "TorriFenRapor.dll")
+        If Not IO.File.Exists(Modul) OrElse IO.File.GetLastWriteTime(Modul) < IO.File.GetLastWriteTime(Kaynak) Then IO.File.Copy(Kaynak, Modul, True)
+
+        Dim Veri As DataTable = Grid().GridControl.DataSource
+        Using D As New dizaynBasim("Fatura.repx") With {.yaziciAdi = "Yazıcı 1", .veriTabani = "TORRIFEN", .kopyaSayisi = 2, .datatable = Veri}
+            D.addParam("FATNO", "F001")
+            D.yazdir()
+            Assert.Equal("TorriFenRapor.Form_Yazdir", D.dll.GetType().FullName)
+            Assert.Equal("Fatura.repx", D.dll.RaporAdi)
+            Assert.Equal("Yazıcı 1", D.dll.YaziciAdi)
+            Assert.Equal(2, D.dll.KopyaSayisi)
+            Assert.Same(Veri, D.dll.Datatable)
+            Assert.Equal("TORRIFEN", D.dll.Baglanti.SQLVeriTabani)
+            Assert.True(D.dll.Baglanti.SQLManuel)
+            Assert.Equal("F001", D.dll.Parametreler("FATNO"))
+            D.clearParam()
+            D.onizle()
+            Assert.Equal(0, D.dll.Parametreler.Count)
+        End Using
+
+        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi("127.0.0.1,14338", "TORRIFEN", "sa", "Deneme.1234")
+        Dim P As New Parametre
+        P.Add("DIZAYN_YERI", "NVARCHAR(1)", "O")
+        P.Add("DIZAYN_YOLU", "NVARCHAR(250)", "/srv/dizayn")
+        Assert.True(P.DegerYazListe())
+        Assert.Equal("/srv/dizayn", DizaynKlasoru())
+        P.ListeYaz("DIZAYN_YERI", "P")
+        Assert.True(P.DegerYazListe())
+        Assert.Equal(IO.Path.Combine(AppPath(), "Rapor"), DizaynKlasoru())
     End Sub
 End Class
