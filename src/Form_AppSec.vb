@@ -38,7 +38,9 @@ Public Class Form_AppSec
                 CMB_UYGULAMA.Properties.Items.Add(Ad)
             Next
             Dim SonSecili As String = RegeditIslemleri.OpsiyonelStrOrtak("SonSeciliApp", String.Empty, My.Application.Info.AssemblyName)
-            If Adlar.Count > 0 Then CMB_UYGULAMA.EditValue = If(Adlar.Contains(SonSecili), SonSecili, Adlar(0))
+            ' Mono's registry gives key names in lower case, so the name is matched without case.
+            Dim Secili As String = Adlar.FirstOrDefault(Function(a) String.Equals(a, SonSecili, StringComparison.OrdinalIgnoreCase))
+            If Adlar.Count > 0 Then CMB_UYGULAMA.EditValue = If(Secili, Adlar(0))
             Return True
         Catch ex As Exception
             Return False

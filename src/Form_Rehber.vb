@@ -21,7 +21,6 @@ Public Class Form_Rehber
     Public Property MaxSatirSayisi As Integer = 0
 
     Private Dv As System.Data.DataView = Nothing
-    Private IlkGosterim As Boolean = True
 
     Public Sub New()
         ' Bu çağrı Windows Form Tasarımcısı için gereklidir.
@@ -179,18 +178,8 @@ Public Class Form_Rehber
     End Sub
 
     Protected Overrides Sub OnShown(e As EventArgs)
-        IlkGosterim = False
         MyBase.OnShown(e)
         TXT_ARA.Focus()
-    End Sub
-
-    ''' <summary>
-    ''' Windows Forms raises Shown only the first time; a form shown again (RehberFormYeni) raises
-    ''' it here too, so the caller's Shown handler runs on every showing.
-    ''' </summary>
-    Protected Overrides Sub OnVisibleChanged(e As EventArgs)
-        MyBase.OnVisibleChanged(e)
-        If Visible AndAlso Not IlkGosterim AndAlso IsHandleCreated Then BeginInvoke(New MethodInvoker(Sub() OnShown(EventArgs.Empty)))
     End Sub
 
     Private Sub Me_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

@@ -473,7 +473,7 @@ Partial Public Module Genel
                 Case String.IsNullOrEmpty(Numara)
                     SeriArtir = _NetNumara
                 Case CLng(Numara) = 0 'Sadece sifir
-                    SeriArtir = SifirTamamla(1, SifreTamamla)
+                    SeriArtir = SeriOnTakisi & SifirTamamla(1, SifreTamamla - Len(SeriOnTakisi))
                 Case (SeriOnTakisi & CLng(Numara) + 1).ToString.Length = SifreTamamla 'Degilse normal akista devam et
                     SeriArtir = SeriOnTakisi & CLng(Numara) + 1
                 Case Else

@@ -56,7 +56,7 @@ Public Class ImageIslem
         Dim myEncoderParameters As New System.Drawing.Imaging.EncoderParameters(1)
         myEncoderParameters.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 100L)
         YeniResim.Save(ms, GetEncoderInfo("image/jpeg"), myEncoderParameters)
-        Dim Donen As Byte() = ms.GetBuffer
+        Dim Donen As Byte() = ms.ToArray
         ms.Close()
         ms.Dispose()
         ms = Nothing

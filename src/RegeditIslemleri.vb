@@ -838,7 +838,7 @@ Public Class RegeditIslemleri
                 ' FreeNetsisLibrary is called through the object, so it has to run before
                 ' ReleaseComObject.
                 If oNetsis IsNot Nothing Then : oNetsis.FreeNetsisLibrary() : End If
-                If oNetsis IsNot Nothing Then : System.Runtime.InteropServices.Marshal.ReleaseComObject(oNetsis) : End If
+                If oNetsis IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oNetsis) Then : System.Runtime.InteropServices.Marshal.ReleaseComObject(oNetsis) : End If
                 oNetsis = Nothing
                 ' Inside Finally, so the splash also closes when the lookup fails.
                 SplashScreen.Gizle()

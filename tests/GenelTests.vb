@@ -280,9 +280,14 @@ Public Class GenelTests
 
     <Fact>
     Public Sub Resim_BaytVeMetneCevrilipGeriGelir()
+        Dim Desenli As New Bitmap(400, 400)
+        For i As Integer = 0 To 400 * 400 - 1
+            Desenli.SetPixel(i Mod 400, i \ 400, Color.FromArgb((i * 37) Mod 256, (i * 91) Mod 256, (i * 13) Mod 256))
+        Next
+        ' Kodlayıcı akışa birkaç parça yazar: yalnız yazılan baytlar döner (ToStr ile aynı JPEG).
+        Assert.Equal(Convert.FromBase64String(ImageIslem.ToStr(Desenli)), ImageIslem.ToByte(Desenli))
         Dim Asil As Bitmap = OrnekResim(32, 16)
         Dim Bayt As Byte() = ImageIslem.ToByte(Asil)
-        Assert.Equal(Convert.FromBase64String(ImageIslem.ToStr(Asil)), Bayt)
         Assert.Equal(ImageIslem.DonenSonuc.Esit, ImageIslem.Karsilastir(Asil, ImageIslem.ByteToImage(Bayt)))
         Assert.Equal(ImageIslem.DonenSonuc.Esit, ImageIslem.Karsilastir(Asil, New Bitmap(ImageIslem.StrToImage(ImageIslem.ToStr(Asil)))))
         Assert.Null(ImageIslem.ByteToImage(Nothing))
