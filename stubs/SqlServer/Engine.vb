@@ -18,8 +18,12 @@ Partial Public Class Session
     Private ReadOnly Conns As New Dictionary(Of String, SqliteConnection)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly Attached As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly TextCols As New Dictionary(Of String, HashSet(Of String))(StringComparer.OrdinalIgnoreCase)
-    Private ScopeId As Object = DBNull.Value, RowCount As Long, NeedDbList As Boolean
+    Private ScopeId As Object = DBNull.Value, RowCount As Long, NeedDbList As Boolean, NoCount As Boolean
     Private TranConn As SqliteConnection, TranCount As Integer, TranId As Long
+    ''' <summary>Views that read other databases are kept in tsql_views and made as TEMP views on each connection; ViewGen tells sessions to remake them.</summary>
+    Private Shared ViewGen As Integer
+    Private ReadOnly Gens As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly CrossDbs As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
 
     ' ---------- connections and plumbing ----------
 
@@ -27,17 +31,36 @@ Partial Public Class Session
     Private Function Conn(Optional name As String = Nothing) As SqliteConnection
         If name Is Nothing Then name = Db
         Dim c As SqliteConnection = Nothing
-        If Conns.TryGetValue(name, c) Then Return c
-        c = New SqliteConnection("Data Source=" & Catalog.PathOf(name) & ";Version=3;")
-        c.Open()
-        Exec(c, "PRAGMA busy_timeout=30000; PRAGMA journal_mode=WAL; CREATE TABLE IF NOT EXISTS tsql_procs(name TEXT PRIMARY KEY COLLATE NOCASE, params TEXT, body TEXT);" & CatalogViews(name))
-        Conns(name) = c
+        If Not Conns.TryGetValue(name, c) Then
+            c = New SqliteConnection("Data Source=" & Catalog.PathOf(name) & ";Version=3;Journal Mode=WAL;")
+            c.Open()
+            Exec(c, "PRAGMA busy_timeout=30000; CREATE TABLE IF NOT EXISTS tsql_procs(name TEXT PRIMARY KEY COLLATE NOCASE, params TEXT, body TEXT);" &
+                 "CREATE TABLE IF NOT EXISTS tsql_views(name TEXT PRIMARY KEY COLLATE NOCASE, dbs TEXT, body TEXT);" & CatalogViews(name))
+            Conns(name) = c
+        End If
+        Dim g As Integer
+        If Not Gens.TryGetValue(name, g) OrElse g <> ViewGen Then
+            Gens(name) = ViewGen
+            Dim l As New List(Of String())
+            Using cm As New SqliteCommand("SELECT name FROM temp.sqlite_master WHERE type = 'view' AND name IN (SELECT name FROM main.tsql_views) UNION ALL SELECT dbs || '|' || body FROM main.tsql_views", c), r = cm.ExecuteReader()
+                While r.Read() : l.Add(r.GetString(0).Split("|"c)) : End While
+            End Using
+            For Each v In l
+                Try
+                    If v.Length = 1 Then Exec(c, "DROP VIEW temp." & Q(v(0))) : Continue For
+                    For Each d In v(0).Split(","c) : AttachDb(d) : Next
+                    Exec(c, String.Join("|", v.Skip(1)))
+                Catch ex As Exception
+                End Try
+            Next
+        End If
         Return c
     End Function
 
     ''' <summary>sys.* and INFORMATION_SCHEMA.* as temporary views over sqlite_master, pragma_table_info and tsql_procs.</summary>
     Private Shared Function CatalogViews(db As String) As String
-        Dim src = " FROM main.sqlite_master m WHERE m.type IN ('table','view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT IN ('tsql_procs','tsql_databases')"
+        Dim from = " FROM (SELECT type, name, sql, rowid FROM main.sqlite_master UNION ALL SELECT type, name, sql, -rowid FROM temp.sqlite_master WHERE name IN (SELECT name FROM main.tsql_views)) m"
+        Dim src = from & " WHERE m.type IN ('table','view') AND m.name NOT LIKE 'sqlite%' AND m.name NOT IN ('tsql_procs','tsql_databases','tsql_views')"
         Dim cat = Lit(db) & " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, m.name COLLATE NOCASE AS TABLE_NAME"
         Dim sub4 = " AS SELECT name, object_id, schema_id, type, type_desc FROM sys_objects WHERE type = "
         Return "CREATE TEMP TABLE sys_databases(database_id INT, name NVARCHAR(128), create_date DATETIME, compatibility_level TINYINT, collation_name NVARCHAR(128), user_access TINYINT, user_access_desc NVARCHAR(60), is_read_only BIT, is_auto_close_on BIT, is_auto_shrink_on BIT, state TINYINT, state_desc NVARCHAR(60), recovery_model_desc NVARCHAR(60));" &
@@ -47,9 +70,9 @@ Partial Public Class Session
             "CREATE TEMP VIEW INFORMATION_SCHEMA_TABLES AS SELECT " & cat & ", CASE m.type WHEN 'table' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE" & src & ";" &
             "CREATE TEMP VIEW INFORMATION_SCHEMA_VIEWS AS SELECT " & cat & ", m.sql AS VIEW_DEFINITION, 'NONE' AS CHECK_OPTION, 'NO' AS IS_UPDATABLE" & src & " AND m.type = 'view';" &
             "CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT " & cat & ", p.name COLLATE NOCASE AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, p.dflt_value AS COLUMN_DEFAULT," &
-            " CASE WHEN p.""notnull"" THEN 'NO' ELSE 'YES' END AS IS_NULLABLE, lower(CASE WHEN instr(p.type, '(') > 0 THEN substr(p.type, 1, instr(p.type, '(') - 1) ELSE p.type END) AS DATA_TYPE," &
+            " CASE WHEN p.""notnull"" THEN 'NO' ELSE 'YES' END AS IS_NULLABLE, replace(lower(CASE WHEN instr(p.type, '(') > 0 THEN substr(p.type, 1, instr(p.type, '(') - 1) ELSE p.type END), 'integer', 'int') AS DATA_TYPE," &
             " CASE WHEN upper(p.type) LIKE '%CHAR%' THEN CASE WHEN instr(p.type, '(') > 0 THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) ELSE -1 END END AS CHARACTER_MAXIMUM_LENGTH" &
-            src.Replace(" WHERE", " JOIN pragma_table_info(m.name) p WHERE") & ";"
+            from & " JOIN pragma_table_info(m.name) p" & src.Substring(from.Length) & ";"
     End Function
 
     Private Sub RefreshDbList()
@@ -105,7 +128,7 @@ Partial Public Class Session
     End Function
 
     Private Sub DoneStmt(status As Integer, cmd As Integer, count As Long)
-        Done(status Or 1, cmd, count, If(InProc, &HFF, &HFD))
+        Done(If(NoCount, status And Not &H10, status) Or 1, cmd, count, If(InProc, &HFF, &HFD))
     End Sub
 
     ''' <summary>Runs a batch; an error is sent as an ERROR token and False returned.</summary>
@@ -143,6 +166,9 @@ Partial Public Class Session
         If g.Success Then num = 2627 : msg = "Violation of PRIMARY KEY or UNIQUE KEY constraint. Cannot insert duplicate key (" & g.Groups(1).Value & ")." : Return
         g = Regex.Match(m, "no such function: (.*)$")
         If g.Success Then num = 195 : msg = "'" & g.Groups(1).Value & "' is not a recognized built-in function name." : Return
+        g = Regex.Match(m, "ambiguous column name: (.*)$")
+        If g.Success Then num = 209 : msg = "Ambiguous column name '" & g.Groups(1).Value & "'." : Return
+        If m = "incomplete input" Then num = 102 : msg = "Incorrect syntax near the end of the statement." : Return
         g = Regex.Match(m, "duplicate column name: (.*)$")
         If g.Success Then num = 2705 : msg = "Column names in each table must be unique. Column name '" & g.Groups(1).Value & "' is specified more than once." : Return
     End Sub
@@ -152,7 +178,7 @@ Partial Public Class Session
             Try : Exec(TranConn, "ROLLBACK") : Catch : End Try
             TranConn = Nothing : TranCount = 0
         End If
-        Db = LoginDb
+        Db = LoginDb : NoCount = False
     End Sub
 
     Private Sub CloseAll()
@@ -245,7 +271,8 @@ Partial Public Class Session
                     f.SetVar(it(0).T, If(e < it.Count, Eval(it.GetRange(e + 1, it.Count - e - 1), f), DBNull.Value))
                 Next
             Case "SET"
-                If t.Count < 3 OrElse t(1).K <> "v"c Then Return   ' SET NOCOUNT ON and other options
+                If t(1).U = "NOCOUNT" Then NoCount = (t(2).U = "ON")
+                If t.Count < 3 OrElse t(1).K <> "v"c Then Return   ' SET NOCOUNT and other options
                 Dim name = t(1).T
                 If Not f.Vars.ContainsKey(name) Then Throw Undeclared(name)
                 Dim v = Eval(t.GetRange(3, t.Count - 3), f), op = t(2).U
@@ -401,9 +428,10 @@ Partial Public Class Session
             Dim nf As New Frame, decl = If(vals.Count > 1 AndAlso vals(1) IsNot DBNull.Value, Tokenize(CStr(vals(1))), New List(Of Tok))
             Dim ps = SplitTop(decl, 0, decl.Count).Where(Function(p) p.Count > 0).ToList()
             For k = 0 To ps.Count - 1
-                nf.Types(ps(k)(0).T) = Join(ps(k).Skip(1).Where(Function(x) x.U <> "OUTPUT" AndAlso x.U <> "OUT"))
-                Dim ai = If(k + 2 < names.Count AndAlso names(k + 2) Is Nothing, k + 2, names.FindIndex(Function(x) x IsNot Nothing AndAlso String.Equals(x, ps(k)(0).T, StringComparison.OrdinalIgnoreCase)))
-                nf.SetVar(ps(k)(0).T, If(ai >= 0, vals(ai), DBNull.Value))
+                Dim pn = ps(k)(0).T
+                nf.Types(pn) = Join(ps(k).Skip(1).Where(Function(x) x.U <> "OUTPUT" AndAlso x.U <> "OUT"))
+                Dim ai = If(k + 2 < names.Count AndAlso names(k + 2) Is Nothing, k + 2, names.FindIndex(Function(x) x IsNot Nothing AndAlso String.Equals(x, pn, StringComparison.OrdinalIgnoreCase)))
+                nf.SetVar(pn, If(ai >= 0, vals(ai), DBNull.Value))
             Next
             If vals.Count > 0 Then ExecList(Parser.Parse(Convert.ToString(vals(0))), nf)
         Else
@@ -413,7 +441,7 @@ Partial Public Class Session
 
     ''' <summary>Runs a stored procedure kept in tsql_procs; arguments by position or by @name.</summary>
     Private Function CallProc(name As String, names As List(Of String), vals As List(Of Object)) As Frame
-        If name.Contains(".") Then name = name.Substring(name.LastIndexOf("."c) + 1)
+        name = name.Split("."c).Last().Trim("["c, "]"c)
         Dim pr As String = Nothing, body As String = Nothing
         Using c = Cmd("SELECT params, body FROM tsql_procs WHERE name = " & Lit(name), Nothing), r = c.ExecuteReader()
             If r.Read() Then pr = r.GetString(0) : body = r.GetString(1)
@@ -489,9 +517,21 @@ Partial Public Class Session
                     a += 1
                 End While
                 If a >= t.Count Then Throw New TsqlError(156, "Incorrect syntax near the keyword 'VIEW'.")
-                If alter Then Exec(Conn(), "DROP VIEW IF EXISTS " & Q(name))
-                Dim cols = If(j < a AndAlso t(j).U = "(", Translate(t.GetRange(j, a - j), f), "")
-                Exec(Conn(), "CREATE VIEW " & Q(name) & cols & " AS " & Translate(t.GetRange(a + 1, t.Count - a - 1), f))
+                If alter Then DropView(name)
+                CrossDbs.Clear()
+                Dim sql = "VIEW " & Q(name) & If(j < a AndAlso t(j).U = "(", Translate(t.GetRange(j, a - j), f), "") & " AS " & Translate(t.GetRange(a + 1, t.Count - a - 1), f)
+                If CrossDbs.Count = 0 Then
+                    Exec(Conn(), "CREATE " & sql)
+                Else
+                    Exec(Conn(), "CREATE TEMP " & sql)
+                    Exec(Conn(), "INSERT INTO tsql_views VALUES (" & Lit(name) & ", " & Lit(String.Join(",", CrossDbs)) & ", " & Lit("CREATE TEMP " & sql) & ")")
+                    Interlocked.Increment(ViewGen) : Gens(Db) = ViewGen
+                End If
+            Case "DROP VIEW"
+                For Each it In SplitTop(t, If(t(2).U = "IF", 4, 2), t.Count)
+                    Dim name = NameAt(it, 0, j)
+                    If Not DropView(name) AndAlso t(2).U <> "IF" Then Throw New TsqlError(3701, "Cannot drop the view '" & name & "', because it does not exist or you do not have permission.")
+                Next
             Case "CREATE PROC", "CREATE PROCEDURE", "ALTER PROC", "ALTER PROCEDURE"
                 Dim name = NameAt(t, i + 1, j), a = j
                 While a < t.Count AndAlso t(a).U <> "AS" : a += 1 : End While
@@ -531,6 +571,13 @@ Partial Public Class Session
                 Exec(Conn(), Translate(t, f))
         End Select
     End Sub
+
+    Private Function DropView(name As String) As Boolean
+        Dim n = CLng(Scalar("COUNT(*) FROM sqlite_master WHERE type = 'view' AND name = " & Lit(name), Nothing)) + CLng(Scalar("COUNT(*) FROM tsql_views WHERE name = " & Lit(name), Nothing))
+        Exec(Conn(), "DROP VIEW IF EXISTS " & Q(name) & "; DELETE FROM tsql_views WHERE name = " & Lit(name))
+        If n > 0 Then Interlocked.Increment(ViewGen) : Gens(Db) = ViewGen
+        Return n > 0
+    End Function
 
     Private Shared Function TokText(x As Tok) As String
         Select Case x.K
@@ -626,7 +673,7 @@ Partial Public Class Session
                 Case Else : rest.Add(it(i)) : i += 1
             End Select
         End While
-        If isId AndAlso Not forAdd Then Return Q(it(0).T) & " INTEGER PRIMARY KEY AUTOINCREMENT"
+        If isId AndAlso Not forAdd Then Return Q(it(0).T) & " INTEGER NOT NULL PRIMARY KEY AUTOINCREMENT"
         Dim txt = Regex.IsMatch(ty, "CHAR|TEXT|XML|SYSNAME")
         Return Q(it(0).T) & " " & ty & If(notNull AndAlso (hasDefault OrElse Not forAdd), " NOT NULL", "") & extra.ToString() &
             If(rest.Count > 0, " " & Translate(rest, f), "") & If(txt, " COLLATE NOCASE", "")
@@ -660,7 +707,7 @@ Partial Public Class Session
 
     ''' <summary>Rewrites T-SQL tokens as SQLite SQL: names, N'..', TOP, hints, COLLATE, dbo./three-part names, catalog views, functions, + on strings.</summary>
     Function Translate(t As List(Of Tok), f As Frame) As String
-        Dim sb As New StringBuilder, depth = 0, limits As New List(Of KeyValuePair(Of Integer, String)), i = 0, prevWord = ""
+        Dim sb As New StringBuilder, depth = 0, limits As New List(Of KeyValuePair(Of Integer, String)), i = 0, prevWord = "", rtrims As New List(Of Integer)
         While i < t.Count
             Dim x = t(i), u = x.U, nx = If(i + 1 < t.Count, t(i + 1).U, ""), s As String = Nothing
             Dim call0 = nx = "(" AndAlso i + 2 < t.Count AndAlso t(i + 2).U = ")"
@@ -678,6 +725,7 @@ Partial Public Class Session
                             For Each l In limits.Where(Function(p) p.Key = depth).ToList()
                                 sb.Append(" LIMIT " & l.Value) : limits.Remove(l)
                             Next
+                            If rtrims.Remove(depth) Then sb.Append(") ")
                             depth -= 1 : s = ")"
                         Case "+" : s = If(StringPlus(t, i, f), "||", "+")
                         Case "!<" : s = ">="
@@ -706,7 +754,9 @@ Partial Public Class Session
                                 s = "strftime('%Y-%m-%d %H:%M:%f','now'" & If(u.Contains("UTC"), "", ",'localtime'") & ")"
                                 If call0 Then i += 2
                             Case "ISNULL" : s = "IFNULL"
-                            Case "LEN" : s = "LENGTH"
+                            Case "LEN"
+                                s = If(nx = "(", "LENGTH(RTRIM", x.T)
+                                If nx = "(" Then rtrims.Add(depth + 1)
                             Case "NCHAR" : s = If(nx = "(", "CHAR", x.T)
                             Case "CONVERT", "TRY_CONVERT", "CAST", "TRY_CAST"
                                 If nx = "(" Then
@@ -744,7 +794,13 @@ Partial Public Class Session
                                 End If
                             Case "WITH" : If nx = "(" Then i = CloseParen(t, i + 1) + 1 : Continue While
                             Case "COLLATE" : i += 2 : Continue While
-                            Case "SCOPE_IDENTITY", "IDENT_CURRENT" : If nx = "(" Then s = Lit(ScopeId) : i = CloseParen(t, i + 1)
+                            Case "OBJECT_ID", "IDENT_CURRENT"
+                                If nx = "(" AndAlso i + 2 < t.Count AndAlso t(i + 2).K = "s"c Then
+                                    Dim k = CloseParen(t, i + 1), nm = Lit(t(i + 2).T.Split("."c).Last().Trim("["c, "]"c))
+                                    s = If(u = "OBJECT_ID", "(SELECT object_id FROM sys_objects WHERE name = " & nm & If(k > i + 3 AndAlso t(k - 1).K = "s"c, " AND type = " & Lit(t(k - 1).T.Trim()), "") & ")", "(SELECT seq FROM sqlite_sequence WHERE name = " & nm & ")")
+                                    i = k
+                                End If
+                            Case "SCOPE_IDENTITY" : If nx = "(" Then s = Lit(ScopeId) : i = CloseParen(t, i + 1)
                             Case "DB_NAME" : If call0 Then s = Lit(Db) : i += 2
                             Case "SUSER_SNAME", "SUSER_NAME", "USER_NAME", "SYSTEM_USER", "CURRENT_USER"
                                 s = Lit(User)
@@ -828,6 +884,7 @@ Partial Public Class Session
         If n Is Nothing Then Throw New TsqlError(911, "Database '" & name & "' does not exist. Make sure that the name is entered correctly.")
         If String.Equals(n, Db, StringComparison.OrdinalIgnoreCase) Then Return ""
         If Attached.Add(Db & "|" & n) Then Exec(Conn(), "ATTACH DATABASE " & Lit(Catalog.PathOf(n)) & " AS " & Q(n))
+        CrossDbs.Add(n)
         Return Q(n) & "."
     End Function
 

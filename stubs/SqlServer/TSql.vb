@@ -273,6 +273,7 @@ Public Module Conv
         If m.Groups(3).Success Then sc = CInt(m.Groups(3).Value)
         If style IsNot Nothing AndAlso style IsNot DBNull.Value Then st = CInt(style)
         If TypeOf v Is Boolean Then v = If(CBool(v), 1L, 0L)
+        If TypeOf v Is Guid Then v = v.ToString().ToUpperInvariant()
         If TypeOf v Is DateTime Then v = CDate(v).ToString(IsoFmt, Inv)
         Dim s = TryCast(v, String)
         Dim fail = Function() New TsqlError(245, "Conversion failed when converting the value '" & Convert.ToString(v, Inv) & "' to data type " & b.ToLowerInvariant() & ".")
@@ -354,6 +355,15 @@ Public Class FnAppName
     End Function
 End Class
 
+''' <summary>NOCASE replaced by a case-insensitive compare for all letters (SQLite's own folds only ASCII), like SQL Server's CI collations.</summary>
+<SqliteFunction(Name:="NOCASE", FuncType:=FunctionType.Collation)>
+Public Class FnNoCase
+    Inherits SqliteFunction
+    Public Overrides Function Compare(a As String, b As String) As Integer
+        Return String.Compare(a, b, StringComparison.OrdinalIgnoreCase)
+    End Function
+End Class
+
 ''' <summary>The database list, kept in master.db's tsql_databases; each database is the file NAME.db in the folder.</summary>
 Public Module Catalog
     Public Folder As String
@@ -362,7 +372,7 @@ Public Module Catalog
     Sub Init(f As String)
         Folder = f
         Directory.CreateDirectory(f)
-        M = New SqliteConnection("Data Source=" & PathOf("master") & ";Version=3;")
+        M = New SqliteConnection("Data Source=" & PathOf("master") & ";Version=3;Journal Mode=WAL;")
         M.Open()
         Run("CREATE TABLE IF NOT EXISTS tsql_databases(database_id INTEGER PRIMARY KEY, name TEXT NOT NULL UNIQUE COLLATE NOCASE, create_date TEXT)")
         Dim k = 1
@@ -397,7 +407,7 @@ Public Module Catalog
     Sub Create(name As String)
         If Find(name) IsNot Nothing Then Throw New TsqlError(1801, "Database '" & name & "' already exists. Choose a different database name.")
         If name = "" OrElse name.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 Then Throw New TsqlError(102, "Incorrect syntax near '" & name & "'.")
-        Using c As New SqliteConnection("Data Source=" & PathOf(name) & ";Version=3;")
+        Using c As New SqliteConnection("Data Source=" & PathOf(name) & ";Version=3;Journal Mode=WAL;")
             c.Open()
         End Using
         Run("INSERT INTO tsql_databases(name, create_date) VALUES (" & Lit(name) & ", '" & Date.Now.ToString(IsoFmt, Inv) & "')")

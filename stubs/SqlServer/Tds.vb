@@ -9,12 +9,13 @@ Module Program
             Environment.Exit(2)
         End If
         LoginUser = args(2) : LoginPassword = args(3)
+        SqliteFunction.RegisterFunction(GetType(FnConvert))
+        SqliteFunction.RegisterFunction(GetType(FnAppName))
+        SqliteFunction.RegisterFunction(GetType(FnNoCase))
         Catalog.Init(Path.GetFullPath(args(1)))
         For i = 4 To args.Length - 1
             If Catalog.Find(args(i)) Is Nothing Then Catalog.Create(args(i))
         Next
-        SqliteFunction.RegisterFunction(GetType(FnConvert))
-        SqliteFunction.RegisterFunction(GetType(FnAppName))
         Dim l As New TcpListener(IPAddress.Loopback, CInt(args(0)))
         l.Start()
         Console.WriteLine("SQL Server stand-in listening on 127.0.0.1," & args(0) & ", data in " & Catalog.Folder)
@@ -289,8 +290,8 @@ Partial Public Class Session
         Dim db = str(68)
         If db = "" Then db = "master"
         Dim found = Catalog.Find(db)
-        If User <> LoginUser OrElse Encoding.Unicode.GetString(pw) <> LoginPassword OrElse found Is Nothing Then
-            If found Is Nothing AndAlso User = LoginUser Then Message(4060, 11, "Cannot open database """ & db & """ requested by the login. The login failed.")
+        If Not String.Equals(User, LoginUser, StringComparison.OrdinalIgnoreCase) OrElse Encoding.Unicode.GetString(pw) <> LoginPassword OrElse found Is Nothing Then
+            If found Is Nothing AndAlso String.Equals(User, LoginUser, StringComparison.OrdinalIgnoreCase) Then Message(4060, 11, "Cannot open database """ & db & """ requested by the login. The login failed.")
             Message(18456, 14, "Login failed for user '" & User & "'.")
             Done(2, 0, 0)
             Return False
