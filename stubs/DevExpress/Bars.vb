@@ -1,6 +1,4 @@
 ' Stand-in for DevExpress.XtraBars (bar items, sub menus, controller), XtraBars.Alerter (alert windows) and XtraBars.Navigation (TabPane on TabControl).
-Imports System.Collections.ObjectModel
-Imports DevExpress.Utils
 
 Namespace DevExpress.XtraBars
 
@@ -21,10 +19,6 @@ Namespace DevExpress.XtraBars
         Public Property Caption As String = String.Empty
         Public Property Id As Integer = -1
         Public Property Enabled As Boolean = True
-        Public Property Tag As Object
-        Public Property Hint As String
-        Public Property Name As String
-        Public ReadOnly Property ImageOptions As New ImageOptions
         Public Sub PerformClick()
             If Enabled Then RaiseEvent ItemClick(Me, New ItemClickEventArgs(Me, Nothing))
         End Sub
@@ -44,15 +38,10 @@ Namespace DevExpress.XtraBars
                 Return Item.Id
             End Get
         End Property
-        Public ReadOnly Property Caption As String
-            Get
-                Return Item.Caption
-            End Get
-        End Property
     End Class
 
     Public Class BarItemLinkCollection
-        Inherits Collection(Of BarItemLink)
+        Inherits System.Collections.ObjectModel.Collection(Of BarItemLink)
         Public Overloads Function Add(item As BarItem) As BarItemLink
             Dim l As New BarItemLink(item)
             MyBase.Add(l)
@@ -65,9 +54,6 @@ Namespace DevExpress.XtraBars
         Inherits BarItem
         Public Event Popup As EventHandler
         Public ReadOnly Property ItemLinks As New BarItemLinkCollection
-        Public Function AddItem(item As BarItem) As BarItemLink
-            Return ItemLinks.Add(item)
-        End Function
         Public Sub ShowPopup()
             RaiseEvent Popup(Me, EventArgs.Empty)
         End Sub
@@ -82,20 +68,13 @@ End Namespace
 Namespace DevExpress.XtraBars.Alerter
 
     Public Class AlertButton
-        Public Sub New()
-        End Sub
-        Public Sub New(image As Image)
-            Me.Image = image
-        End Sub
         Public Property Name As String
         Public Property Hint As String
         Public Property Image As Image
-        Public Property Visible As Boolean = True
-        Public Property Tag As Object
     End Class
 
     Public Class AlertButtonCollection
-        Inherits Collection(Of AlertButton)
+        Inherits System.Collections.ObjectModel.Collection(Of AlertButton)
     End Class
 
     Public Class AlertInfo
@@ -104,9 +83,6 @@ Namespace DevExpress.XtraBars.Alerter
         End Sub
         Public Property Caption As String
         Public Property Text As String
-        Public Property Image As Image
-        Public Property HotTrackedText As String
-        Public Property Tag As Object
     End Class
 
     Public Class AlertButtonClickEventArgs
@@ -117,11 +93,6 @@ Namespace DevExpress.XtraBars.Alerter
         Public ReadOnly Property Button As AlertButton
         Public ReadOnly Property Info As AlertInfo
         Public ReadOnly Property AlertForm As Form
-        Public ReadOnly Property ButtonName As String
-            Get
-                Return Button.Name
-            End Get
-        End Property
     End Class
     Public Delegate Sub AlertButtonClickEventHandler(sender As Object, e As AlertButtonClickEventArgs)
 
@@ -136,43 +107,20 @@ Namespace DevExpress.XtraBars.Alerter
     End Class
     Public Delegate Sub AlertFormClosingEventHandler(sender As Object, e As AlertFormClosingEventArgs)
 
-    Public Class AlertClickEventArgs
-        Inherits EventArgs
-        Public Sub New(info As AlertInfo, form As Form)
-            Me.Info = info : AlertForm = form
-        End Sub
-        Public ReadOnly Property Info As AlertInfo
-        Public ReadOnly Property AlertForm As Form
-    End Class
-    Public Delegate Sub AlertClickEventHandler(sender As Object, e As AlertClickEventArgs)
-
     ''' <summary>
     ''' Shows a small topmost window (caption, text, one button per AlertButton, close button) at the
-    ''' bottom right of the screen for AutoFormDelay ms; raises ButtonClick, AlertClick, FormClosing.
+    ''' bottom right of the screen for AutoFormDelay ms; raises ButtonClick and FormClosing.
     ''' </summary>
     Public Class AlertControl
         Inherits Component
         Private ReadOnly acikFormlar As New List(Of Form)
         Public Event ButtonClick As AlertButtonClickEventHandler
-        Public Event AlertClick As AlertClickEventHandler
         Public Event FormClosing As AlertFormClosingEventHandler
         Public ReadOnly Property Buttons As New AlertButtonCollection
         Public Property AutoFormDelay As Integer = 7000
-        Public Property ShowCloseButton As Boolean = True
-        Public ReadOnly Property AlertFormList As List(Of Form)
-            Get
-                Return acikFormlar
-            End Get
-        End Property
 
         Public Sub Show(owner As Form, caption As String, text As String)
             Show(owner, New AlertInfo(caption, text))
-        End Sub
-        Public Sub Show(owner As Form, caption As String, text As String, image As Image)
-            Show(owner, New AlertInfo(caption, text) With {.Image = image})
-        End Sub
-        Public Sub Show(owner As Form, caption As String, text As String, hotTrackedText As String)
-            Show(owner, New AlertInfo(caption, text) With {.HotTrackedText = hotTrackedText})
         End Sub
         Public Sub Show(owner As Form, info As AlertInfo)
             Dim f As New Form With {.FormBorderStyle = FormBorderStyle.FixedToolWindow, .ShowInTaskbar = False, .TopMost = True,
@@ -181,19 +129,16 @@ Namespace DevExpress.XtraBars.Alerter
             f.Location = New Point(alan.Right - f.Width - 10, alan.Bottom - f.Height - 10 - acikFormlar.Count * (f.Height + 5))
             Dim lblBaslik As New Label With {.Text = info.Caption, .Dock = DockStyle.Top, .Height = 24, .Font = New Font(f.Font, FontStyle.Bold)}
             Dim lblMetin As New Label With {.Text = info.Text, .Dock = DockStyle.Fill}
-            AddHandler lblMetin.Click, Sub() RaiseEvent AlertClick(Me, New AlertClickEventArgs(info, f))
             Dim serit As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 32}
-            For Each ab In Buttons.Where(Function(b) b.Visible)
+            For Each ab In Buttons
                 Dim b = ab
                 Dim btn As New Button With {.Text = If(b.Hint, b.Name), .Image = b.Image, .AutoSize = True, .Tag = b}
                 AddHandler btn.Click, Sub() RaiseEvent ButtonClick(Me, New AlertButtonClickEventArgs(b, info, f))
                 serit.Controls.Add(btn)
             Next
-            If ShowCloseButton Then
-                Dim kapat As New Button With {.Text = "×", .Width = 30}
-                AddHandler kapat.Click, Sub() f.Close()
-                serit.Controls.Add(kapat)
-            End If
+            Dim kapat As New Button With {.Text = "×", .Width = 30}
+            AddHandler kapat.Click, Sub() f.Close()
+            serit.Controls.Add(kapat)
             f.Controls.AddRange(New Control() {lblMetin, serit, lblBaslik})
             Dim zaman As New Timer With {.Interval = Math.Max(1, AutoFormDelay)}
             AddHandler zaman.Tick, Sub()
@@ -256,12 +201,8 @@ Namespace DevExpress.XtraBars.Navigation
         Inherits NavigationPageBase
     End Class
 
-    Public Class NavigationPage
-        Inherits NavigationPageBase
-    End Class
-
     Public Class NavigationPageCollection
-        Inherits Collection(Of NavigationPageBase)
+        Inherits System.Collections.ObjectModel.Collection(Of NavigationPageBase)
         Private ReadOnly pane As TabPane
         Friend Sub New(pane As TabPane)
             Me.pane = pane

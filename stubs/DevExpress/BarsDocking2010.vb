@@ -1,13 +1,9 @@
 ' Stand-in for DevExpress.XtraBars.Docking2010 (WindowsUIButtonPanel and its buttons) and the flyout dialog (Views.WindowsUI, Customization), on Windows Forms.
-Imports System.Collections.ObjectModel
-Imports DevExpress.Utils
-Imports DevExpress.XtraEditors.ButtonPanel
-Imports DevExpress.XtraBars.Docking2010.Views.WindowsUI
 
 Namespace DevExpress.XtraBars.Docking2010
 
     Public Interface IButton
-        Inherits IBaseButton
+        Inherits DevExpress.XtraEditors.ButtonPanel.IBaseButton
     End Interface
 
     Public Enum ButtonStyle
@@ -16,11 +12,11 @@ Namespace DevExpress.XtraBars.Docking2010
     End Enum
 
     Public Class WindowsUIButtonImageOptions
-        Inherits ImageOptions
+        Inherits DevExpress.Utils.ImageOptions
     End Class
 
     Public Class WindowsUIButton
-        Inherits BaseButton
+        Inherits DevExpress.XtraEditors.ButtonPanel.BaseButton
         Public Sub New()
             ImageOptionsCore = New WindowsUIButtonImageOptions()
         End Sub
@@ -29,12 +25,8 @@ Namespace DevExpress.XtraBars.Docking2010
                        tag As Object, groupIndex As Integer, isLeft As Boolean)
             ImageOptionsCore = If(imageOptions, New WindowsUIButtonImageOptions())
             Me.Caption = caption : Me.UseCaption = useCaption : Me.Style = style : Me.ToolTip = toolTip
-            Me.VisibleIndex = visibleIndex : Me.Enabled = enabled : Me.SuperTip = superTip : Me.UseImage = useImage
-            Me.Checked = checked : Me.Visible = visible : Me.Tag = tag : Me.GroupIndex = groupIndex : Me.IsLeft = isLeft
-        End Sub
-        Public Sub New(caption As String, image As Image)
-            Me.New()
-            Me.Caption = caption : Me.Image = image
+            Me.VisibleIndex = visibleIndex : Me.Enabled = enabled : Me.UseImage = useImage
+            Me.Checked = checked : Me.Visible = visible : Me.Tag = tag
         End Sub
         Public ReadOnly Property ImageOptions As WindowsUIButtonImageOptions
             Get
@@ -44,7 +36,7 @@ Namespace DevExpress.XtraBars.Docking2010
     End Class
 
     Public Class WindowsUISeparator
-        Inherits BaseButton
+        Inherits DevExpress.XtraEditors.ButtonPanel.BaseButton
     End Class
 
     Public Class ButtonEventArgs
@@ -57,19 +49,19 @@ Namespace DevExpress.XtraBars.Docking2010
     Public Delegate Sub ButtonEventHandler(sender As Object, e As ButtonEventArgs)
 
     Public Class WindowsUIButtonCollection
-        Inherits Collection(Of IBaseButton)
+        Inherits System.Collections.ObjectModel.Collection(Of DevExpress.XtraEditors.ButtonPanel.IBaseButton)
         Private ReadOnly panel As WindowsUIButtonPanel
         Friend Sub New(panel As WindowsUIButtonPanel)
             Me.panel = panel
         End Sub
-        Public Sub AddRange(buttons As IBaseButton())
+        Public Sub AddRange(buttons As DevExpress.XtraEditors.ButtonPanel.IBaseButton())
             For Each b In buttons : MyBase.InsertItem(Count, b) : Next
             panel.Yenile()
         End Sub
-        Protected Overrides Sub InsertItem(index As Integer, item As IBaseButton)
+        Protected Overrides Sub InsertItem(index As Integer, item As DevExpress.XtraEditors.ButtonPanel.IBaseButton)
             MyBase.InsertItem(index, item) : panel.Yenile()
         End Sub
-        Protected Overrides Sub SetItem(index As Integer, item As IBaseButton)
+        Protected Overrides Sub SetItem(index As Integer, item As DevExpress.XtraEditors.ButtonPanel.IBaseButton)
             MyBase.SetItem(index, item) : panel.Yenile()
         End Sub
         Protected Overrides Sub RemoveItem(index As Integer)
@@ -87,12 +79,10 @@ Namespace DevExpress.XtraBars.Docking2010
     Public Class WindowsUIButtonPanel
         Inherits Control
         Private ReadOnly serit As New Panel With {.Dock = DockStyle.Fill}
-        Private ReadOnly kontroller As New Dictionary(Of IBaseButton, Control)
+        Private ReadOnly kontroller As New Dictionary(Of DevExpress.XtraEditors.ButtonPanel.IBaseButton, Control)
         Private ReadOnly ipucu As New ToolTip
         Private _interval As Integer = 5
         Public Event ButtonClick As ButtonEventHandler
-        Public Event ButtonChecked As ButtonEventHandler
-        Public Event ButtonUnchecked As ButtonEventHandler
 
         Public Sub New()
             Buttons = New WindowsUIButtonCollection(Me)
@@ -102,8 +92,6 @@ Namespace DevExpress.XtraBars.Docking2010
 
         Public ReadOnly Property Buttons As WindowsUIButtonCollection
         Public Property UseButtonBackgroundImages As Boolean = True
-        Public Property ContentAlignment As ContentAlignment = ContentAlignment.MiddleCenter
-        Public ReadOnly Property AppearanceButton As New AppearanceObject
         Public Property ButtonInterval As Integer
             Get
                 Return _interval
@@ -117,12 +105,9 @@ Namespace DevExpress.XtraBars.Docking2010
             RaiseEvent ButtonClick(Me, e)
         End Sub
 
-        Private Sub Tikla(b As BaseButton)
+        Private Sub Tikla(b As DevExpress.XtraEditors.ButtonPanel.BaseButton)
             If Not (b.Properties.Enabled AndAlso b.Properties.Visible) OrElse TypeOf b Is WindowsUISeparator Then Return
-            If b.Style = ButtonStyle.CheckButton Then
-                b.Checked = Not b.Checked
-                If b.Checked Then RaiseEvent ButtonChecked(Me, New ButtonEventArgs(b)) Else RaiseEvent ButtonUnchecked(Me, New ButtonEventArgs(b))
-            End If
+            If b.Style = ButtonStyle.CheckButton Then b.Checked = Not b.Checked
             RaiseButtonClick(New ButtonEventArgs(b))
         End Sub
 
@@ -132,12 +117,12 @@ Namespace DevExpress.XtraBars.Docking2010
             For Each eski In kontroller.Keys.Where(Function(k) Not Buttons.Contains(k)).ToList()
                 Dim c = kontroller(eski)
                 kontroller.Remove(eski)
-                RemoveHandler CType(eski, BaseButton).Degisti, AddressOf Guncelle
+                RemoveHandler CType(eski, DevExpress.XtraEditors.ButtonPanel.BaseButton).Degisti, AddressOf Guncelle
                 serit.Controls.Remove(c)
                 If c.IsHandleCreated Then c.BeginInvoke(New Action(AddressOf c.Dispose)) Else c.Dispose()
             Next
             For Each ib In Buttons
-                Dim b = TryCast(ib, BaseButton)
+                Dim b = TryCast(ib, DevExpress.XtraEditors.ButtonPanel.BaseButton)
                 If b Is Nothing OrElse kontroller.ContainsKey(b) Then Continue For
                 Dim c As Control
                 If TypeOf b Is WindowsUISeparator Then
@@ -156,7 +141,7 @@ Namespace DevExpress.XtraBars.Docking2010
             serit.ResumeLayout(True)
         End Sub
 
-        Private Sub Guncelle(b As BaseButton)
+        Private Sub Guncelle(b As DevExpress.XtraEditors.ButtonPanel.BaseButton)
             Dim c As Control = Nothing
             If Not kontroller.TryGetValue(b, c) Then Return
             c.Visible = b.Visible
@@ -173,8 +158,8 @@ Namespace DevExpress.XtraBars.Docking2010
         End Sub
 
         Private Sub Yerlestir()
-            Dim sirali = Buttons.OfType(Of BaseButton)().Select(Function(b, i) New With {b, .k = If(b.VisibleIndex >= 0, b.VisibleIndex, i)}) _
-                                .OrderBy(Function(o) o.k).Select(Function(o) If(kontroller.ContainsKey(o.b), kontroller(o.b), Nothing)).Where(Function(c) c IsNot Nothing AndAlso CType(c.Tag, BaseButton).Visible).ToList()
+            Dim sirali = Buttons.OfType(Of DevExpress.XtraEditors.ButtonPanel.BaseButton)().Select(Function(b, i) New With {b, .k = If(b.VisibleIndex >= 0, b.VisibleIndex, i)}) _
+                                .OrderBy(Function(o) o.k).Select(Function(o) If(kontroller.ContainsKey(o.b), kontroller(o.b), Nothing)).Where(Function(c) c IsNot Nothing AndAlso CType(c.Tag, DevExpress.XtraEditors.ButtonPanel.BaseButton).Visible).ToList()
             Dim h = Math.Max(10, serit.ClientSize.Height - 4)
             For Each c In sirali
                 If TypeOf c Is Button Then c.MaximumSize = New Size(0, h) : c.Height = Math.Min(c.Height, h) Else c.Height = h * 2 \ 3
@@ -189,7 +174,7 @@ Namespace DevExpress.XtraBars.Docking2010
 
         Protected Overrides Sub OnFontChanged(e As EventArgs)
             MyBase.OnFontChanged(e)
-            For Each b In kontroller.Keys.OfType(Of BaseButton)().ToList() : Guncelle(b) : Next
+            For Each b In kontroller.Keys.OfType(Of DevExpress.XtraEditors.ButtonPanel.BaseButton)().ToList() : Guncelle(b) : Next
         End Sub
     End Class
 
@@ -200,13 +185,11 @@ Namespace DevExpress.XtraBars.Docking2010.Views.WindowsUI
     Public Class FlyoutCommand
         Public Property Text As String
         Public Property Result As DialogResult
-        Public Property Image As Image
     End Class
 
     Public Class FlyoutAction
         Public Property Caption As String
         Public Property Description As String
-        Public Property Image As Image
         Public ReadOnly Property Commands As New List(Of FlyoutCommand)
     End Class
 
@@ -222,9 +205,8 @@ Namespace DevExpress.XtraBars.Docking2010.Customization
     Public Class FlyoutProperties
         Public Property Style As FlyoutStyle = FlyoutStyle.Popup
         Public Property ButtonSize As Size
-        Public ReadOnly Property AppearanceCaption As New AppearanceObject
-        Public ReadOnly Property AppearanceDescription As New AppearanceObject
-        Public ReadOnly Property AppearanceButtons As New AppearanceObject
+        Public ReadOnly Property AppearanceCaption As New DevExpress.Utils.AppearanceObject
+        Public ReadOnly Property AppearanceDescription As New DevExpress.Utils.AppearanceObject
     End Class
 
     ''' <summary>
@@ -240,7 +222,7 @@ Namespace DevExpress.XtraBars.Docking2010.Customization
         Private ReadOnly lblAciklama As New Label With {.AutoSize = True}
         Private ReadOnly dugmeler As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False}
 
-        Private Sub New(owner As Form, control As Control, action As FlyoutAction, properties As FlyoutProperties, predicate As Predicate(Of DialogResult))
+        Private Sub New(owner As Form, control As Control, action As Views.WindowsUI.FlyoutAction, properties As FlyoutProperties, predicate As Predicate(Of DialogResult))
             Me.predicate = predicate
             icerik = control
             FormBorderStyle = FormBorderStyle.None
@@ -294,25 +276,10 @@ Namespace DevExpress.XtraBars.Docking2010.Customization
             MyBase.OnFormClosing(e)
         End Sub
 
-        Public Overloads Shared Function Show(owner As Form, action As FlyoutAction) As DialogResult
-            Return Show(owner, Nothing, action, Nothing, Nothing)
-        End Function
-        Public Overloads Shared Function Show(owner As Form, action As FlyoutAction, properties As FlyoutProperties) As DialogResult
-            Return Show(owner, Nothing, action, properties, Nothing)
-        End Function
-        Public Overloads Shared Function Show(owner As Form, action As FlyoutAction, properties As FlyoutProperties, predicate As Predicate(Of DialogResult)) As DialogResult
+        Public Overloads Shared Function Show(owner As Form, action As Views.WindowsUI.FlyoutAction, properties As FlyoutProperties, predicate As Predicate(Of DialogResult)) As DialogResult
             Return Show(owner, Nothing, action, properties, predicate)
         End Function
-        Public Overloads Shared Function Show(owner As Form, control As Control) As DialogResult
-            Return Show(owner, control, Nothing, Nothing, Nothing)
-        End Function
-        Public Overloads Shared Function Show(owner As Form, control As Control, action As FlyoutAction) As DialogResult
-            Return Show(owner, control, action, Nothing, Nothing)
-        End Function
-        Public Overloads Shared Function Show(owner As Form, control As Control, action As FlyoutAction, properties As FlyoutProperties) As DialogResult
-            Return Show(owner, control, action, properties, Nothing)
-        End Function
-        Public Overloads Shared Function Show(owner As Form, control As Control, action As FlyoutAction, properties As FlyoutProperties, predicate As Predicate(Of DialogResult)) As DialogResult
+        Public Overloads Shared Function Show(owner As Form, control As Control, action As Views.WindowsUI.FlyoutAction, properties As FlyoutProperties, predicate As Predicate(Of DialogResult)) As DialogResult
             Using f As New FlyoutDialog(owner, control, action, properties, predicate)
                 Dim sonuc = If(owner IsNot Nothing AndAlso owner.Visible, f.ShowDialog(owner), f.ShowDialog())
                 If control IsNot Nothing Then f.Controls.Remove(control)

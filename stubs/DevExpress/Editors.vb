@@ -1,6 +1,4 @@
 ' Stand-in for DevExpress.XtraEditors: forms, user controls, labels and editors, each on the Windows Forms control it resembles.
-Imports DevExpress.Utils
-Imports DevExpress.XtraEditors.Controls
 
 Namespace DevExpress.XtraEditors
 
@@ -12,13 +10,6 @@ Namespace DevExpress.XtraEditors
     Public Class XtraUserControl
         Inherits UserControl
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
-    End Class
-
-    Public Class XtraScrollableControl
-        Inherits ScrollableControl
-        Public Sub New()
-            AutoScroll = True
-        End Sub
     End Class
 
     Public Enum LabelAutoSizeMode
@@ -36,11 +27,11 @@ Namespace DevExpress.XtraEditors
             AutoSize = True
             AddHandler Appearance.Changed, Sub() AppearanceUygula()
         End Sub
-        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property Appearance As New DevExpress.Utils.AppearanceObject
         Public Property AllowHtmlString As Boolean
         Public Property ShowToolTips As Boolean = True
         Public Property LineVisible As Boolean
-        Public Shadows Property BorderStyle As BorderStyles = BorderStyles.Default
+        Public Shadows Property BorderStyle As DevExpress.XtraEditors.Controls.BorderStyles = DevExpress.XtraEditors.Controls.BorderStyles.Default
         Public Property AutoSizeMode As LabelAutoSizeMode
             Get
                 Return _mode
@@ -55,8 +46,8 @@ Namespace DevExpress.XtraEditors
             If Not Appearance.ForeColor.IsEmpty Then ForeColor = Appearance.ForeColor
             If Not Appearance.BackColor.IsEmpty Then BackColor = Appearance.BackColor
             Dim h = Appearance.TextOptions.HAlignment, v = Appearance.TextOptions.VAlignment
-            Dim col = If(h = HorzAlignment.Center, 1, If(h = HorzAlignment.Far, 2, 0))
-            Dim row = If(v = VertAlignment.Center, 1, If(v = VertAlignment.Bottom, 2, 0))
+            Dim col = If(h = DevExpress.Utils.HorzAlignment.Center, 1, If(h = DevExpress.Utils.HorzAlignment.Far, 2, 0))
+            Dim row = If(v = DevExpress.Utils.VertAlignment.Center, 1, If(v = DevExpress.Utils.VertAlignment.Bottom, 2, 0))
             TextAlign = CType(CInt(Math.Pow(2, row * 4 + col)), ContentAlignment)
         End Sub
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
@@ -75,24 +66,14 @@ Namespace DevExpress.XtraEditors
         Public Sub New(owner As Control)
             sahip = owner
         End Sub
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceReadOnly As New AppearanceObject
-        Public ReadOnly Property AppearanceDisabled As New AppearanceObject
-        Public ReadOnly Property AppearanceFocused As New AppearanceObject
-        Public Property BorderStyle As BorderStyles = BorderStyles.Default
+        Public ReadOnly Property Appearance As New DevExpress.Utils.AppearanceObject
+        Public ReadOnly Property AppearanceReadOnly As New DevExpress.Utils.AppearanceObject
+        Public Property BorderStyle As DevExpress.XtraEditors.Controls.BorderStyles = DevExpress.XtraEditors.Controls.BorderStyles.Default
         Public Property NullText As String = String.Empty
         Public Property AllowFocused As Boolean = True
         Public Property Padding As Padding
-        Public Property EditValueChangedFiringMode As EditValueChangedFiringMode
+        Public Property EditValueChangedFiringMode As DevExpress.XtraEditors.Controls.EditValueChangedFiringMode
         Public Property EditValueChangedDelay As Integer
-        Public Property Caption As String
-            Get
-                Return sahip.Text
-            End Get
-            Set(value As String)
-                sahip.Text = value
-            End Set
-        End Property
         Public Property [ReadOnly] As Boolean
             Get
                 Dim tb = TryCast(sahip, TextBoxBase)
@@ -102,7 +83,7 @@ Namespace DevExpress.XtraEditors
             Set(value As Boolean)
                 Dim tb = TryCast(sahip, TextBoxBase)
                 If tb IsNot Nothing Then tb.ReadOnly = value Else _ro = value
-                If TypeOf sahip Is ComboBox OrElse TypeOf sahip Is CheckBox Then sahip.Enabled = Not value
+                If TypeOf sahip Is ComboBox Then sahip.Enabled = Not value
             End Set
         End Property
         Private _ro As Boolean
@@ -118,26 +99,18 @@ Namespace DevExpress.XtraEditors
         Private _deger As Object, _degerMetni As String
         Public Event EditValueChanged As EventHandler
         Public Sub New()
-            _props = CreateProperties()
+            Properties = New EditProperties(Me)
         End Sub
-        Protected Overridable Function CreateProperties() As EditProperties
-            Return New EditProperties(Me)
-        End Function
-        Private ReadOnly _props As EditProperties
         Public ReadOnly Property Properties As EditProperties
-            Get
-                Return _props
-            End Get
-        End Property
         Public Property StyleController As Object
-        Public Property AllowHtmlTextInToolTip As DefaultBoolean = DefaultBoolean.Default
-        Public Shadows Property BorderStyle As BorderStyles
+        Public Property AllowHtmlTextInToolTip As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
+        Public Shadows Property BorderStyle As DevExpress.XtraEditors.Controls.BorderStyles
             Get
                 Return Properties.BorderStyle
             End Get
-            Set(value As BorderStyles)
+            Set(value As DevExpress.XtraEditors.Controls.BorderStyles)
                 Properties.BorderStyle = value
-                MyBase.BorderStyle = If(value = BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.Fixed3D)
+                MyBase.BorderStyle = If(value = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.Fixed3D)
             End Set
         End Property
         Public Property EditValue As Object
@@ -155,7 +128,7 @@ Namespace DevExpress.XtraEditors
             MyBase.OnTextChanged(e)
             OnEditValueChanged()
         End Sub
-        Protected Overridable Sub OnEditValueChanged()
+        Private Sub OnEditValueChanged()
             RaiseEvent EditValueChanged(Me, EventArgs.Empty)
         End Sub
     End Class
@@ -173,39 +146,6 @@ Namespace DevExpress.XtraEditors
         End Sub
     End Class
 
-    Public Class ButtonEditProperties
-        Inherits EditProperties
-        Public Sub New(owner As Control)
-            MyBase.New(owner)
-            Buttons.Add(New EditorButton())
-        End Sub
-        Public ReadOnly Property Buttons As New EditorButtonCollection
-        Public Property TextEditStyle As TextEditStyles = TextEditStyles.Standard
-    End Class
-
-    ''' <summary>A TextBox with editor buttons; a button's Shortcut key (or PerformClick) raises ButtonClick.</summary>
-    Public Class ButtonEdit
-        Inherits TextEdit
-        Public Event ButtonClick As ButtonPressedEventHandler
-        Protected Overrides Function CreateProperties() As EditProperties
-            Return New ButtonEditProperties(Me)
-        End Function
-        Public Shadows ReadOnly Property Properties As ButtonEditProperties
-            Get
-                Return CType(MyBase.Properties, ButtonEditProperties)
-            End Get
-        End Property
-        Public Sub PerformClick(button As EditorButton)
-            If button IsNot Nothing AndAlso button.Enabled AndAlso button.Visible Then RaiseEvent ButtonClick(Me, New ButtonPressedEventArgs(button))
-        End Sub
-        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
-            For Each b As EditorButton In Properties.Buttons
-                If b.Shortcut IsNot Nothing AndAlso b.Shortcut.Key = e.KeyData Then PerformClick(b) : e.Handled = True : Return
-            Next
-            MyBase.OnKeyDown(e)
-        End Sub
-    End Class
-
     Public Class ComboBoxProperties
         Inherits EditProperties
         Public Sub New(owner As ComboBox)
@@ -213,7 +153,6 @@ Namespace DevExpress.XtraEditors
             Items = owner.Items
         End Sub
         Public ReadOnly Property Items As ComboBox.ObjectCollection
-        Public Property TextEditStyle As TextEditStyles = TextEditStyles.Standard
     End Class
 
     ''' <summary>A ComboBox; EditValue is the selected item (or the typed text), DBNull/Nothing clears.</summary>
@@ -224,7 +163,6 @@ Namespace DevExpress.XtraEditors
             Properties = New ComboBoxProperties(Me)
         End Sub
         Public ReadOnly Property Properties As ComboBoxProperties
-        Public Property StyleController As Object
         Public Property EditValue As Object
             Get
                 If SelectedIndex >= 0 Then Return SelectedItem
@@ -255,21 +193,21 @@ Namespace DevExpress.XtraEditors
             pe = owner
         End Sub
         Private ReadOnly pe As PictureEdit
-        Public Property AllowScrollOnMouseWheel As DefaultBoolean
-        Public Property AllowZoomOnMouseWheel As DefaultBoolean
-        Public Property ShowZoomSubMenu As DefaultBoolean
+        Public Property AllowScrollOnMouseWheel As DevExpress.Utils.DefaultBoolean
+        Public Property AllowZoomOnMouseWheel As DevExpress.Utils.DefaultBoolean
+        Public Property ShowZoomSubMenu As DevExpress.Utils.DefaultBoolean
         Public Property ShowMenu As Boolean = True
         Public Property PictureAlignment As ContentAlignment = ContentAlignment.MiddleCenter
-        Public Property SizeMode As PictureSizeMode
+        Public Property SizeMode As DevExpress.XtraEditors.Controls.PictureSizeMode
             Get
                 Return _sm
             End Get
-            Set(value As PictureSizeMode)
+            Set(value As DevExpress.XtraEditors.Controls.PictureSizeMode)
                 _sm = value
-                pe.SizeMode = If(value = PictureSizeMode.Zoom OrElse value = PictureSizeMode.Squeeze, PictureBoxSizeMode.Zoom, If(value = PictureSizeMode.Stretch, PictureBoxSizeMode.StretchImage, PictureBoxSizeMode.Normal))
+                pe.SizeMode = If(value = DevExpress.XtraEditors.Controls.PictureSizeMode.Zoom OrElse value = DevExpress.XtraEditors.Controls.PictureSizeMode.Squeeze, PictureBoxSizeMode.Zoom, If(value = DevExpress.XtraEditors.Controls.PictureSizeMode.Stretch, PictureBoxSizeMode.StretchImage, PictureBoxSizeMode.Normal))
             End Set
         End Property
-        Private _sm As PictureSizeMode
+        Private _sm As DevExpress.XtraEditors.Controls.PictureSizeMode
     End Class
 
     ''' <summary>A PictureBox; EditValue is an Image or image bytes.</summary>
@@ -282,13 +220,13 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property Properties As PictureProperties
         Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
         Public Property SvgImageSize As Size
-        Public Shadows Property BorderStyle As BorderStyles
+        Public Shadows Property BorderStyle As DevExpress.XtraEditors.Controls.BorderStyles
             Get
                 Return Properties.BorderStyle
             End Get
-            Set(value As BorderStyles)
+            Set(value As DevExpress.XtraEditors.Controls.BorderStyles)
                 Properties.BorderStyle = value
-                MyBase.BorderStyle = If(value = BorderStyles.NoBorder OrElse value = BorderStyles.Default, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+                MyBase.BorderStyle = If(value = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder OrElse value = DevExpress.XtraEditors.Controls.BorderStyles.Default, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
             End Set
         End Property
         Public Property EditValue As Object
@@ -306,72 +244,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
         Private _deger As Object
-    End Class
-
-    Public Class SimpleButton
-        Inherits Button
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property ImageOptions As New DevExpress.Utils.ImageOptions
-    End Class
-
-    Public Class CheckEdit
-        Inherits CheckBox
-        Public Event EditValueChanged As EventHandler
-        Public Sub New()
-            Properties = New EditProperties(Me)
-        End Sub
-        Public ReadOnly Property Properties As EditProperties
-        Public Property StyleController As Object
-        Public Property EditValue As Object
-            Get
-                Return Checked
-            End Get
-            Set(value As Object)
-                Checked = value IsNot Nothing AndAlso Not IsDBNull(value) AndAlso CBool(value)
-            End Set
-        End Property
-        Protected Overrides Sub OnCheckedChanged(e As EventArgs)
-            MyBase.OnCheckedChanged(e)
-            RaiseEvent EditValueChanged(Me, EventArgs.Empty)
-        End Sub
-    End Class
-
-    Public Class PanelControl
-        Inherits Panel
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Public Shadows Property BorderStyle As BorderStyles = BorderStyles.Default
-    End Class
-
-    Public Class GroupControl
-        Inherits GroupBox
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceCaption As New AppearanceObject
-    End Class
-
-    ''' <summary>A control that draws a horizontal line.</summary>
-    Public Class SeparatorControl
-        Inherits Control
-        Public Property LineColor As Color = SystemColors.ControlDark
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            Using p As New Pen(LineColor)
-                e.Graphics.DrawLine(p, Padding.Left, Height \ 2, Width - Padding.Right, Height \ 2)
-            End Using
-        End Sub
-    End Class
-
-    Public NotInheritable Class XtraMessageBox
-        Public Shared Function Show(text As String) As DialogResult
-            Return MessageBox.Show(text)
-        End Function
-        Public Shared Function Show(text As String, caption As String) As DialogResult
-            Return MessageBox.Show(text, caption)
-        End Function
-        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
-            Return MessageBox.Show(text, caption, buttons, icon)
-        End Function
-        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
-            Return MessageBox.Show(owner, text, caption, buttons, icon)
-        End Function
     End Class
 
 End Namespace
@@ -403,49 +275,13 @@ Namespace DevExpress.XtraEditors.Controls
         Buffered = 1
     End Enum
 
-    Public Enum TextEditStyles
-        Standard = 0
-        DisableTextEditor = 1
-        HideTextEditor = 2
-    End Enum
-
-    Public Enum ButtonPredefines
-        Ellipsis = 0
-        Glyph = 1
-        Close = 2
-        Right = 3
-        Left = 4
-        Up = 5
-        Down = 6
-        OK = 7
-        Plus = 8
-        Minus = 9
-        Combo = 10
-        Delete = 11
-        Search = 12
-    End Enum
-
     Public Class EditorButton
-        Public Sub New()
-        End Sub
-        Public Sub New(kind As ButtonPredefines)
-            Me.Kind = kind
-        End Sub
-        Public Property Kind As ButtonPredefines = ButtonPredefines.Ellipsis
-        Public Property Caption As String = String.Empty
         Public Property ToolTip As String = String.Empty
-        Public Property Shortcut As KeyShortcut
-        Public Property Tag As Object
-        Public Property Visible As Boolean = True
-        Public Property Enabled As Boolean = True
-        Public ReadOnly Property ImageOptions As New DevExpress.Utils.ImageOptions
+        Public Property Shortcut As DevExpress.Utils.KeyShortcut
     End Class
 
     Public Class EditorButtonCollection
         Inherits System.Collections.ObjectModel.Collection(Of EditorButton)
-        Public Sub AddRange(buttons As EditorButton())
-            For Each b In buttons : Add(b) : Next
-        End Sub
     End Class
 
     Public Class ButtonPressedEventArgs
@@ -468,13 +304,6 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
         Critical = 4
         User1 = 5
     End Enum
-
-    Public Class DXErrorProvider
-        Inherits ErrorProvider
-        Public Overloads Sub SetError(control As Control, text As String, type As ErrorType)
-            MyBase.SetError(control, text)
-        End Sub
-    End Class
 End Namespace
 
 Namespace DevExpress.XtraEditors.ViewInfo

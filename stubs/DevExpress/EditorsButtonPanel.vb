@@ -1,5 +1,4 @@
 ' Stand-in for DevExpress.XtraEditors.ButtonPanel (IBaseButton, BaseButton): the buttons a WindowsUIButtonPanel shows.
-Imports DevExpress.Utils
 
 Namespace DevExpress.XtraEditors.ButtonPanel
 
@@ -53,22 +52,6 @@ Namespace DevExpress.XtraEditors.ButtonPanel
                 b.Checked = value
             End Set
         End Property
-        Public Property UseCaption As Boolean
-            Get
-                Return b.UseCaption
-            End Get
-            Set(value As Boolean)
-                b.UseCaption = value
-            End Set
-        End Property
-        Public Property ToolTip As String
-            Get
-                Return b.ToolTip
-            End Get
-            Set(value As String)
-                b.ToolTip = value
-            End Set
-        End Property
         Public Property Tag As Object
             Get
                 Return b.Tag
@@ -76,11 +59,6 @@ Namespace DevExpress.XtraEditors.ButtonPanel
             Set(value As Object)
                 b.Tag = value
             End Set
-        End Property
-        Public ReadOnly Property ImageOptions As ImageOptions
-            Get
-                Return b.ImageOptionsCore
-            End Get
         End Property
     End Class
 
@@ -90,18 +68,15 @@ Namespace DevExpress.XtraEditors.ButtonPanel
         Friend Event Degisti(b As BaseButton)
         Private _caption As String = String.Empty, _useCaption As Boolean = True, _toolTip As String = String.Empty
         Private _visible As Boolean = True, _enabled As Boolean = True, _checked As Boolean, _useImage As Boolean = True
-        Protected Friend ImageOptionsCore As ImageOptions = New ImageOptions()
+        Protected Friend ImageOptionsCore As DevExpress.Utils.ImageOptions = New DevExpress.Utils.ImageOptions()
         Public Sub New()
             Properties = New ButtonProperties(Me)
             AddHandler Appearance.Changed, Sub() Bildir()
         End Sub
         Public ReadOnly Property Properties As ButtonProperties Implements IBaseButton.Properties
-        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property Appearance As New DevExpress.Utils.AppearanceObject
         Public Property Tag As Object
         Public Property VisibleIndex As Integer = -1
-        Public Property GroupIndex As Integer = -1
-        Public Property IsLeft As Boolean
-        Public Property SuperTip As Object
         Public Property Style As DevExpress.XtraBars.Docking2010.ButtonStyle
         Protected Friend Sub Bildir()
             RaiseEvent Degisti(Me)

@@ -879,7 +879,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                 Return kv.Key
             End If
             Dim info As IDataErrorInfo = TryCast(item, IDataErrorInfo)
-            If info IsNot Nothing Then
+            If info IsNot Nothing AndAlso (column Is Nothing OrElse (_props IsNot Nothing AndAlso _props.Find(column.FieldName, True) IsNot Nothing)) Then
                 Dim t As String = If(column Is Nothing, info.Error, info(column.FieldName))
                 If Not String.IsNullOrEmpty(t) Then
                     type = ErrorType.Default

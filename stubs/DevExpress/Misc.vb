@@ -1,31 +1,19 @@
 ' Stand-in for DevExpress.LookAndFeel, Skins, XtraLayout, XtraWaitForm (ProgressPanel), XtraSplashScreen, XtraTab and Accessibility: plain values on Windows Forms.
-Imports DevExpress.Utils
 
 Namespace DevExpress.LookAndFeel
 
     ''' <summary>Skin name and touch mode (no skins are drawn).</summary>
     Public Class UserLookAndFeel
         Public Shared ReadOnly Property [Default] As New UserLookAndFeel
-        Public Event StyleChanged As EventHandler
         Private _skin As String = "DevExpress Style"
-        Public Property TouchUIMode As DefaultBoolean = DefaultBoolean.Default
-        Public Property UseDefaultLookAndFeel As Boolean = True
-        Public Property SkinName As String
-            Get
-                Return If(UseDefaultLookAndFeel AndAlso Me IsNot [Default], [Default].SkinName, _skin)
-            End Get
-            Set(value As String)
-                _skin = value
-                RaiseEvent StyleChanged(Me, EventArgs.Empty)
-            End Set
-        End Property
+        Public Property TouchUIMode As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
         Public ReadOnly Property ActiveSkinName As String
             Get
-                Return SkinName
+                Return If(Me Is [Default], _skin, [Default].ActiveSkinName)
             End Get
         End Property
         Public Sub SetSkinStyle(skinName As String)
-            Me.SkinName = skinName
+            _skin = skinName
         End Sub
     End Class
 
@@ -62,7 +50,7 @@ Namespace DevExpress.XtraLayout
         Public Property Location As Point
         Public Property Size As Size
         Public Property TextSize As Size
-        Public ReadOnly Property AppearanceItemCaption As New AppearanceObject
+        Public ReadOnly Property AppearanceItemCaption As New DevExpress.Utils.AppearanceObject
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
@@ -84,7 +72,7 @@ Namespace DevExpress.XtraLayout
     Public Class LayoutControlGroup
         Inherits BaseLayoutItem
         Public ReadOnly Property Items As New LayoutItemCollection
-        Public Property EnableIndentsWithoutBorders As DefaultBoolean
+        Public Property EnableIndentsWithoutBorders As DevExpress.Utils.DefaultBoolean
         Public Property GroupBordersVisible As Boolean = True
     End Class
 
@@ -128,7 +116,6 @@ Namespace DevExpress.XtraWaitForm
         Public Property ContentAlignment As ContentAlignment = ContentAlignment.MiddleLeft
         Public Property WaitAnimationType As DevExpress.Utils.Animation.WaitingAnimatorType
         Public Property BorderStyle As DevExpress.XtraEditors.Controls.BorderStyles
-        Public ReadOnly Property Appearance As New AppearanceObject
         Public Property Caption As String
             Get
                 Return _caption
@@ -163,11 +150,10 @@ End Namespace
 Namespace DevExpress.XtraTab
     Public Class TabPageChangingEventArgs
         Inherits CancelEventArgs
-        Public Sub New(prevPage As Object, page As Object)
-            Me.PrevPage = prevPage : Me.Page = page
+        Public Sub New(page As Object)
+            Me.Page = page
         End Sub
         Public ReadOnly Property Page As Object
-        Public ReadOnly Property PrevPage As Object
     End Class
 End Namespace
 

@@ -1,5 +1,4 @@
 ' Stand-in for DevExpress.Utils (enums, appearance, image options, SVG images, KeyShortcut, mouse args): plain values on System.Drawing / Windows Forms.
-Imports System.IO
 
 Namespace DevExpress.Utils
 
@@ -52,18 +51,13 @@ Namespace DevExpress.Utils
             Me.Key = key
         End Sub
         Public ReadOnly Property Key As Keys
-        Public Overrides Function ToString() As String
-            Return Key.ToString()
-        End Function
     End Class
 
     Public Class AppearanceOptions
         Public Property UseFont As Boolean
         Public Property UseForeColor As Boolean
         Public Property UseBackColor As Boolean
-        Public Property UseBorderColor As Boolean
         Public Property UseTextOptions As Boolean
-        Public Property UseImage As Boolean
     End Class
 
     Public Class TextOptions
@@ -96,8 +90,6 @@ Namespace DevExpress.Utils
         Public Event Changed As EventHandler
         Public Property Options As New AppearanceOptions
         Public ReadOnly Property TextOptions As New TextOptions With {.Degisti = Sub() RaiseEvent Changed(Me, EventArgs.Empty)}
-        Public Property BackColor2 As Color
-        Public Property BorderColor As Color
         Public Property Font As Font
             Get
                 Return If(_font, DefaultFont)
@@ -132,11 +124,6 @@ Namespace DevExpress.Utils
             Options = New AppearanceOptions : TextOptions.HAlignment = HorzAlignment.Default : TextOptions.VAlignment = VertAlignment.Default
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
-        Public Sub Assign(source As AppearanceObject)
-            If source Is Nothing Then Return
-            _font = source._font : _fore = source._fore : _back = source._back
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
     End Class
 
     ''' <summary>Image, SVG image and its size of a button or item.</summary>
@@ -144,9 +131,6 @@ Namespace DevExpress.Utils
         Public Property Image As Image
         Public Property SvgImage As Svg.SvgImage
         Public Property SvgImageSize As Size
-        Public Property ImageIndex As Integer = -1
-        Public Property Images As Object
-        Public Property ImageUri As String
     End Class
 
     ''' <summary>SVG images by name (the URIs of DevExpress' own gallery give blank images).</summary>
@@ -163,21 +147,6 @@ Namespace DevExpress.Utils
         Public Sub Clear()
             items.Clear()
         End Sub
-        Public ReadOnly Property Count As Integer
-            Get
-                Return items.Count
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As Svg.SvgImage
-            Get
-                Return items(index).Value
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(name As String) As Svg.SvgImage
-            Get
-                Return items.FirstOrDefault(Function(p) p.Key = name).Value
-            End Get
-        End Property
     End Class
 
     Public Class DXMouseEventArgs
@@ -198,29 +167,15 @@ Namespace DevExpress.Utils.Svg
 
     ''' <summary>An SVG document kept as bytes; made from a stream (how the resources create it).</summary>
     Public Class SvgImage
-        Public Sub New(stream As Stream)
-            Using ms As New MemoryStream()
+        Public Sub New(stream As System.IO.Stream)
+            Using ms As New System.IO.MemoryStream()
                 stream.CopyTo(ms)
                 Data = ms.ToArray()
             End Using
-            Dim m = System.Text.RegularExpressions.Regex.Match(System.Text.Encoding.UTF8.GetString(Data), "<svg[^>]*?\bwidth=""([\d.]+)[^""]*""[^>]*?\bheight=""([\d.]+)")
-            If m.Success Then
-                Width = Val(m.Groups(1).Value) : Height = Val(m.Groups(2).Value)
-            End If
         End Sub
         Public ReadOnly Property Data As Byte()
-        Public ReadOnly Property Width As Double
-        Public ReadOnly Property Height As Double
-        Public Shared Function FromStream(stream As Stream) As SvgImage
-            Return New SvgImage(stream)
-        End Function
-        Public Shared Function FromFile(path As String) As SvgImage
-            Using fs = File.OpenRead(path)
-                Return New SvgImage(fs)
-            End Using
-        End Function
         Friend Shared Function Blank() As SvgImage
-            Return New SvgImage(New MemoryStream(System.Text.Encoding.UTF8.GetBytes("<svg xmlns=""http://www.w3.org/2000/svg"" width=""16"" height=""16""/>")))
+            Return New SvgImage(New System.IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes("<svg xmlns=""http://www.w3.org/2000/svg"" width=""16"" height=""16""/>")))
         End Function
     End Class
 

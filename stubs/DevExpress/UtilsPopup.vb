@@ -3,8 +3,7 @@ Namespace DevExpress.Utils
 
     Public Enum ToolTipStyle
         [Default] = 0
-        WindowsXP = 1
-        Windows7 = 2
+        Windows7 = 1
     End Enum
 
     Public Enum ToolTipType
@@ -57,10 +56,8 @@ Namespace DevExpress.Utils
         Public Property ToolTipStyle As ToolTipStyle
         Public Property ToolTipType As ToolTipType
         Public Property AutoPopDelay As Integer = 5000
-        Public Property InitialDelay As Integer = 500
         Public Property ImageList As Object
         Public Property ImageIndex As Integer = -1
-        Public Property Active As Boolean = True
 
         Public Sub ShowHint(toolTip As String, title As String, toolTipLocation As ToolTipLocation, cursorPosition As Point)
             HideHint()
@@ -118,11 +115,6 @@ Namespace DevExpress.Utils
             Visible = False
         End Sub
         Public Property OwnerControl As Control
-        Public ReadOnly Property IsPopupOpen As Boolean
-            Get
-                Return Visible
-            End Get
-        End Property
         Public Sub ShowPopup()
             Dim kap As Control = OwnerControl
             If kap IsNot Nothing AndAlso Not (TypeOf kap Is ContainerControl OrElse TypeOf kap Is Panel) AndAlso kap.Parent IsNot Nothing Then kap = kap.Parent
