@@ -31,6 +31,7 @@ Public Class AktarimTests
     ''' Kaydet'e (AcceptButton) ya da Iptal ise İptal'e (CancelButton) basılır. Sonra verilirse sonraki pencerede çalışır.
     ''' </summary>
     Private Shared Sub KayitDiyalogu(Yol As String, Optional Iptal As Boolean = False, Optional Sonra As Action(Of Form) = Nothing)
+        If IO.File.Exists(Yol) Then IO.File.Delete(Yol) ' var olan dosyada diyalog üzerine yazmayı sorar
         Ortak.AcilacakPencerede(Sub(f)
                                     If Sonra IsNot Nothing Then Ortak.AcilacakPencerede(Sonra)
                                     Altlar(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Yol
@@ -57,6 +58,17 @@ Public Class AktarimTests
             "<Bands><Item1 Ref=""3"" ControlType=""DetailBand"" Name=""Detail"" /></Bands></XtraReportsLayoutSerializer>")
         Return Yol
     End Function
+    ''' <summary>PARAMETRELER'in dizayn alanlarını yazar (veri tabanı, tablo ya da sütun yoksa ekler; hata kutu açmadan fırlar).</summary>
+    Private Shared Sub DizaynYeriYaz(Yeri As String, Yolu As String)
+        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi("127.0.0.1,14330", "master", "sa", "Deneme.1234")
+        Sql_Kos("IF NOT EXISTS (SELECT * FROM sys.databases WHERE name = 'TORRIFEN') CREATE DATABASE TORRIFEN", False, True)
+        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi("127.0.0.1,14330", "TORRIFEN", "sa", "Deneme.1234")
+        Dim Sutun As String = "IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = 'PARAMETRELER' AND COLUMN_NAME = '{0}') ALTER TABLE PARAMETRELER ADD {0} NVARCHAR(250) NULL"
+        Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'PARAMETRELER') CREATE TABLE PARAMETRELER (ID INT IDENTITY(1,1) NOT NULL)" & vbCrLf &
+                String.Format(Sutun, "DIZAYN_YERI") & vbCrLf & String.Format(Sutun, "DIZAYN_YOLU"), False, True)
+        Sql_Kos("IF NOT EXISTS (SELECT * FROM PARAMETRELER) INSERT INTO PARAMETRELER (DIZAYN_YERI) VALUES (NULL)" & vbCrLf &
+                "UPDATE PARAMETRELER SET DIZAYN_YERI = N'" & Yeri & "', DIZAYN_YOLU = N'" & Yolu & "'", False, True)
+    End Sub
 #End Region
 
     <Fact>
@@ -92,7 +104,6 @@ Public Class AktarimTests
     <Fact>
     Public Sub IptalEdilenKayitDiyalogu_DosyaYazmaz()
         Dim Yol As String = IO.Path.Combine(Ortak.GeciciKlasor("J30Iptal"), "iptal.xlsx")
-        If IO.File.Exists(Yol) Then IO.File.Delete(Yol)
         Dim Gv As GridView = Grid()
         Dim Chart As New ChartControl
         Chart.Series.Add(New Series("S", ViewType.Bar))
@@ -208,11 +219,7 @@ Public Class AktarimTests
 
     <Fact>
     Public Sub J33_DizaynBasim_RaporModulunuYukleyipDegerleriVerirDizaynKlasoruOkunur()
-        ' Modül ev sahibi programın klasöründe aranır (AppPath: burada test çalıştırıcısının klasörü).
-        Dim Kaynak As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(AktarimTests).Assembly.Location), "TorriFenRapor.dll")
-        Dim Modul As String = IO.Path.Combine(AppPath(), "TorriFenRapor.dll")
-        If Not IO.File.Exists(Modul) OrElse IO.File.GetLastWriteTime(Modul) < IO.File.GetLastWriteTime(Kaynak) Then IO.File.Copy(Kaynak, Modul, True)
-
+        ' TorriFenRapor.dll ev sahibi programın klasöründen (AppPath: test çalıştırıcısının yanı) yüklenir.
         Dim Veri As DataTable = Grid().GridControl.DataSource
         Using D As New dizaynBasim("Fatura.repx") With {.yaziciAdi = "Yazıcı 1", .veriTabani = "TORRIFEN", .kopyaSayisi = 2, .datatable = Veri}
             D.addParam("FATNO", "F001")
@@ -230,14 +237,9 @@ Public Class AktarimTests
             Assert.Equal(0, D.dll.Parametreler.Count)
         End Using
 
-        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi("127.0.0.1,14338", "TORRIFEN", "sa", "Deneme.1234")
-        Dim P As New Parametre
-        P.Add("DIZAYN_YERI", "NVARCHAR(1)", "O")
-        P.Add("DIZAYN_YOLU", "NVARCHAR(250)", "/srv/dizayn")
-        Assert.True(P.DegerYazListe())
+        DizaynYeriYaz("O", "/srv/dizayn")
         Assert.Equal("/srv/dizayn", DizaynKlasoru())
-        P.ListeYaz("DIZAYN_YERI", "P")
-        Assert.True(P.DegerYazListe())
+        DizaynYeriYaz("P", "/srv/dizayn")
         Assert.Equal(IO.Path.Combine(AppPath(), "Rapor"), DizaynKlasoru())
     End Sub
 End Class
