@@ -38,8 +38,8 @@ Public Class Form_AppSec
                 CMB_UYGULAMA.Properties.Items.Add(Ad)
             Next
             Dim SonSecili As String = RegeditIslemleri.OpsiyonelStrOrtak("SonSeciliApp", String.Empty, My.Application.Info.AssemblyName)
-            ' Mono's registry gives key names in lower case, so the name is matched without case.
-            Dim Secili As String = Adlar.FirstOrDefault(Function(a) String.Equals(a, SonSecili, StringComparison.OrdinalIgnoreCase))
+            ' Mono's registry gives key names in lower case (by the current culture), so both are lowered to match.
+            Dim Secili As String = Adlar.FirstOrDefault(Function(a) a.ToLower = SonSecili?.ToLower)
             If Adlar.Count > 0 Then CMB_UYGULAMA.EditValue = If(Secili, Adlar(0))
             Return True
         Catch ex As Exception

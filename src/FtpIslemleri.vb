@@ -612,6 +612,7 @@ Public Class FtpIslemleri
             End If
             RaiseEvent IndirmeBitti(Dosya)
         Catch ex As Exception
+            If BirdenFazlaIndirme = False Then IndirmeTimerDurdur()
             RaiseEvent IndirmeHata(ex)
         Finally
             ' Runs on success, cancel and error, so IndirilenDosya is Nothing after every call.
@@ -684,6 +685,7 @@ Public Class FtpIslemleri
             End If
             RaiseEvent YuklemeBitti(Dosyab)
         Catch ex As Exception
+            If BirdenFazlaYukleme = False Then YuklemeTimerDurdur()
             RaiseEvent YuklemeHata(ex)
         Finally
             YuklenenDosya = Nothing

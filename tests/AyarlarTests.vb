@@ -107,4 +107,38 @@ Public Class AyarlarTests
             Assert.Equal(FormWindowState.Normal, Pencere.WindowState)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AppNameKontrol_AppNameVeAppSecAnahtarlariylaAltUygulamaSecilir()
+        Const Test As String = "AppNameKontrol_AppNameVeAppSecAnahtarlariylaAltUygulamaSecilir"
+        If Environment.GetEnvironmentVariable("TORRIFEN_COCUK") <> Test Then
+            ' Anahtarlar komut satırından okunur: her biri kendi sürecinde denenir.
+            Assert.Contains("Failed: 0", Ortak.CocukCalistir(GetType(AyarlarTests), Test, "-notrait AppName=AltDeneme"))
+            Assert.Contains("Failed: 0", Ortak.CocukCalistir(GetType(AyarlarTests), Test, "-notrait kip=AppSec"))
+            Return
+        End If
+        If Not ParametreKontrol("AppSec") Then
+            AyarlarModulu.Ayarlar.AppNameKontrol()
+            Assert.Equal("AltDeneme", RegeditIslemleri.AltAppName)
+            Return
+        End If
+        ' İki alt uygulama kayıtlı: seçici açılır, son seçilen önde gelir, kullanıcının seçtiği saklanır (Mono'nun
+        ' kayıt defteri anahtar adlarını geçerli kültürle küçültür: Ikinci -> ıkinci).
+        For Each Alt As String In {"Birinci", "Ikinci"}
+            RegeditIslemleri.AltAppName = Alt
+            RegeditIslemleri.OpsiyonelStr("Var") = "1"
+        Next
+        RegeditIslemleri.OpsiyonelStrOrtak("SonSeciliApp") = "Ikinci"
+        Dim Onceki As Object = Nothing
+        Ortak.AcilacakPencerede(Sub(f)
+                                    Dim Secici As DevExpress.XtraEditors.ComboBoxEdit = f.Controls.Find("CMB_UYGULAMA", True)(0)
+                                    Onceki = Secici.EditValue
+                                    Secici.EditValue = Secici.Properties.Items.Cast(Of String).First(Function(a) a = "Birinci".ToLower)
+                                    f.DialogResult = DialogResult.OK
+                                End Sub)
+        AyarlarModulu.Ayarlar.AppNameKontrol()
+        Assert.Equal("Ikinci".ToLower, Onceki)
+        Assert.Equal("birinci", RegeditIslemleri.AltAppName)
+        Assert.Equal("birinci", RegeditIslemleri.OpsiyonelStrOrtak("SonSeciliApp"))
+    End Sub
 End Class

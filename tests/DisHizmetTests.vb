@@ -55,6 +55,9 @@ Public Class DisHizmetTests
         Assert.True(Ftp.DosyaveKlasorleriTara())
         Assert.Equal({"a.txt|", "ikinci dosya.bin|Alt Klasor"}, Ftp.DosyaListe.Select(Function(d) d.Adi & "|" & d.Klasor))
         Assert.Equal(100010L, Ftp.ToplamDosyaBoyutu())
+        ' Liste satırının MM-dd-yy hh:mmtt tarihi dakikasına kadar okunur.
+        Dim Zaman As Date = IO.File.GetLastWriteTime(IO.Path.Combine(SunucuKlasoru(Ftp), "a.txt"))
+        Assert.Equal(New Date(Zaman.Year, Zaman.Month, Zaman.Day, Zaman.Hour, Zaman.Minute, 0), Ftp.DosyaListe(0).DegistirilmeTarihi)
         Assert.Equal(Ftp.FtpYolu & "Alt Klasor/ikinci dosya.bin", Ftp.DosyaListe(1).Yolu)
 
         Dim Hedef As String = Ortak.GeciciKlasor("ftpindir_" & Ad)

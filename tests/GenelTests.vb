@@ -5,18 +5,6 @@ Public Class GenelTests
         Ortak.AyarlariYukle()
     End Sub
 
-    ''' <summary>Ayrı bir süreçte bu sınıfın bir testini, verilen anahtarlarla (Ekran verilirse kendi Xvfb ekranında) çalıştırır.</summary>
-    Private Shared Function CocukCalistir(Test As String, Anahtarlar As String, Optional Ekran As String = Nothing) As String
-        Dim Komut As String = """" & AppFullPath() & """ """ & GetType(GenelTests).Assembly.Location & """ -noappdomain -method TorriFenTests.GenelTests." & Test & " " & Anahtarlar
-        Dim Bilgi As New ProcessStartInfo(If(Ekran Is Nothing, "mono", "xvfb-run"), If(Ekran Is Nothing, "", "-a -s ""-screen 0 " & Ekran & "x24"" mono ") & Komut) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Bilgi.EnvironmentVariables("GENELTESTS_COCUK") = Test
-        Using P As Process = Process.Start(Bilgi)
-            Dim Cikti As String = P.StandardOutput.ReadToEnd()
-            P.WaitForExit()
-            Return Cikti & "Çıkış: " & P.ExitCode
-        End Using
-    End Function
-
     Private Shared Function BosKlasor(Ad As String) As String
         IO.Directory.Delete(Ortak.GeciciKlasor(Ad), True)
         Return Ortak.GeciciKlasor(Ad)
@@ -164,9 +152,9 @@ Public Class GenelTests
 
     <Fact>
     Public Sub Program_AnahtarlarDegerliDegersizVeCikis()
-        If Environment.GetEnvironmentVariable("GENELTESTS_COCUK") <> "Program_AnahtarlarDegerliDegersizVeCikis" Then
+        If Environment.GetEnvironmentVariable("TORRIFEN_COCUK") <> "Program_AnahtarlarDegerliDegersizVeCikis" Then
             Assert.Equal("", ParametreDegerKontrol("kip"))
-            Dim Cikti As String = CocukCalistir("Program_AnahtarlarDegerliDegersizVeCikis", "-notrait kip=deneme")
+            Dim Cikti As String = Ortak.CocukCalistir(GetType(GenelTests), "Program_AnahtarlarDegerliDegersizVeCikis", "-notrait kip=deneme")
             ' Çocuk AppExit ile çıkar: işaretini yazar, çalıştırıcının özeti gelmeden 0 ile biter.
             Assert.Contains("ANAHTARLAR TAMAM", Cikti)
             Assert.DoesNotContain("Total:", Cikti)
@@ -428,12 +416,12 @@ Public Class GenelTests
     ' --- J46 ekran (pil ve parlaklık Windows çağrıları ister: testi yok) ---
     <Fact>
     Public Sub Mobil_EkranBoyutuVeYonu()
-        If Environment.GetEnvironmentVariable("GENELTESTS_COCUK") = "Mobil_EkranBoyutuVeYonu" Then
+        If Environment.GetEnvironmentVariable("TORRIFEN_COCUK") = "Mobil_EkranBoyutuVeYonu" Then
             Assert.Equal(New Size(600, 800), Mobil.EkranBoyutu())
             Assert.True(Mobil.EkranDikeyMi())
             Return
         End If
         Assert.Equal(Mobil.EkranBoyutu().Height > Mobil.EkranBoyutu().Width, Mobil.EkranDikeyMi())
-        Assert.Contains("Total: 1, Errors: 0, Failed: 0", CocukCalistir("Mobil_EkranBoyutuVeYonu", "", "600x800"))
+        Assert.Contains("Total: 1, Errors: 0, Failed: 0", Ortak.CocukCalistir(GetType(GenelTests), "Mobil_EkranBoyutuVeYonu", "", "600x800"))
     End Sub
 End Class

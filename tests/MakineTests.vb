@@ -82,20 +82,13 @@ Public Class MakineTests
 
     <Fact>
     Public Sub Netsis_NetOpenXYoksaHataGosterirBosDoner()
-        If Environment.GetEnvironmentVariable("MAKINETESTS_COCUK") Is Nothing Then
+        If Environment.GetEnvironmentVariable("TORRIFEN_COCUK") Is Nothing Then
             ' CreateObject programın klasöründeki derlemelerde arar: NetOpenX.dll'siz bir kopyada çocuk süreç.
             Dim Klasor As String = Ortak.GeciciKlasor("J37")
             For Each Dosya In Directory.GetFiles(AppPath()).Where(Function(d) Not Path.GetFileName(d).StartsWith("NetOpenX."))
                 File.Copy(Dosya, Path.Combine(Klasor, Path.GetFileName(Dosya)), True)
             Next
-            Dim Bilgi As New ProcessStartInfo("mono", """" & Path.Combine(Klasor, "xunit.console.exe") & """ """ & Path.Combine(Klasor, "TorriFenTests.dll") &
-                """ -noappdomain -method TorriFenTests.MakineTests.Netsis_NetOpenXYoksaHataGosterirBosDoner") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-            Bilgi.EnvironmentVariables("MAKINETESTS_COCUK") = "1"
-            Using P As Process = Process.Start(Bilgi)
-                Dim Cikti As String = P.StandardOutput.ReadToEnd()
-                P.WaitForExit()
-                Assert.Contains("Total: 1, Errors: 0, Failed: 0", Cikti)
-            End Using
+            Assert.Contains("Total: 1, Errors: 0, Failed: 0", Ortak.CocukCalistir(GetType(MakineTests), "Netsis_NetOpenXYoksaHataGosterirBosDoner", "", Klasor:=Klasor))
             Return
         End If
         ' Bekleme ekranı açıkken çıkan hata kutusu okunup kapatılır; sürüm boş döner, hiçbir şey kaydedilmez.

@@ -36,4 +36,21 @@ Public Module Ortak
                                      End Sub
         Zamanlayici.Start()
     End Sub
+
+    ''' <summary>
+    ''' Sinif'in Test'ini ayrı bir xunit sürecinde, komut satırına Anahtarlar eklenerek çalıştırır (Ekran verilirse
+    ''' o boyutta kendi Xvfb ekranında, Klasor verilirse oradaki kopyadan). Çocuk süreçte TORRIFEN_COCUK ortam
+    ''' değişkeni testin adıdır. Çıktıyı ve sonunda "Çıkış: kod" döndürür.
+    ''' </summary>
+    Public Function CocukCalistir(Sinif As Type, Test As String, Anahtarlar As String, Optional Ekran As String = Nothing, Optional Klasor As String = Nothing) As String
+        If Klasor Is Nothing Then Klasor = IO.Path.GetDirectoryName(Sinif.Assembly.Location)
+        Dim Komut As String = """" & IO.Path.Combine(Klasor, "xunit.console.exe") & """ """ & IO.Path.Combine(Klasor, IO.Path.GetFileName(Sinif.Assembly.Location)) & """ -noappdomain -method " & Sinif.FullName & "." & Test & " " & Anahtarlar
+        Dim Bilgi As New ProcessStartInfo(If(Ekran Is Nothing, "mono", "xvfb-run"), If(Ekran Is Nothing, "", "-a -s ""-screen 0 " & Ekran & "x24"" mono ") & Komut) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Bilgi.EnvironmentVariables("TORRIFEN_COCUK") = Test
+        Using P As Process = Process.Start(Bilgi)
+            Dim Cikti As String = P.StandardOutput.ReadToEnd()
+            P.WaitForExit()
+            Return Cikti & "Çıkış: " & P.ExitCode
+        End Using
+    End Function
 End Module
