@@ -1597,7 +1597,7 @@ Public Module Sql
 
                 'Eğer Varsa Kaydedilecek Kayıt Numarasını Bul
                 For i As Integer = 0 To Parametreler.Count - 1
-                    If Parametreler(i).ParameterName = ParametreAdi Then KayitNo = -1
+                    If Parametreler(i).ParameterName = ParametreAdi Then KayitNo = i
                 Next
 
                 'Eğer Kayıt Yok İse Yeni Ekle
@@ -1622,7 +1622,7 @@ Public Module Sql
 
                 'Eğer Varsa Kaydedilecek Kayıt Numarasını Bul
                 For i As Integer = 0 To Parametreler.Count - 1
-                    If Parametreler(i).ParameterName = ParametreAdi Then KayitNo = -1
+                    If Parametreler(i).ParameterName = ParametreAdi Then KayitNo = i
                 Next
 
                 'Eğer Kayıt Yok İse Yeni Ekle
@@ -1848,9 +1848,9 @@ Public Module Sql
                     VtNow.Collation = NULA(Dt, i, "collation_name")
                     VtNow.AccMode = NULI(Dt, i, "user_access")
                     VtNow.AccModeDescription = NULA(Dt, i, "user_access_desc")
-                    VtNow.IsReadOnly = NULI(Dt, i, "is_read_only") = 1
-                    VtNow.IsAutoCloseOn = NULI(Dt, i, "is_auto_close_on") = 1
-                    VtNow.IsAutoShrink = NULI(Dt, i, "is_auto_shrink_on") = 1
+                    VtNow.IsReadOnly = NULI(Dt, i, "is_read_only") <> 0
+                    VtNow.IsAutoCloseOn = NULI(Dt, i, "is_auto_close_on") <> 0
+                    VtNow.IsAutoShrink = NULI(Dt, i, "is_auto_shrink_on") <> 0
                     VtNow.State = NULI(Dt, i, "state") <> 0
                     VtNow.StateDescription = NULA(Dt, i, "state_desc")
 

@@ -79,7 +79,7 @@ Partial Public Class Session
         Dim c = Conn()
         Exec(c, "DELETE FROM temp.sys_databases")
         For Each d In Catalog.List()
-            Exec(c, "INSERT INTO temp.sys_databases VALUES (" & Lit(d(0)) & ", " & Lit(d(1)) & ", " & Lit(d(2)) & ", 150, 'Turkish_CI_AS', 0, 'MULTI_USER', 0, 0, 0, 0, 'ONLINE', 'SIMPLE')")
+            Exec(c, "INSERT INTO temp.sys_databases VALUES (" & Lit(d(0)) & ", " & Lit(d(1)) & ", " & Lit(d(2)) & ", 150, 'Turkish_CI_AS', 0, 'MULTI_USER', " & d(3) & ", " & d(4) & ", " & d(5) & ", 0, 'ONLINE', 'SIMPLE')")
         Next
     End Sub
 
@@ -545,6 +545,7 @@ Partial Public Class Session
                 Dim pText = String.Join(" ", ps.Select(AddressOf TokText))
                 Exec(Conn(), "INSERT OR REPLACE INTO tsql_procs(name, params, body) VALUES (" & Lit(name) & ", " & Lit(pText) & ", " & Lit(src.Substring(t(a + 1).P)) & ")")
             Case "CREATE DATABASE" : Catalog.Create(t(i + 1).T)
+            Case "ALTER DATABASE" : Catalog.SetOption(If(t(2).U = "CURRENT", Db, t(2).T), If(t.Count > 4 AndAlso t(3).U = "SET", t(4).U, ""), If(t.Count > 5, t(5).U, ""))
             Case "DROP DATABASE"
                 Dim n = Catalog.Find(t(t.Count - 1).T)
                 Dim c As SqliteConnection = Nothing

@@ -209,7 +209,7 @@ Public Module Parser
                         sawSelect = True
                     End If
                 Case "SET"
-                    If first <> "UPDATE" OrElse sawSet Then Return j
+                    If (first <> "UPDATE" AndAlso Not (first = "ALTER" AndAlso t(i + 1).U = "DATABASE")) OrElse sawSet Then Return j
                     sawSet = True
                 Case "IF" : If Not {"TABLE", "VIEW", "PROCEDURE", "PROC", "INDEX", "FUNCTION", "TRIGGER", "DATABASE"}.Contains(prev) Then Return j
                 Case "WITH" : If j + 2 < t.Count AndAlso t(j + 1).K <> "o"c AndAlso t(j + 2).U = "AS" Then Return j
@@ -375,6 +375,7 @@ Public Module Catalog
         M = New SqliteConnection("Data Source=" & PathOf("master") & ";Version=3;Journal Mode=WAL;")
         M.Open()
         Run("CREATE TABLE IF NOT EXISTS tsql_databases(database_id INTEGER PRIMARY KEY, name TEXT NOT NULL UNIQUE COLLATE NOCASE, create_date TEXT)")
+        Run("CREATE TABLE IF NOT EXISTS tsql_dboptions(name TEXT COLLATE NOCASE, opt TEXT, PRIMARY KEY (name, opt))")
         Dim k = 1
         For Each n In {"master", "tempdb", "model", "msdb"}
             Run("INSERT OR IGNORE INTO tsql_databases VALUES (" & k & ", '" & n & "', '" & Date.Now.ToString(IsoFmt, Inv) & "')")
@@ -417,18 +418,28 @@ Public Module Catalog
         Dim n = Find(name)
         If n Is Nothing OrElse n.ToLowerInvariant() = "master" Then Throw New TsqlError(3701, "Cannot drop the database '" & name & "', because it does not exist or you do not have permission.")
         Run("DELETE FROM tsql_databases WHERE name = " & Lit(n))
+        Run("DELETE FROM tsql_dboptions WHERE name = " & Lit(n))
         For Each ext In {"", "-wal", "-shm"}
             File.Delete(PathOf(n) & ext)
         Next
     End Sub
 
-    ''' <summary>Rows of (database_id, name, create_date).</summary>
+    ''' <summary>ALTER DATABASE ... SET READ_ONLY|READ_WRITE|AUTO_CLOSE ON|OFF|AUTO_SHRINK ON|OFF: kept in tsql_dboptions, shown by sys.databases.</summary>
+    Sub SetOption(name As String, opt As String, onOff As String)
+        Dim n = Find(name)
+        If n Is Nothing Then Throw New TsqlError(5011, "User does not have permission to alter database '" & name & "', the database does not exist, or the database is not in a state that allows access checks.")
+        If opt = "READ_ONLY" OrElse opt = "READ_WRITE" Then onOff = If(opt = "READ_ONLY", "ON", "OFF") : opt = "READ_ONLY"
+        If Not {"READ_ONLY", "AUTO_CLOSE", "AUTO_SHRINK"}.Contains(opt) OrElse (onOff <> "ON" AndAlso onOff <> "OFF") Then Throw New TsqlError(50000, "ALTER DATABASE SET " & opt & " is not supported by the SQL Server stand-in.")
+        If onOff = "ON" Then Run("INSERT OR IGNORE INTO tsql_dboptions VALUES (" & Lit(n) & ", " & Lit(opt) & ")") Else Run("DELETE FROM tsql_dboptions WHERE name = " & Lit(n) & " AND opt = " & Lit(opt))
+    End Sub
+
+    ''' <summary>Rows of (database_id, name, create_date, is_read_only, is_auto_close_on, is_auto_shrink_on).</summary>
     Function List() As List(Of Object())
         Dim l As New List(Of Object())
         SyncLock M
-            Using c As New SqliteCommand("SELECT database_id, name, create_date FROM tsql_databases ORDER BY database_id", M), r = c.ExecuteReader()
+            Using c As New SqliteCommand("SELECT database_id, d.name, create_date" & String.Concat({"READ_ONLY", "AUTO_CLOSE", "AUTO_SHRINK"}.Select(Function(o) ", EXISTS (SELECT * FROM tsql_dboptions o WHERE o.name = d.name AND opt = '" & o & "')")) & " FROM tsql_databases d ORDER BY database_id", M), r = c.ExecuteReader()
                 While r.Read()
-                    l.Add({r.GetValue(0), r.GetValue(1), r.GetValue(2)})
+                    l.Add({r.GetValue(0), r.GetValue(1), r.GetValue(2), r.GetValue(3), r.GetValue(4), r.GetValue(5)})
                 End While
             End Using
         End SyncLock
