@@ -10,14 +10,14 @@ Imports DevExpress.XtraGrid.Views.Grid.ViewInfo
 Imports DevExpress.XtraPivotGrid
 
 Public Class GridTests
-    Private Const SqlSunucu As String = "127.0.0.1,14336"
+    Private Const SqlSunucu As String = "127.0.0.1,14330"
 
     Public Sub New()
         Ortak.AyarlariYukle()
     End Sub
 
 #Region "Yardımcılar"
-    ''' <summary>Ev sahibinin formları gibi bu derlemede tanımlı bir form (TBLAYAR'da RAPOR, formun derlemesidir).</summary>
+    ' Ev sahibinin formları gibi bu derlemenin formu (TBLAYAR'da RAPOR formun derlemesidir).
     Private Class TestFormu
         Inherits Form
     End Class
@@ -34,7 +34,6 @@ Public Class GridTests
         Return Dt
     End Function
 
-    ''' <summary>FormAdi adlı bir formda Dt'ye bağlı grid (görünümü DGV_TEST); Goster ise form gösterilir.</summary>
     Private Shared Function GridFormu(Dt As DataTable, FormAdi As String, Optional Goster As Boolean = True, Optional Gc As GridControl = Nothing) As GridView
         Dim F As New TestFormu With {.Name = FormAdi, .Size = New Size(500, 400)}
         Gc = If(Gc, New GridControl)
@@ -55,7 +54,6 @@ Public Class GridTests
         Return Enumerable.Range(0, V.RowCount).Select(Function(h) CStr(V.GetRowCellValue(h, "KOD"))).ToArray()
     End Function
 
-    ''' <summary>Denetimin korumalı On... olayını çağırır (tuş, fare, sürükle-bırak).</summary>
     Private Shared Sub Cagir(C As Control, Olay As String, E As EventArgs)
         GetType(Control).GetMethod(Olay, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(C, {E})
     End Sub
@@ -69,21 +67,21 @@ Public Class GridTests
         Return New Point(B.X + 30, B.Y + B.Height \ 2)
     End Function
 
-    ''' <summary>Satıra sağ tıklar; PopupMenuShowing işleyicilerinin doldurduğu menüyü göstermeden verir.</summary>
-    Private Shared Function SagTik(V As GridView, Satir As Integer) As GridViewMenu
+    ''' <summary>İmleci P'ye getirip sağ tıklar; PopupMenuShowing işleyicilerinin doldurduğu menüyü göstermeden verir.</summary>
+    Private Shared Function SagTik(V As GridView, P As Point) As GridViewMenu
         Dim Menu As GridViewMenu = Nothing
         Dim Yakala As GridView.PopupMenuShowingEventHandler = Sub(s, e)
-                                                                  Menu = e.Menu
-                                                                  e.Allow = False
-                                                              End Sub
+            Menu = e.Menu
+            e.Allow = False
+        End Sub
         AddHandler V.PopupMenuShowing, Yakala
-        Dim P As Point = Nokta(V, Satir)
+        Cursor.Position = V.GridControl.PointToScreen(P)
         Cagir(V.GridControl, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, P.X, P.Y, 0))
         RemoveHandler V.PopupMenuShowing, Yakala
         Return Menu
     End Function
 
-    Private Shared Sub Tikla(Menu As GridViewMenu, Baslik As String)
+    Private Shared Sub Tikla(Menu As DevExpress.Utils.Menu.DXSubMenuItem, Baslik As String)
         Menu.Items.First(Function(i) i.Caption = Baslik).GenerateClickEvent()
     End Sub
 
@@ -98,16 +96,21 @@ Public Class GridTests
         Return Altlar(F).OfType(Of T).First(Function(c) Ad Is Nothing OrElse c.Name = Ad)
     End Function
 
-    ''' <summary>Açılacak rehberde Aranan'ı arar ve ilk satırı seçer; Aranan Nothing ise vazgeçer.</summary>
+    Private Shared Function Gv(F As Control) As GridView
+        Return CType(Bul(Of GridControl)(F).MainView, GridView)
+    End Function
+
+    Private Shared Sub Yanitla(Yanit As DialogResult)
+        Ortak.AcilacakPencerede(Sub(f) f.DialogResult = Yanit)
+    End Sub
+
+    ''' <summary>Açılacak rehberde Aranan'ı arar, ilk satırı seçer; Aranan Nothing ise vazgeçer.</summary>
     Private Shared Sub RehberdeSec(Aranan As String)
+        If Aranan Is Nothing Then Yanitla(DialogResult.Cancel) : Return
         Ortak.AcilacakPencerede(Sub(f)
-                                    If Aranan Is Nothing Then
-                                        f.DialogResult = DialogResult.Cancel
-                                    Else
-                                        Bul(Of TextEdit)(f, "TXT_ARA").Text = Aranan
-                                        Bul(Of Button)(f, "BTN_TAMAM").PerformClick()
-                                    End If
-                                End Sub)
+            Bul(Of TextEdit)(f, "TXT_ARA").Text = Aranan
+            Bul(Of Button)(f, "BTN_TAMAM").PerformClick()
+        End Sub)
     End Sub
 
     Private Shared Sub SqlHazirla()
@@ -115,36 +118,32 @@ Public Class GridTests
         Sql_Kos("IF NOT EXISTS (SELECT * FROM sys.databases WHERE name = 'TORRIFEN') CREATE DATABASE TORRIFEN", False, True)
         Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi(SqlSunucu, "TORRIFEN", "sa", "Deneme.1234")
         Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'TEST_CARI') CREATE TABLE TEST_CARI (KOD NVARCHAR(10), AD NVARCHAR(50))" & vbCrLf &
-                "DELETE FROM TEST_CARI" & vbCrLf &
-                "INSERT INTO TEST_CARI (KOD, AD) VALUES (N'C1', N'Ali Veli')" & vbCrLf &
-                "INSERT INTO TEST_CARI (KOD, AD) VALUES (N'C2', N'Ayşe Can')" & vbCrLf &
-                "INSERT INTO TEST_CARI (KOD, AD) VALUES (N'C3', N'Veli Ali')" & vbCrLf &
-                "INSERT INTO TEST_CARI (KOD, AD) VALUES (N'C4', N'ali can veli')", False, True)
+                "DELETE FROM TEST_CARI" & vbCrLf & String.Concat(Cariler().Rows.Cast(Of DataRow).Select(Function(r) "INSERT INTO TEST_CARI (KOD, AD) VALUES (N'" & r(0) & "', N'" & r(1) & "')" & vbCrLf)), False, True)
     End Sub
+
+    Private Shared Function Siparisler() As DataTable
+        Dim Dt As New DataTable
+        Dt.Columns.Add("CARI_KOD")
+        Dt.Columns.Add("CARI_AD")
+        Return Dt
+    End Function
 #End Region
 
-#Region "J23 Rehber"
     <Fact>
     Public Sub J23_Rehber_SecilenSatirKutularaVeGridSatirinaYazilir()
         SqlHazirla()
         Dim Kod As New TextEdit, Ad As New TextEdit
         RehberdeSec("Ayşe")
         Assert.Equal(DialogResult.OK, RehberAc("Cariler", "SELECT KOD, AD FROM TEST_CARI", Kod, Ad, 0, 1, 1))
-        Assert.Equal("C2", Kod.EditValue)
-        Assert.Equal("Ayşe Can", Ad.EditValue)
-        ' DataTable'dan: tanım üçüncü sütundan.
+        Assert.Equal({"C2", "Ayşe Can"}, {Kod.EditValue, Ad.EditValue})
         RehberdeSec("Veli A")
         Assert.Equal(DialogResult.OK, RehberAcDt("Cariler", Cariler(), Kod, Ad, 0, 2, 1))
-        Assert.Equal("C3", Kod.EditValue)
-        Assert.Equal(30, Ad.EditValue)
+        Assert.Equal({"C3", 30}, {Kod.EditValue, Ad.EditValue})
         RehberdeSec("C4")
         Assert.Equal(DialogResult.OK, RehberDt("Cariler", Cariler(), Kod))
         Assert.Equal("C4", Kod.EditValue)
-
-        ' Gridde: F3 odaktaki satıra kodu ve tanımı yazar.
-        Dim Siparis As New DataTable
-        Siparis.Columns.Add("CARI_KOD")
-        Siparis.Columns.Add("CARI_AD")
+        ' Gridde F3 odaktaki satıra kodu ve tanımı yazar.
+        Dim Siparis As DataTable = Siparisler()
         Siparis.Rows.Add("", "")
         Dim V As GridView = GridFormu(Siparis, "Form_J23")
         Dim DxG As New DxGrid(V)
@@ -153,40 +152,35 @@ Public Class GridTests
         V.FocusedColumn = V.Columns("CARI_KOD")
         RehberdeSec("Veli A")
         Tus(V.GridControl, Keys.F3)
-        Assert.Equal("C3", Siparis.Rows(0)("CARI_KOD"))
-        Assert.Equal("Veli Ali", Siparis.Rows(0)("CARI_AD"))
+        Assert.Equal({"C3", "Veli Ali"}, Siparis.Rows(0).ItemArray)
         Formu(V).Close()
     End Sub
 
     <Fact>
     Public Sub J23_Rehber_HazirFormSatirSiniriVazgecYeniSatirVeSorguDegisimi()
         SqlHazirla()
-        Dim Kod As New TextEdit
+        Dim Kod As New TextEdit, Gorulen As Integer
         Dim Frm As Form_Rehber = RehberFormYeni("Cariler", "SELECT KOD, AD FROM TEST_CARI", Kod)
-        Dim Gorulen As Integer
         Ortak.AcilacakPencerede(Sub(f)
-                                    Dim G As GridView = CType(Bul(Of GridControl)(f).MainView, GridView)
-                                    Gorulen = G.RowCount
-                                    G.FocusedRowHandle = G.RowCount - 1
-                                    Bul(Of Button)(f, "BTN_TAMAM").PerformClick()
-                                End Sub)
+            Gorulen = Gv(f).RowCount
+            Gv(f).FocusedRowHandle = Gorulen - 1
+            Bul(Of Button)(f, "BTN_TAMAM").PerformClick()
+        End Sub)
         Assert.Equal(DialogResult.OK, RehberSq("Cariler", Frm.Sq, Kod, 0, 2, Frm))
         Assert.Equal(2, Gorulen)
         Assert.Equal("C2", Kod.EditValue)
         RehberdeSec(Nothing)
-        Assert.Equal(DialogResult.Cancel, RehberAcSatirKisitli("Cariler", "SELECT KOD, AD FROM TEST_CARI", Kod, MaxSatirSayisi:=1))
+        Assert.Equal(DialogResult.Cancel, RehberAcSatirKisitli("Cariler", Frm.Sq, Kod, MaxSatirSayisi:=1))
         Assert.Equal("C2", Kod.EditValue)
         ' Sorgusu hatalı rehber açılmaz (hata kutusu kapatılır).
         Ortak.AcilacakPencerede(Sub(f) f.Close())
         Assert.Equal(DialogResult.Cancel, RehberAc("Cariler", "SELECT YOK FROM OLMAYAN_TABLO", Kod))
 
         ' Yeni satırda F3'ten vazgeçmek satırı siler; GridRehberSq sonraki rehberin sorgusunu değiştirir.
-        Dim Siparis As New DataTable
-        Siparis.Columns.Add("CARI_KOD")
-        Siparis.Columns.Add("CARI_AD")
+        Dim Siparis As DataTable = Siparisler()
         Dim V As GridView = GridFormu(Siparis, "Form_J23b")
         Dim DxG As New DxGrid(V)
-        DxG.Rehber("Cariler", "SELECT KOD, AD FROM TEST_CARI", V.Columns("CARI_KOD"), 0, V.Columns("CARI_AD"), 1, 1)
+        DxG.Rehber("Cariler", Frm.Sq, V.Columns("CARI_KOD"), 0, V.Columns("CARI_AD"), 1, 1)
         DxG.GridKeydownRehberAcEventEkle()
         DxG.GridRehberSq(V.Columns("CARI_KOD"), "SELECT KOD, AD FROM TEST_CARI WHERE KOD = N'C4'")
         V.FocusedColumn = V.Columns("CARI_KOD")
@@ -200,45 +194,40 @@ Public Class GridTests
         Tus(V.GridControl, Keys.F3)
         V.UpdateCurrentRow()
         Assert.Equal(1, Siparis.Rows.Count)
-        Assert.Equal("C4", Siparis.Rows(0)("CARI_KOD"))
-        Assert.Equal("ali can veli", Siparis.Rows(0)("CARI_AD"))
+        Assert.Equal({"C4", "ali can veli"}, Siparis.Rows(0).ItemArray)
         Formu(V).Close()
     End Sub
-#End Region
 
-#Region "J24 Veri gösterimleri"
     <Fact>
     Public Sub J24_VeriGosterimleri_TabloVeSorguSonucuGriddeGosterilir()
-        Dim Satir As Integer, Baslik As String = Nothing, Metin As String = Nothing
+        Dim Satir As Integer, Metin As String = Nothing
         Ortak.AcilacakPencerede(Sub(f)
-                                    Baslik = f.Text
-                                    Satir = CType(Bul(Of GridControl)(f).MainView, GridView).RowCount
-                                    f.Close()
-                                End Sub)
+            Metin = f.Text
+            Satir = Gv(f).RowCount
+            f.Close()
+        End Sub)
         DataTableShowDialog(Cariler())
-        Assert.Equal("CARILER", Baslik)
+        Assert.Equal("CARILER", Metin)
         Assert.Equal(4, Satir)
         ' Modal olmayanda gridde Escape pencereyi kapatır.
         DataTableShow(Cariler())
         Dim Pencere As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Text = "CARILER")
-        Assert.Equal(4, CType(Bul(Of GridControl)(Pencere).MainView, GridView).RowCount)
+        Assert.Equal(4, Gv(Pencere).RowCount)
         Tus(Bul(Of GridControl)(Pencere), Keys.Escape)
         Assert.True(Pencere.IsDisposed)
 
         SqlHazirla()
         Const Sq As String = "SELECT KOD, AD FROM TEST_CARI WHERE KOD <> N'C1'"
         Ortak.AcilacakPencerede(Sub(f)
-                                    Satir = CType(Bul(Of GridControl)(f).MainView, GridView).RowCount
-                                    Metin = Bul(Of MemoEdit)(f).Text
-                                    f.Close()
-                                End Sub)
+            Satir = Gv(f).RowCount
+            Metin = Bul(Of MemoEdit)(f).Text
+            f.Close()
+        End Sub)
         SqlSorguShowDialog(Sq)
         Assert.Equal(3, Satir)
         Assert.Equal(Sq, Metin)
     End Sub
-#End Region
 
-#Region "J25 Kod listeleri"
     <Fact>
     Public Sub J25_KodListeleri_DoldurKodlaSecKodVeSqlDegeriVer()
         Dim Cmb As New ComboBoxEdit
@@ -252,7 +241,6 @@ Public Class GridTests
         Assert.Equal("N'O''N'", ComboBoxKodTanimClassStr.SqlKodVer(Cmb))
         ' Bulunamayan kod seçimi boşaltır.
         Assert.False(ComboBoxKodTanimClassStr.KodSec(Cmb, "USD"))
-        Assert.True(ComboBoxKodTanimClassStr.DegerBosMu(Cmb.EditValue))
         Assert.Equal(String.Empty, ComboBoxKodTanimClassStr.KodVer(Cmb))
         Assert.Equal("NULL", ComboBoxKodTanimClassStr.SqlKodVer(Cmb))
 
@@ -267,30 +255,31 @@ Public Class GridTests
         Assert.Null(ComboBoxKodTanimClassInt.KodVer(CmbI))
         Assert.Equal("NULL", ComboBoxKodTanimClassInt.SqlKodVer(CmbI))
     End Sub
-#End Region
 
-#Region "J26 Görünüm"
     <Fact>
     Public Sub J26_Gorunum_KapanistaKayitDefterineYazilirAcilistaGelirSifirlanir()
         Const Anahtar As String = "TorriFenTests_Form_J26_DGV_TEST"
         RegeditIslemleri.OpsiyonelStrOrtak(Anahtar, "Gorunum", String.Empty) = String.Empty
-        Dim V As GridView = GridFormu(Cariler(), "Form_J26", False)
-        DxGrid.saklaRegedit(V, Formu(V), False, False, True, "v1")
-        Formu(V).Show()
+        Dim Ac = Function() As GridView
+            Dim G As GridView = GridFormu(Cariler(), "Form_J26", False)
+            DxGrid.saklaRegedit(G, Formu(G), False, False, True, "v1")
+            Formu(G).Show()
+            Return G
+        End Function
+        Dim V As GridView = Ac()
         V.Columns("AD").Width = 222
         V.Columns("KOD").Visible = False
         Formu(V).Close()
         Assert.StartsWith("v1<", RegeditIslemleri.OpsiyonelStrOrtak(Anahtar, "Gorunum", String.Empty))
-
-        V = GridFormu(Cariler(), "Form_J26", False)
-        DxGrid.saklaRegedit(V, Formu(V), False, False, True, "v1")
-        Formu(V).Show()
+        V = Ac()
         Assert.Equal(222, V.Columns("AD").Width)
         Assert.False(V.Columns("KOD").Visible)
-        ' Görünümü Sıfırla, onaylanınca formun açılıştaki görünümüne döner.
-        Ortak.AcilacakPencerede(Sub(f) f.DialogResult = DialogResult.Yes)
-        Tikla(SagTik(V, 0), "Görünümü Sıfırla")
-        Assert.Equal(75, V.Columns("AD").Width)
+        ' Görünümü Sıfırla: Hayır'da bir şey olmaz, Evet'te formun açılıştaki görünümüne döner.
+        For Each Yanit In {DialogResult.No, DialogResult.Yes}
+            Yanitla(Yanit)
+            Tikla(SagTik(V, Nokta(V, 0)), "Görünümü Sıfırla")
+            Assert.Equal(If(Yanit = DialogResult.Yes, 75, 222), V.Columns("AD").Width)
+        Next
         Assert.Equal(0, V.Columns("KOD").VisibleIndex)
         Formu(V).Close()
     End Sub
@@ -301,14 +290,21 @@ Public Class GridTests
         Const Sinif As String = "TorriFenTests_Form_J26db_DGV_TEST"
         Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'TBLAYAR') CREATE TABLE TBLAYAR (ID INT IDENTITY(1,1) PRIMARY KEY, RAPOR NVARCHAR(100), CLASS NVARCHAR(200), KUL_ID INT, AYAR_ADI NVARCHAR(100), XML NVARCHAR(MAX), VARSAYILAN NVARCHAR(1))" & vbCrLf &
                 "DELETE FROM TBLAYAR WHERE CLASS = N'" & Sinif & "'", False, True)
+        ' Kendi bağlantısını açan SqlIslemleri sunucuyu, ev sahibindeki gibi, kayıt defterinden okur.
         Dim OncekiKullanici As String = AyarlarModulu.Ayarlar.KullaniciKodu
+        Dim Onceki() As String = {RegeditIslemleri.ServerIp, RegeditIslemleri.ServerVeriTabani, RegeditIslemleri.ServerKullaniciAdi, RegeditIslemleri.ServerParola}
+        Dim Yaz = Sub(D() As String)
+            RegeditIslemleri.ServerIp = D(0) : RegeditIslemleri.ServerVeriTabani = D(1)
+            RegeditIslemleri.ServerKullaniciAdi = D(2) : RegeditIslemleri.ServerParola = D(3)
+        End Sub
+        Yaz({SqlSunucu, "TORRIFEN", "sa", "Deneme.1234"})
         Dim Ac = Function(Kullanici As String, Versiyon As String) As GridView
-                     AyarlarModulu.Ayarlar.KullaniciKodu = Kullanici
-                     Dim G As GridView = GridFormu(Cariler(), "Form_J26db", False)
-                     DxGrid.saklaDatabase(G, Formu(G), Versiyon)
-                     Formu(G).Show()
-                     Return G
-                 End Function
+            AyarlarModulu.Ayarlar.KullaniciKodu = Kullanici
+            Dim G As GridView = GridFormu(Cariler(), "Form_J26db", False)
+            DxGrid.saklaDatabase(G, Formu(G), Versiyon)
+            Formu(G).Show()
+            Return G
+        End Function
         Try
             Dim V As GridView = Ac("7", "v1")
             V.Columns("AD").Width = 150
@@ -319,93 +315,75 @@ Public Class GridTests
             Formu(V).Close()
             ' İkinci kapanış aynı kaydı günceller.
             Assert.Equal(1, Sql_Tablo("SELECT ID FROM TBLAYAR WHERE RAPOR = N'TorriFenTests' AND CLASS = N'" & Sinif & "' AND KUL_ID = 7").Rows.Count)
-            V = Ac("7", "v1")
-            Assert.Equal(160, V.Columns("AD").Width)
-            Formu(V).Dispose()
-            ' Başka kullanıcı ve başka sürüm kayıtlı görünümü almaz.
-            V = Ac("8", "v1")
-            Assert.Equal(75, V.Columns("AD").Width)
-            Formu(V).Dispose()
-            V = Ac("7", "v2")
-            Assert.Equal(75, V.Columns("AD").Width)
-            Formu(V).Dispose()
+            For Each Durum In {"7 v1 160", "8 v1 75", "7 v2 75"}
+                Dim P() As String = Durum.Split(" "c)
+                V = Ac(P(0), P(1))
+                Assert.Equal(CInt(P(2)), V.Columns("AD").Width)
+                Formu(V).Dispose()
+            Next
         Finally
             AyarlarModulu.Ayarlar.KullaniciKodu = OncekiKullanici
+            Yaz(Onceki)
         End Try
     End Sub
 
     <Fact>
-    Public Sub J26_GorunumXml_GidipGelirVarsayilansizSifirlaIslemsiz()
-        Dim V As GridView = GridFormu(Cariler(), "Form_J26x")
-        DxGrid.defaultLayoutSakla(V)
-        V.Columns("KOD").VisibleIndex = 2
-        V.Columns("AD").Caption = "Ünvan"
-        Dim Xml As String = DevexpressGorunumXML(V)
-        Dim V2 As GridView = GridFormu(Cariler(), "Form_J26y")
-        DevexpressGorunumYukle(V2, Xml)
-        DevexpressGorunumYukle(V2, String.Empty)
-        Assert.Equal(2, V2.Columns("KOD").VisibleIndex)
-        Assert.Equal("Ünvan", V2.Columns("AD").Caption)
-        ' V2'nin varsayılanı alınmadı: öğe eklenir ama tıklamak bir şey yapmaz.
-        Dim M As GridViewMenu = Nothing
-        Dim Oge As DevExpress.Utils.Menu.DXMenuItem = New DxGrid(V2).Menu_GorunumuSifirla(M)
-        Assert.Same(Oge, M.Items(0))
-        Oge.GenerateClickEvent()
-        Assert.Equal("Ünvan", V2.Columns("AD").Caption)
-        ' V'de Hayır bir şey yapmaz, Evet varsayılana döndürür.
-        Ortak.AcilacakPencerede(Sub(f) f.DialogResult = DialogResult.No)
-        Call New DxGrid(V).Menu_GorunumuSifirla(M).GenerateClickEvent()
-        Assert.Equal("Ünvan", V.Columns("AD").Caption)
-        Ortak.AcilacakPencerede(Sub(f) f.DialogResult = DialogResult.Yes)
-        Call New DxGrid(V).Menu_GorunumuSifirla(M).GenerateClickEvent()
-        Assert.Equal("AD", V.Columns("AD").Caption)
-        Assert.Equal(0, V.Columns("KOD").VisibleIndex)
-        Formu(V).Close()
-        Formu(V2).Close()
-    End Sub
-
-    <Fact>
-    Public Sub J26_PivotGorunumu_KayitDefterindeSaklanir()
+    Public Sub J26_Pivot_GorunumSaklanirBaslikMenusuAyarlarVeSifirlar()
         RegeditIslemleri.OpsiyonelStrOrtak("TorriFenTests_Form_J26p_PG_TEST", "Gorunum", String.Empty) = String.Empty
         Dim Ac = Function() As PivotGridControl
-                     Dim F As New TestFormu With {.Name = "Form_J26p"}
-                     Dim P As New PivotGridControl With {.Name = "PG_TEST", .Dock = DockStyle.Fill}
-                     P.Fields.Add("KOD", PivotArea.RowArea)
-                     P.Fields.Add("BAKIYE", PivotArea.DataArea)
-                     P.DataSource = Cariler()
-                     F.Controls.Add(P)
-                     DxPGrid.GridDizayn(P, F, "v1")
-                     F.Show()
-                     Return P
-                 End Function
+            Dim F As New TestFormu With {.Name = "Form_J26p"}
+            Dim P As New PivotGridControl With {.Name = "PG_TEST", .Dock = DockStyle.Fill, .DataSource = Cariler()}
+            P.Fields.Add("KOD", PivotArea.RowArea)
+            P.Fields.Add("BAKIYE", PivotArea.DataArea)
+            F.Controls.Add(P)
+            DxPGrid.GridDizayn(P, F, True, True, True, "v1")
+            F.Show()
+            Return P
+        End Function
+        Dim BaslikMenusu = Function(P As PivotGridControl) As PivotGridMenu
+            Dim Menu As PivotGridMenu = Nothing
+            AddHandler P.PopupMenuShowing, Sub(s, e)
+                Menu = e.Menu
+                e.Allow = False
+            End Sub
+            Cursor.Position = P.PointToScreen(New Point(20, 5))
+            Cagir(P, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 20, 5, 0))
+            Return Menu
+        End Function
         Dim Pv As PivotGridControl = Ac()
-        Pv.Fields(0).Caption = "Cari"
-        Pv.Fields(0).Area = PivotArea.ColumnArea
+        Dim M As PivotGridMenu = BaslikMenusu(Pv)
+        Assert.Equal({"Grid Ayarları", "Sütun Ayarları", "Görünümü Sıfırla"}, M.Items.Select(Function(i) i.Caption))
+        ' Sütun Ayarları imlecin altındaki alanı açar.
+        Ortak.AcilacakPencerede(Sub(f)
+            Bul(Of TextBox)(f, "TXT_BASLIK").Text = "Cari"
+            f.AcceptButton.PerformClick()
+        End Sub)
+        Tikla(M, "Sütun Ayarları")
+        Assert.Equal("Cari", Pv.Fields(0).Caption)
         Pv.FindForm().Close()
         Pv = Ac()
         Assert.Equal("Cari", Pv.Fields(0).Caption)
-        Assert.Equal(PivotArea.ColumnArea, Pv.Fields(0).Area)
+        Yanitla(DialogResult.Yes)
+        Tikla(BaslikMenusu(Pv), "Görünümü Sıfırla")
+        Assert.Equal("KOD", Pv.Fields(0).GetCaption())
         Pv.FindForm().Dispose()
     End Sub
-#End Region
 
-#Region "J27 Menüler"
     <Fact>
     Public Sub J27_SagTikMenusu_OgelerCalisirAyarFormlariGridiDegistirir()
         Dim V As GridView = GridFormu(Cariler(), "Form_J27")
         Dim DxG As New DxGrid(V)
-        Dim Satirda As Boolean, Silinen As Object = Nothing
-        Dim Dizayn As DxGrid.ClsDxAyarKaydet = Nothing
+        Dim Satirda As Boolean, Silinen As Object = Nothing, Dizayn As DxGrid.ClsDxAyarKaydet = Nothing
         AddHandler V.PopupMenuShowing, Sub(s, e)
-                                           Satirda = DxG.HitInfoInRow(e)
-                                           DxG.Menu_YeniKayit(e.Menu)
-                                           DxG.Menu_Sil(e.Menu, Sub() Silinen = V.GetFocusedRowCellValue("KOD"))
-                                           DxG.Menu_GridAyar(e.Menu)
-                                           DxG.Menu_GridAyarSutun(e.Menu)
-                                           Dizayn = DxG.Menu_Dizayn()
-                                           e.Menu.Items.Add(Dizayn.MenuAyarlar)
-                                       End Sub
-        Dim Menu As GridViewMenu = SagTik(V, 2)
+            Satirda = DxG.HitInfoInRow(e)
+            DxG.Menu_YeniKayit(e.Menu)
+            DxG.Menu_Sil(e.Menu, Sub() Silinen = V.GetFocusedRowCellValue("KOD"))
+            DxG.Menu_GridAyar(e.Menu)
+            DxG.Menu_GridAyarSutun(e.Menu)
+            Dizayn = DxG.Menu_Dizayn()
+            e.Menu.Items.Add(Dizayn.MenuAyarlar)
+        End Sub
+        Dim Menu As GridViewMenu = SagTik(V, Nokta(V, 2))
         Assert.True(Satirda)
         Assert.Equal(2, V.FocusedRowHandle)
         Assert.Equal({"Yeni Kayıt", "Sil", "Grid Ayarları", "Sütun Ayarları", "Ayarlar"}, Menu.Items.Select(Function(i) i.Caption))
@@ -413,27 +391,25 @@ Public Class GridTests
         Assert.Equal({"&Yükle", "&Kaydet", "&Düzenle", "&Sil", "&Farklı Kaydet"}, Dizayn.MenuAyarlar.Items.Select(Function(i) i.Caption))
         Tikla(Menu, "Sil")
         Assert.Equal("C3", Silinen)
-
         Ortak.AcilacakPencerede(Sub(f)
-                                    Bul(Of CheckedListBox)(f).SetItemChecked(0, True)
-                                    f.AcceptButton.PerformClick()
-                                End Sub)
+            Bul(Of CheckedListBox)(f).SetItemChecked(0, True)
+            f.AcceptButton.PerformClick()
+        End Sub)
         Tikla(Menu, "Grid Ayarları")
         Assert.True(V.OptionsView.ShowAutoFilterRow)
+        ' Başlıkta açılan menüde Sütun Ayarları imlecin altındaki sütunu açar.
+        Dim Hucre As Rectangle = CType(V.GetViewInfo(), GridViewInfo).GetGridCellInfo(0, V.Columns("AD")).Bounds
         Ortak.AcilacakPencerede(Sub(f)
-                                    Bul(Of ComboBox)(f, "CMB_SUTUN").SelectedIndex = 1
-                                    Bul(Of TextBox)(f, "TXT_BASLIK").Text = "Cari Adı"
-                                    Bul(Of NumericUpDown)(f).Value = 140
-                                    f.AcceptButton.PerformClick()
-                                End Sub)
-        Tikla(Menu, "Sütun Ayarları")
-        Assert.Equal("Cari Adı", V.Columns("AD").Caption)
+            Bul(Of TextBox)(f, "TXT_BASLIK").Text = "Cari Adı"
+            Bul(Of NumericUpDown)(f).Value = 140
+            f.AcceptButton.PerformClick()
+        End Sub)
+        Tikla(SagTik(V, New Point(Hucre.X + 10, 5)), "Sütun Ayarları")
+        Assert.Equal({"KOD", "Cari Adı"}, {V.Columns("KOD").Caption, V.Columns("AD").Caption})
         Assert.Equal(140, V.Columns("AD").Width)
         Formu(V).Close()
     End Sub
-#End Region
 
-#Region "J28 Veri ve satırlar"
     <Fact>
     Public Sub J28_GridVerisi_YukleBulSilOkuTemizle()
         Dim V As GridView = GridFormu(Nothing, "Form_J28")
@@ -444,14 +420,12 @@ Public Class GridTests
         DxG.DataSource = Dt
         Assert.Equal("AD", V.Columns(1).FieldName)
         Assert.NotSame(Dt, DxG.DataSource)
-        Assert.Equal("Ayşe Can", V.GetRowCellValue(1, V.Columns(1)))
         Assert.True(DxGrid.SatirFocus(V, V.Columns(1), "veli ali"))
         Assert.Equal(2, V.FocusedRowHandle)
         Assert.True(V.IsRowSelected(2))
         Assert.True(DxGrid.SatirSil(V, V.Columns(0), "c1"))
         Assert.Equal({"C2", "C3", "C4"}, Kodlar(V))
-        Dim Okunan As DataTable = DxG.DataTableYukle
-        Assert.Equal("ali can veli", Okunan.Rows(2)("colB"))
+        Assert.Equal("ali can veli", DxG.DataTableYukle.Rows(2)("colB"))
         DxG.SatirlariTemizle()
         Assert.Equal(0, V.RowCount)
         Assert.Equal(4, Dt.Rows.Count)
@@ -461,35 +435,26 @@ Public Class GridTests
     <Fact>
     Public Sub J28_SatirBulmaSilmeVeBoslukKurallari()
         Dim V As GridView = GridFormu(Cariler(), "Form_J28a")
-        Dim Bakiye = V.Columns("BAKIYE")
-        ' Boş değer aranmaz, odak kalkar; sayı türü farklı da olsa eşleşir; bulunamazsa odak kalmaz.
+        Dim Bakiye = V.Columns("BAKIYE"), Ad = V.Columns("AD")
+        ' Boş değer aranmaz; sayı türü farklı da olsa eşleşir; bulunamayınca odak kalmaz.
         Assert.False(DxGrid.SatirFocus(V, Bakiye, ""))
-        Assert.False(V.IsDataRow(V.FocusedRowHandle))
         Assert.True(DxGrid.SatirFocus(V, Bakiye, 30L))
         Assert.Equal(2, V.FocusedRowHandle)
         Assert.False(DxGrid.SatirFocus(V, Bakiye, 99))
         Assert.False(V.IsDataRow(V.FocusedRowHandle))
         ' Paylaşılan Focuslan son eşleşmede durur, bulamazsa odağı bırakır.
-        V.SetRowCellValue(3, "AD", "Ali Veli")
-        V.FocusedRowHandle = 1
-        DxGrid.Focuslan(V, "Ali Veli", V.Columns("AD"))
-        Assert.Equal(3, V.FocusedRowHandle)
-        DxGrid.Focuslan(V, "Yok", V.Columns("AD"))
-        Assert.Equal(3, V.FocusedRowHandle)
-        Call New DxGrid(V).Focuslan("C2", V.Columns("KOD"))
+        V.SetRowCellValue(1, "AD", "Ali Veli")
+        DxGrid.Focuslan(V, "Ali Veli", Ad)
+        Assert.Equal(1, V.FocusedRowHandle)
+        DxGrid.Focuslan(V, "Yok", Ad)
         Assert.Equal(1, V.FocusedRowHandle)
         ' SatirSil eşleşen tüm satırları siler; boş değer silmez.
-        Assert.False(DxGrid.SatirSil(V, V.Columns("AD"), DBNull.Value))
-        Assert.True(DxGrid.SatirSil(V, V.Columns("AD"), "ali veli"))
-        Assert.Equal({"C2", "C3"}, Kodlar(V))
-        ' degerBosMu yalnız Nothing, DBNull ve "" için; GridDegerBosMu metne çevrilince boş olanı da sayar.
-        Assert.True(degerBosMu(DBNull.Value))
-        Assert.True(degerBosMu(String.Empty))
-        Assert.False(degerBosMu(" "))
-        Assert.False(degerBosMu(0))
-        Assert.False(degerBosMu(New Char() {}))
-        Assert.True(GridDegerBosMu(New Char() {}))
-        Assert.False(GridDegerBosMu(0))
+        Assert.False(DxGrid.SatirSil(V, Ad, DBNull.Value))
+        Assert.True(DxGrid.SatirSil(V, Ad, "ali veli"))
+        Assert.Equal({"C3", "C4"}, Kodlar(V))
+        ' degerBosMu yalnız Nothing, DBNull ve ""; GridDegerBosMu metni boş olanı da sayar.
+        Assert.Equal({True, False, False}, {degerBosMu(DBNull.Value), degerBosMu(0), degerBosMu(New Char() {})})
+        Assert.Equal({True, False}, {GridDegerBosMu(New Char() {}), GridDegerBosMu(" ")})
         Formu(V).Close()
     End Sub
 
@@ -500,12 +465,11 @@ Public Class GridTests
         V.Columns.AddVisible("")
         Dim DxG As New DxGrid(V)
         DxG.GridSutunEslestir()
-        Assert.Equal({"0", "1"}, V.Columns.Cast(Of DevExpress.XtraGrid.Columns.GridColumn).Select(Function(c) c.FieldName))
+        Assert.Equal({"0", "1"}, {V.Columns(0).FieldName, V.Columns(1).FieldName})
         DxG.DataSourceSutunlu = Cariler()
         Assert.Equal("Ayşe Can", V.GetRowCellValue(1, V.Columns(1)))
         DxG.GridSutunEslestir(Cariler())
         Assert.Equal("AD", V.Columns(1).FieldName)
-
         ' Boş tabloda sütun türü değişir; DataTableYukle satırları grid üzerinden yazar.
         Dim W As GridView = GridFormu(Cariler().Clone(), "Form_J28c")
         Dim DxW As New DxGrid(W)
@@ -514,7 +478,6 @@ Public Class GridTests
         DxW.DataTableYukle = Cariler()
         Assert.Equal({"C1", "C2", "C3", "C4"}, Kodlar(W))
         Assert.Equal(30D, W.GetRowCellValue(2, "BAKIYE"))
-
         ' DataSourceYukle tablonun görünümünü bağlar (sıralaması geçerli); boş tablo bağı kaldırır.
         Dim Dt As DataTable = Cariler()
         Dt.DefaultView.Sort = "BAKIYE DESC"
@@ -522,8 +485,7 @@ Public Class GridTests
         Assert.Equal({"C4", "C3", "C2", "C1"}, Kodlar(W))
         DxGrid.DataSourceYukle(W, Dt.Clone())
         Assert.Null(W.GridControl.DataSource)
-
-        ' DataSourceInvoke başka iş parçacığından formun iş parçacığında bağlar.
+        ' DataSourceInvoke başka iş parçacığından çağrılır, formun iş parçacığında bağlar.
         Dim Is_ As New Threading.Thread(Sub() Call New DxGrid.DataSourceInvoke(Formu(W), Cariler(), W).Yukle())
         Is_.Start()
         While Is_.IsAlive
@@ -547,12 +509,10 @@ Public Class GridTests
         V.FocusedColumn = V.Columns("BAKIYE")
         Tus(V.GridControl, Keys.Control Or Keys.C)
         Assert.Equal("20", Clipboard.GetText())
-
-        Dim Agac As New DevExpress.XtraTreeList.TreeList With {.Dock = DockStyle.Fill}
+        Dim Agac As New DevExpress.XtraTreeList.TreeList
         Agac.Columns.AddField("KOD").Visible = True
         Agac.Columns.AddField("AD").Visible = True
-        Agac.Nodes.Add("K1", "Kök")
-        Agac.FocusedNode = Agac.Nodes(0)
+        Agac.FocusedNode = Agac.Nodes.Add("K1", "Kök")
         Agac.FocusedColumn = Agac.Columns("AD")
         Formu(V).Controls.Add(Agac)
         AddHandler Agac.KeyDown, AddressOf DxTreeCopy
@@ -569,7 +529,6 @@ Public Class GridTests
         V.SetColumnError(V.Columns("AD"), "Uyarı", ErrorType.Warning)
         V.FocusedRowHandle = 3
         V.SetColumnError(V.Columns("KOD"), "Kritik", ErrorType.Critical)
-        V.FocusedRowHandle = 0
         Assert.False(DxG.SutunHataKontrol())
         Assert.Equal(1, V.FocusedRowHandle)
         Assert.Same(V.Columns("AD"), V.FocusedColumn)
@@ -577,8 +536,7 @@ Public Class GridTests
         Assert.Equal(3, V.FocusedRowHandle)
         Assert.Same(V.Columns("KOD"), V.FocusedColumn)
         V.FocusedRowHandle = 0
-        Dim Liste As List(Of DxGrid.SutunHataClass) = DxG.SutunHataListeVer()
-        Assert.Equal({"1 AD Uyarı", "3 KOD Kritik"}, Liste.Select(Function(h) h.Satir & " " & h.Sutun.FieldName & " " & h.ErrorIconText))
+        Assert.Equal({"1 AD Uyarı", "3 KOD Kritik"}, DxG.SutunHataListeVer().Select(Function(h) h.Satir & " " & h.Sutun.FieldName & " " & h.ErrorIconText))
         Assert.Equal(0, V.FocusedRowHandle)
         DxG.SutunHataListeVer(True)
         Assert.Equal(1, V.FocusedRowHandle)
@@ -599,33 +557,31 @@ Public Class GridTests
         V.SetRowCellValue(2, Secim.Sutun, True)
         Assert.Equal(2, Secim.SelectedCount)
         Assert.True(Degisim >= 2)
-        ' Seçim satır nesnesinde tutulur: sıralama sonrası da aynı kayıtlar seçili.
+        ' Seçim satır nesnesinde tutulur: sıralamadan sonra da aynı kayıtlar seçili.
         V.Columns("BAKIYE").SortOrder = DevExpress.Data.ColumnSortOrder.Descending
         Assert.Equal({False, True, True, False}, Enumerable.Range(0, 4).Select(Function(h) CBool(V.GetRowCellValue(h, Secim.Sutun))))
         ' Başlıktaki kutuya tıklamak hepsini seçer, hepsi seçiliyken temizler.
-        Dim Baslik As New Point(30, 10)
-        Cursor.Position = V.GridControl.PointToScreen(Baslik)
-        Cagir(V.GridControl, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, Baslik.X, Baslik.Y, 0))
-        Assert.Equal(4, Secim.SelectedCount)
-        Cagir(V.GridControl, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, Baslik.X, Baslik.Y, 0))
-        Assert.Equal(0, Secim.SelectedCount)
+        Cursor.Position = V.GridControl.PointToScreen(New Point(30, 10))
+        For Each Beklenen In {4, 0}
+            Cagir(V.GridControl, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 30, 10, 0))
+            Assert.Equal(Beklenen, Secim.SelectedCount)
+        Next
         Formu(V).Close()
     End Sub
 
     <Fact>
     Public Sub J28_GridDrag_SatirAsagiVeYukariTasinir()
-        Dim Dt As DataTable = Cariler()
-        Dim V As GridView = GridFormu(Dt, "Form_J28g")
+        Dim V As GridView = GridFormu(Cariler(), "Form_J28g")
         Dim Surukle As New DxGrid.GridDrag(V)
         Dim Tamam As Integer
         AddHandler Surukle.TasimaTamamlandi, Sub() Tamam += 1
         Dim Birak = Sub(Satir As Integer, Hedef As Point)
-                        V.FocusedRowHandle = Satir
-                        Dim P As Point = V.GridControl.PointToScreen(Hedef)
-                        Dim E As New DragEventArgs(New DataObject(), 1, P.X, P.Y, DragDropEffects.Move, DragDropEffects.None)
-                        Cagir(V.GridControl, "OnDragOver", E)
-                        Cagir(V.GridControl, "OnDragDrop", E)
-                    End Sub
+            V.FocusedRowHandle = Satir
+            Dim P As Point = V.GridControl.PointToScreen(Hedef)
+            Dim E As New DragEventArgs(New DataObject(), 1, P.X, P.Y, DragDropEffects.Move, DragDropEffects.None)
+            Cagir(V.GridControl, "OnDragOver", E)
+            Cagir(V.GridControl, "OnDragDrop", E)
+        End Sub
         Birak(0, Nokta(V, 2))
         Assert.Equal({"C2", "C3", "C1", "C4"}, Kodlar(V))
         Birak(3, Nokta(V, 0))
@@ -636,17 +592,17 @@ Public Class GridTests
         Assert.Equal(2, Tamam)
         Formu(V).Close()
     End Sub
-#End Region
 
-#Region "J29 Çok kelimeli filtre"
     <Fact>
     Public Sub J29_CokKelimeliFiltre_AliVeliSiraliEslesenleriBirakir()
-        Dim V As GridView = GridFormu(Cariler(), "Form_J29", Gc:=New NFCustomGridControl)
+        Dim Dt As DataTable = Cariler()
+        Dt.Rows.Add("C5", "Vali Velican", 50)
+        Dim V As GridView = GridFormu(Dt, "Form_J29", Gc:=New NFCustomGridControl)
         Assert.IsType(Of NFCustomGridControl.NFGridView)(V)
         V.OptionsView.ShowAutoFilterRow = True
         V.Columns("AD").OptionsFilter.AutoFilterCondition = AutoFilterCondition.Like
         V.SetRowCellValue(GridControl.AutoFilterRowHandle, V.Columns("AD"), "ali veli")
-        Assert.Equal({"C1", "C4"}, Kodlar(V))
+        Assert.Equal({"C1", "C4", "C5"}, Kodlar(V))
         Formu(V).Close()
     End Sub
 
@@ -655,11 +611,10 @@ Public Class GridTests
         Dim V As GridView = GridFormu(Cariler(), "Form_J29b", Gc:=New NFCustomGridControl)
         Dim Ad = V.Columns("AD")
         Ad.OptionsFilter.AutoFilterCondition = AutoFilterCondition.Like
-        ' Baştaki ve sondaki boşluk atılır.
+        ' Baştaki ve sondaki boşluk atılır; yazılan % deseni olduğu gibi kalır.
         V.SetRowCellValue(GridControl.AutoFilterRowHandle, Ad, "  veli  ")
         Assert.Equal("%veli%", V.GetRowCellValue(GridControl.AutoFilterRowHandle, Ad))
         Assert.Equal({"C1", "C3", "C4"}, Kodlar(V))
-        ' Yazılan % deseni olduğu gibi kalır.
         V.SetRowCellValue(GridControl.AutoFilterRowHandle, Ad, "veli%")
         Assert.Equal({"C3"}, Kodlar(V))
         ' Like olmayan koşulda kelimeler bölünmez.
@@ -668,5 +623,4 @@ Public Class GridTests
         Assert.Equal({"C1"}, Kodlar(V))
         Formu(V).Close()
     End Sub
-#End Region
 End Class

@@ -4,6 +4,14 @@ Public Module Program
     Public Sub Main()
         Application.EnableVisualStyles()
         AyarlarModulu.Ayarlar.AyarlariYukle()
+        ' Ev sahibi programın giriş ekranının işi: SQL sunucusu bilgileri kayıt defterine yazılır (burada bu
+        ' makinedeki SQL Server yerine geçen sunucu, examples/calistir başlatır).
+        If String.IsNullOrEmpty(RegeditIslemleri.ServerIp) Then
+            RegeditIslemleri.ServerIp = "127.0.0.1,14330"
+            RegeditIslemleri.ServerVeriTabani = "master"
+            RegeditIslemleri.ServerKullaniciAdi = "sa"
+            RegeditIslemleri.ServerParola = "Deneme.1234"
+        End If
 
         Dim AnaPencere As New Form With {.Text = "TorriFen.v18 örneği", .Size = New Size(420, 200)}
         Genel.AnaForm = AnaPencere
