@@ -23,9 +23,9 @@ Public Class Form_NetLog
     End Sub
 
     Private Sub Me_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim Ctx As WindowsFormsSynchronizationContext = TryCast(Threading.SynchronizationContext.Current, WindowsFormsSynchronizationContext)
-        If Ctx Is Nothing Then Ctx = New WindowsFormsSynchronizationContext
-        NetLog.UIContext = Ctx
+        ' Under Mono every WindowsFormsSynchronizationContext posts to one shared control of another
+        ' thread, so rows would be added there while this grid paints them; post to this window instead.
+        NetLog.UIContext = New PencereBaglami(Me)
         NetLog.Form = Me
 
         CHK_SUREKLI.Checked = NetLog.SurekliLog
@@ -35,6 +35,21 @@ Public Class Form_NetLog
 
         GC_LOG.DataSource = NetLog.Dt
     End Sub
+
+    Private Class PencereBaglami
+        Inherits Threading.SynchronizationContext
+        Private ReadOnly Pencere As Control
+        Public Sub New(_Pencere As Control)
+            Pencere = _Pencere
+        End Sub
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            Try
+                Pencere.BeginInvoke(d, state)
+            Catch ex As InvalidOperationException
+                ' The window has just closed: the entry is dropped, as LogEkle allows.
+            End Try
+        End Sub
+    End Class
 
     Private Sub CHK_SUREKLI_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_SUREKLI.CheckedChanged
         NetLog.SurekliLog = CHK_SUREKLI.Checked

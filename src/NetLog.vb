@@ -13,7 +13,7 @@ Partial Public Module Genel
         ''' When set, row adds and clears are posted to this context so the DataTable is only
         ''' touched there. When null, they run on the caller's thread.
         ''' </summary>
-        Friend Shared UIContext As WindowsFormsSynchronizationContext = Nothing
+        Friend Shared UIContext As Threading.SynchronizationContext = Nothing
 
         Friend Class clsSqlParam
 
