@@ -60,9 +60,7 @@ Public Class AktarimTests
     End Function
     ''' <summary>PARAMETRELER'in dizayn alanlarını yazar (veri tabanı, tablo ya da sütun yoksa ekler; hata kutu açmadan fırlar).</summary>
     Private Shared Sub DizaynYeriYaz(Yeri As String, Yolu As String)
-        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi("127.0.0.1,14330", "master", "sa", "Deneme.1234")
-        Sql_Kos("IF NOT EXISTS (SELECT * FROM sys.databases WHERE name = 'TORRIFEN') CREATE DATABASE TORRIFEN", False, True)
-        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi("127.0.0.1,14330", "TORRIFEN", "sa", "Deneme.1234")
+        Ortak.SqlHazirla()
         Dim Sutun As String = "IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = 'PARAMETRELER' AND COLUMN_NAME = '{0}') ALTER TABLE PARAMETRELER ADD {0} NVARCHAR(250) NULL"
         Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'PARAMETRELER') CREATE TABLE PARAMETRELER (ID INT IDENTITY(1,1) NOT NULL)" & vbCrLf &
                 String.Format(Sutun, "DIZAYN_YERI") & vbCrLf & String.Format(Sutun, "DIZAYN_YOLU"), False, True)

@@ -7,9 +7,9 @@ Public Class AyarlarTests
     <Fact>
     Public Sub AyarlariYukle_NetwbDegerleriniCozerVeFabrikalaraVerir()
         Assert.True(AyarlarModulu.Ayarlar.AyarlariYukle())
-        Assert.Equal("ftp://127.0.0.1:2121", AyarlarModulu.Ayarlar.NFFtp)
-        Assert.Equal("destek@localhost", AyarlarModulu.Ayarlar.NFDestekMail)
-        Assert.Equal("ftp://127.0.0.1:2121/depo", AyarlarModulu.Ayarlar.NFFtpDepo)
+        Assert.Equal(Ortak.Ayar("B1"), AyarlarModulu.Ayarlar.NFFtp)
+        Assert.Equal(Ortak.Ayar("D1"), AyarlarModulu.Ayarlar.NFDestekMail)
+        Assert.Equal(Ortak.Ayar("C1"), AyarlarModulu.Ayarlar.NFFtpDepo)
         Assert.StartsWith(AyarlarModulu.Ayarlar.NFFtpDepo, AyarlarModulu.Ayarlar.YeniSunucuFtp(AyarlarModulu.Ayarlar.NFFtpDepo).FtpYolu)
         Assert.NotNull(AyarlarModulu.Ayarlar.YeniDestekMaili())
         ' Listede olmayan modül (test derlemesi) sunucu bağlantısı alamaz.

@@ -10,7 +10,7 @@ Imports DevExpress.XtraGrid.Views.Grid.ViewInfo
 Imports DevExpress.XtraPivotGrid
 
 Public Class GridTests
-    Private Const SqlSunucu As String = "127.0.0.1,14330"
+    Private Shared ReadOnly SqlSunucu As String = Ortak.Ayar("A2")
 
     Public Sub New()
         Ortak.AyarlariYukle()
@@ -114,9 +114,7 @@ Public Class GridTests
     End Sub
 
     Private Shared Sub SqlHazirla()
-        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi(SqlSunucu, "master", "sa", "Deneme.1234")
-        Sql_Kos("IF NOT EXISTS (SELECT * FROM sys.databases WHERE name = 'TORRIFEN') CREATE DATABASE TORRIFEN", False, True)
-        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi(SqlSunucu, "TORRIFEN", "sa", "Deneme.1234")
+        Ortak.SqlHazirla()
         Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'TEST_CARI') CREATE TABLE TEST_CARI (KOD NVARCHAR(10), AD NVARCHAR(50))" & vbCrLf &
                 "DELETE FROM TEST_CARI" & vbCrLf & String.Concat(Cariler().Rows.Cast(Of DataRow).Select(Function(r) "INSERT INTO TEST_CARI (KOD, AD) VALUES (N'" & r(0) & "', N'" & r(1) & "')" & vbCrLf)), False, True)
     End Sub

@@ -1,24 +1,16 @@
 ' J13-J16: kullanıcı ve grup yetkileri, entegrasyon bağlamı ve oturum kaydı, TBLAYAR'da saklanan ayarlar, NetLog.
-' SQL yerine geçen sunucu 127.0.0.1,14330 (TORRIFEN); kendi satırları "kayittest"/"KAYIT..." adlarıyla.
+' SQL yerine geçen sunucu netwb.ayar'daki (TORRIFEN); kendi satırları "kayittest"/"KAYIT..." adlarıyla.
 Imports DevExpress.Utils.Menu
 Imports DevExpress.XtraBars
 
 Public Class KayitTests
-    Private Const SqlSunucu As String = "127.0.0.1,14330"
+    Private Shared ReadOnly SqlSunucu As String = Ortak.Ayar("A2")
 
     Public Sub New()
         Ortak.AyarlariYukle()
     End Sub
 
 #Region "Yardımcılar"
-    Private Shared Sub SqlHazirla(ParamArray Vtler() As String)
-        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi(SqlSunucu, "master", "sa", "Deneme.1234")
-        For Each Vt As String In {"TORRIFEN"}.Concat(Vtler)
-            Sql_Kos("IF NOT EXISTS (SELECT * FROM sys.databases WHERE name = '" & Vt & "') CREATE DATABASE " & Vt, False, True)
-        Next
-        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi(SqlSunucu, "TORRIFEN", "sa", "Deneme.1234")
-    End Sub
-
     Private Shared Iterator Function Altlar(C As Control) As IEnumerable(Of Control)
         For Each A As Control In C.Controls
             Yield A
@@ -46,7 +38,7 @@ Public Class KayitTests
     End Function
 
     Private Shared Sub AyarTablosu(Sinif As String)
-        SqlHazirla()
+        Ortak.SqlHazirla()
         Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'TBLAYAR') CREATE TABLE TBLAYAR (ID INT IDENTITY(1,1) PRIMARY KEY, RAPOR NVARCHAR(100), CLASS NVARCHAR(200), KUL_ID INT, AYAR_ADI NVARCHAR(100), XML NVARCHAR(MAX), VARSAYILAN NVARCHAR(1))" & vbCrLf &
                 "DELETE FROM TBLAYAR WHERE CLASS = N'" & Sinif & "'", False, True)
     End Sub
@@ -87,7 +79,7 @@ Public Class KayitTests
 
 #Region "J13 KullYetki"
     Private Shared Sub YetkiHazirla()
-        SqlHazirla()
+        Ortak.SqlHazirla()
         Dim Tablolar As String = ""
         For Each T As String() In {({"TBLKULLANICI", "ID INT IDENTITY(1,1) PRIMARY KEY, KULADI NVARCHAR(50)"}),
                                    ({"TBLKULLANICIYETKI", "KUL_KOD INT, RAPOR NVARCHAR(100), CLASS NVARCHAR(100), GORUNTULEME NVARCHAR(1), YENIKAYIT NVARCHAR(1), DUZELTME NVARCHAR(1), SILME NVARCHAR(1)"}),
@@ -179,7 +171,7 @@ Public Class KayitTests
 #Region "J14 Entegrasyon"
     <Fact>
     Public Sub J14_EntegrasyonBaglamiSirketKontroluVeOturum()
-        SqlHazirla("KAYITANA", "KAYITSIRKET")
+        Ortak.SqlHazirla("KAYITANA", "KAYITSIRKET")
         Dim OncekiTip = RegeditIslemleri.EntegrasyonTipi
         Dim Onceki() As String = {RegeditIslemleri.ServerIp, RegeditIslemleri.ServerVeriTabani, RegeditIslemleri.ServerKullaniciAdi, RegeditIslemleri.ServerParola, RegeditIslemleri.AktifSirket}
         Dim OncekiKul As String = AyarlarModulu.Ayarlar.KullaniciAdi
@@ -247,7 +239,7 @@ Public Class KayitTests
             RegeditIslemleri.ServerParola = Onceki(3)
             RegeditIslemleri.AktifSirket = Onceki(4)
             AyarlarModulu.Ayarlar.KullaniciAdi = OncekiKul
-            SqlHazirla()
+            Ortak.SqlHazirla()
         End Try
     End Sub
 
@@ -265,11 +257,11 @@ Public Class KayitTests
         Assert.False(Entegrasyon.SirketleMiCalisir(Enums.EntegrasyonTipi.Yok))
         Assert.False(Entegrasyon.MasterDBVarMi(Enums.EntegrasyonTipi.Trade))
         Assert.Equal("SELECT * FROM SIRKETLER30", Entegrasyon.SirketSelectSorgusu(Enums.EntegrasyonTipi.Netsis))
-        SqlHazirla("KAYITBOS")
+        Ortak.SqlHazirla("KAYITBOS")
         Entegrasyon.SessionGuncelle(New Sql.SqlIslemleri(SqlSunucu, "KAYITBOS", "sa", "Deneme.1234", False), "KAYITBOS", "KAYITBOS", Enums.EntegrasyonTipi.Mikro, 1, 1)
         Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi(SqlSunucu, "KAYITBOS", "sa", "Deneme.1234")
         Assert.Equal(0, Sql_Tablo("SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'TBLNF_SESSION'", False, True).Rows.Count)
-        SqlHazirla()
+        Ortak.SqlHazirla()
     End Sub
 #End Region
 
@@ -401,7 +393,7 @@ Public Class KayitTests
 #Region "J16 NetLog"
     <Fact>
     Public Sub J16_NetLogIzleyiciKayitlarDosyaVeHataGoster()
-        SqlHazirla()
+        Ortak.SqlHazirla()
         Dim Dt As DataTable = IzleyiciAc()
         Try
             NetLog.Temizle()
@@ -459,7 +451,7 @@ Public Class KayitTests
 
     <Fact>
     Public Sub J16_SurekliLogVeAyarlarYuklenmedenHicbirSeyYok()
-        SqlHazirla()
+        Ortak.SqlHazirla()
         ' İzleyici kapalıyken kayıtlar yalnız SurekliLog açıksa tutulur; yutulan oturum hatası da kayda geçer.
         RegeditIslemleri.OpsiyonelBoolOrtak("SurekliLog", "ConsoleParam", False) = False
         NetLog.Bilgi("tutulmayan")

@@ -1,7 +1,7 @@
 ' DLLIslemleri (eklenti modülleri) testleri: tests/Eklenti'den derlenen Eklenti.dll'i bir ev sahibi program gibi
 ' yükler, tarar ve açar. Lisans ve demo kontrolleri bu makinede kayıt olmadığı için reddeder.
 Public Class ModulTests
-    Private Const SqlSunucu As String = "127.0.0.1,14330"
+    Private Shared ReadOnly SqlSunucu As String = Ortak.Ayar("A2")
 
     Public Sub New()
         Ortak.AyarlariYukle()

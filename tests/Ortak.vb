@@ -53,4 +53,24 @@ Public Module Ortak
             Return Cikti & "Çıkış: " & P.ExitCode
         End Using
     End Function
+
+    ''' <summary>stubs/netwb/netwb.ayar'ın düz değerleri (A2 SQL sunucusu, A3 veritabanı, A4 kullanıcı, A5 parola, ...).</summary>
+    Public ReadOnly Ayar As Dictionary(Of String, String) = IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(RegeditIslemleri).Assembly.Location), "netwb.ayar")) _
+        .Where(Function(s) s.Contains("=")).ToDictionary(Function(s) s.Substring(0, s.IndexOf("="c)), Function(s) s.Substring(s.IndexOf("="c) + 1))
+
+    ''' <summary>
+    ''' Ev sahibinin giriş ekranı gibi SQL sunucusu bilgilerini (netwb.ayar'dan) kayıt defterine yazar, ana
+    ''' veritabanını ve verilenleri yoksa kurar; Sql modülü bundan sonra bağlantısını bu ayarlardan kurar.
+    ''' </summary>
+    Public Sub SqlHazirla(ParamArray Vtler() As String)
+        RegeditIslemleri.ServerIp = Ayar("A2")
+        RegeditIslemleri.ServerVeriTabani = Ayar("A3")
+        RegeditIslemleri.ServerKullaniciAdi = Ayar("A4")
+        RegeditIslemleri.ServerParola = Ayar("A5")
+        Sql.BaglantiKodu = Sql.YeniSqlBaglantiCumlesi(Ayar("A2"), "master", Ayar("A4"), Ayar("A5"))
+        For Each Vt As String In {Ayar("A3")}.Concat(Vtler)
+            Sql.Sql_Kos("IF NOT EXISTS (SELECT * FROM sys.databases WHERE name = " & Sql.SqlGuvenlikStr(Vt) & ") CREATE DATABASE [" & Vt & "]", False, True)
+        Next
+        Sql.BaglantiKodu = Nothing
+    End Sub
 End Module

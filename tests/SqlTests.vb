@@ -3,22 +3,13 @@
 Imports System.Data.SqlClient
 
 Public Class SqlTests
-    Private Shared ReadOnly Ayar As Dictionary(Of String, String) = IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(RegeditIslemleri).Assembly.Location), "netwb.ayar")) _
-        .Where(Function(s) s.Contains("=")).ToDictionary(Function(s) s.Substring(0, s.IndexOf("="c)), Function(s) s.Substring(s.IndexOf("="c) + 1))
     Private Shared Hazir As Boolean
 
     Public Sub New()
         Ortak.AyarlariYukle()
         ' Ev sahibi program gibi: SQL sunucusu, veritabanı, kullanıcı ve parola kayıt defterinde (değerler netwb.ayar'dan).
-        RegeditIslemleri.ServerIp = Ayar("A2")
-        RegeditIslemleri.ServerVeriTabani = Ayar("A3")
-        RegeditIslemleri.ServerKullaniciAdi = Ayar("A4")
-        RegeditIslemleri.ServerParola = Ayar("A5")
-        Sql.BaglantiKodu = Nothing
+        Ortak.SqlHazirla()
         If Hazir Then Return
-        Dim Master As New Sql.SqlIslemleri(Nothing, "master") With {.ExceptionHata = True}
-        Master.Sql_Kos("IF NOT EXISTS (SELECT * FROM sys.databases WHERE name = " & Sql.SqlGuvenlikStr(Ayar("A3")) & ") CREATE DATABASE [" & Ayar("A3") & "]")
-        Master.Dispose()
         Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'SQLTEST_CARI') CREATE TABLE SQLTEST_CARI (ID INT IDENTITY(1,1) PRIMARY KEY, KOD NVARCHAR(20), AD NVARCHAR(50), TUTAR DECIMAL(18,2), TARIH DATETIME, RESIM VARBINARY(MAX)," &
                 " KAYITYAPANKUL NVARCHAR(50), KAYITTARIHI DATETIME, DUZELTMEYAPANKUL NVARCHAR(50), DUZELTMETARIHI DATETIME)", False, True)
         Hazir = True
@@ -47,25 +38,25 @@ Public Class SqlTests
 
     <Fact>
     Public Sub J5_BaglantiCumlesiKayitDefterindenKurulur()
-        Assert.Equal(Ayar("A2"), Sql.SqlServer())
-        Assert.Equal(Ayar("A3"), SqlAnaVeriTabani())
-        Assert.Equal(Ayar("A4"), SqlKullaniciAdi())
-        Assert.Equal(Ayar("A5"), SqlParola())
+        Assert.Equal(Ortak.Ayar("A2"), Sql.SqlServer())
+        Assert.Equal(Ortak.Ayar("A3"), SqlAnaVeriTabani())
+        Assert.Equal(Ortak.Ayar("A4"), SqlKullaniciAdi())
+        Assert.Equal(Ortak.Ayar("A5"), SqlParola())
         Dim Kod As String = Sql.BaglantiKodu
-        Assert.StartsWith("Data Source=" & Ayar("A2") & ";Initial Catalog=" & Ayar("A3") & ";User ID=" & Ayar("A4") & ";Password=" & Ayar("A5") & ";Application Name=", Kod)
+        Assert.StartsWith("Data Source=" & Ortak.Ayar("A2") & ";Initial Catalog=" & Ortak.Ayar("A3") & ";User ID=" & Ortak.Ayar("A4") & ";Password=" & Ortak.Ayar("A5") & ";Application Name=", Kod)
         Dim Uygulama As String = New SqlConnectionStringBuilder(Kod).ApplicationName
         Assert.Contains("_" & Ayarlar.Kimlik & "_", Uygulama)
         Dim Dt = Sql_Tablo("SELECT APP_NAME() AS UYG, DB_NAME() AS VT", False, True)
         Assert.Equal(Uygulama, NULA(Dt, 0, "UYG"))
-        Assert.Equal(Ayar("A3"), NULA(Dt, 0, "VT"))
+        Assert.Equal(Ortak.Ayar("A3"), NULA(Dt, 0, "VT"))
 
         ' Kullanıcı adı yoksa Windows doğrulaması.
         Try
             RegeditIslemleri.ServerKullaniciAdi = ""
             Sql.BaglantiKodu = Nothing
-            Assert.Equal("Data Source=" & Ayar("A2") & ";Initial Catalog=" & Ayar("A3") & ";Integrated Security=SSPI;Application Name=" & Uygulama & ";Connection Timeout=" & ConnectionTimeOut, Sql.BaglantiKodu)
+            Assert.Equal("Data Source=" & Ortak.Ayar("A2") & ";Initial Catalog=" & Ortak.Ayar("A3") & ";Integrated Security=SSPI;Application Name=" & Uygulama & ";Connection Timeout=" & ConnectionTimeOut, Sql.BaglantiKodu)
         Finally
-            RegeditIslemleri.ServerKullaniciAdi = Ayar("A4")
+            RegeditIslemleri.ServerKullaniciAdi = Ortak.Ayar("A4")
             Sql.BaglantiKodu = Nothing
         End Try
     End Sub
@@ -73,11 +64,11 @@ Public Class SqlTests
     <Fact>
     Public Sub YanlisGirisHataVerir()
         Try
-            Sql.BaglantiKodu = YeniSqlBaglantiCumlesi(Ayar("A2"), Ayar("A3"), Ayar("A4"), "yanlis")
+            Sql.BaglantiKodu = YeniSqlBaglantiCumlesi(Ortak.Ayar("A2"), Ortak.Ayar("A3"), Ortak.Ayar("A4"), "yanlis")
             Dim Hata = Assert.Throws(Of Exception)(Sub() Sql_Tablo("SELECT 1 AS A", False, True))
             Assert.Contains("Login failed", Hata.Message)
             Assert.False(Sql_Kos("SELECT 1", False, False))
-            Dim S As New Sql.SqlIslemleri(Ayar("A2"), Ayar("A3"), Ayar("A4"), "yanlis") With {.ExceptionHata = True}
+            Dim S As New Sql.SqlIslemleri(Ortak.Ayar("A2"), Ortak.Ayar("A3"), Ortak.Ayar("A4"), "yanlis") With {.ExceptionHata = True}
             Assert.Contains("Login failed", Assert.Throws(Of Exception)(Sub() S.Sql_Tablo("SELECT 1 AS A")).Message)
         Finally
             Sql.BaglantiKodu = Nothing
@@ -354,7 +345,7 @@ Public Class SqlTests
     <Fact>
     Public Sub J11_VeritabaniListesi()
         Dim Liste = Sql.SqlIslemleri.DBIslemleri.DbListesi()
-        Dim Vt = Liste.Single(Function(d) d.Name = Ayar("A3"))
+        Dim Vt = Liste.Single(Function(d) d.Name = Ortak.Ayar("A3"))
         Assert.True(Vt.ID > 4)
         Assert.DoesNotContain(Liste, Function(d) d.Name = "master")
         Assert.Equal(Liste.Select(Function(d) d.Name).OrderBy(Function(n) n, StringComparer.OrdinalIgnoreCase), Liste.Select(Function(d) d.Name))
