@@ -19,13 +19,6 @@ Public Class AktarimTests
         Return CType(New GridControl With {.DataSource = Dt}.MainView, GridView)
     End Function
 
-    Private Shared Iterator Function Altlar(C As Control) As IEnumerable(Of Control)
-        For Each A As Control In C.Controls
-            Yield A
-            For Each B In Altlar(A) : Yield B : Next
-        Next
-    End Function
-
     ''' <summary>
     ''' Mono'nun SaveFileDialog'u bir Form'dur (CommonDialog+DialogForm): açılınca dosya adı kutusuna Yol yazılır,
     ''' Kaydet'e (AcceptButton) ya da Iptal ise İptal'e (CancelButton) basılır. Sonra verilirse sonraki pencerede çalışır.

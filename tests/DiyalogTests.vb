@@ -7,12 +7,7 @@ Public Class DiyalogTests
     End Sub
 
     Private Shared Function Altlar(Of T As Control)(Kok As Control) As List(Of T)
-        Dim Sonuc As New List(Of T)
-        For Each C As Control In Kok.Controls
-            If TypeOf C Is T Then Sonuc.Add(DirectCast(C, T))
-            Sonuc.AddRange(Altlar(Of T)(C))
-        Next
-        Return Sonuc
+        Return Ortak.Altlar(Kok).OfType(Of T).ToList()
     End Function
 
     Private Shared Function Bul(Kok As Control, Ad As String) As Control

@@ -85,13 +85,6 @@ Public Class GridTests
         Menu.Items.First(Function(i) i.Caption = Baslik).GenerateClickEvent()
     End Sub
 
-    Private Shared Iterator Function Altlar(C As Control) As IEnumerable(Of Control)
-        For Each A As Control In C.Controls
-            Yield A
-            For Each B In Altlar(A) : Yield B : Next
-        Next
-    End Function
-
     Private Shared Function Bul(Of T As Control)(F As Control, Optional Ad As String = Nothing) As T
         Return Altlar(F).OfType(Of T).First(Function(c) Ad Is Nothing OrElse c.Name = Ad)
     End Function

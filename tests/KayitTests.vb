@@ -11,13 +11,6 @@ Public Class KayitTests
     End Sub
 
 #Region "Yardımcılar"
-    Private Shared Iterator Function Altlar(C As Control) As IEnumerable(Of Control)
-        For Each A As Control In C.Controls
-            Yield A
-            For Each B In Altlar(A) : Yield B : Next
-        Next
-    End Function
-
     Private Shared Function Bul(Of T As Control)(F As Control, Ad As String) As T
         Return Altlar(F).OfType(Of T).First(Function(c) c.Name = Ad)
     End Function

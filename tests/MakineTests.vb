@@ -107,13 +107,6 @@ Public Class MakineTests
         Assert.Equal(Onceki, RegeditIslemleri.OpsiyonelStr("NetopenXVersiyon", "Netsis"))
     End Sub
 
-    Private Shared Iterator Function Altlar(C As Control) As IEnumerable(Of Control)
-        For Each A As Control In C.Controls
-            Yield A
-            For Each B In Altlar(A) : Yield B : Next
-        Next
-    End Function
-
     ' --- J38 betikler ---
     Private Const Betik As String =
         "Public Class Hesap" & vbLf &

@@ -73,4 +73,12 @@ Public Module Ortak
         Next
         Sql.BaglantiKodu = Nothing
     End Sub
+
+    ''' <summary>Denetimin altındaki bütün denetimler, derinlemesine.</summary>
+    Public Iterator Function Altlar(C As Control) As IEnumerable(Of Control)
+        For Each A As Control In C.Controls
+            Yield A
+            For Each B In Altlar(A) : Yield B : Next
+        Next
+    End Function
 End Module
