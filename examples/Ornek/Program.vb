@@ -15,6 +15,9 @@ Public Module Program
 
         Dim AnaPencere As New Form With {.Text = "TorriFen.v18 örneği", .Size = New Size(420, 200)}
         Genel.AnaForm = AnaPencere
+        ' Oturum açan kullanıcı ve şirketleri de ev sahibinin işidir (burada yönetici ve tek şirket).
+        Genel.NFKulYetki = New KullYetki("yonetici", True)
+        Genel.SirketListe.Add(New Genel.SirketListeClass("ORNEK", Date.Today.Year))
 
         Dim Panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
         Dim BtnMesaj As New Button With {.Text = "Mesaj", .AutoSize = True}
