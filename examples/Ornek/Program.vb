@@ -21,14 +21,14 @@ Public Module Program
 
         Dim Panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
         Dim BtnMesaj As New Button With {.Text = "Mesaj", .AutoSize = True}
-        AddHandler BtnMesaj.Click, Sub() Genel.TorriFenBilgi(AnaPencere, "Merhaba! Ayarlar " & AyarlarModulu.Ayarlar.AyarYuklenmeZamani & " zamanında yüklendi.")
+        AddHandler BtnMesaj.Click, Sub()
+                                       Genel.TorriFenBilgi(AnaPencere, "Merhaba! Ayarlar " & AyarlarModulu.Ayarlar.AyarYuklenmeZamani & " zamanında yüklendi.")
+                                       NetLog.Bilgi("Mesaj kutusu kapandı.")
+                                   End Sub
         Dim BtnSorgu As New Button With {.Text = "Veritabanları", .AutoSize = True}
         AddHandler BtnSorgu.Click, Sub() Genel.SqlSorguShowDialog("SELECT name FROM sys.databases")
         Dim BtnGunluk As New Button With {.Text = "Günlük", .AutoSize = True}
-        AddHandler BtnGunluk.Click, Sub()
-                                        NetLog.Bilgi("Örnek program günlüğü açtı.")
-                                        NetLog.Ac()
-                                    End Sub
+        AddHandler BtnGunluk.Click, Sub() NetLog.Ac()
         Panel.Controls.AddRange({BtnMesaj, BtnSorgu, BtnGunluk})
         AnaPencere.Controls.Add(Panel)
         Application.Run(AnaPencere)
