@@ -328,10 +328,10 @@ Public Module AyarlarModulu
         End Sub
         Public Sub AyarMenuYukle()
             Dim Dt As DataTable = Sql_Tablo("SELECT ID, RAPOR, KUL_ID, AYAR_ADI, XML FROM TBLAYAR WHERE RAPOR = " & SqlGuvenlikStr(RaporAdi) & " AND CLASS = " & SqlGuvenlikStr(ClassAdi) & " AND KUL_ID = " & SqlGuvenlikStr(Ayarlar.KullaniciKodu) & Nothing, True, False)
+            If DxAyarYukleMenu IsNot Nothing Then DxAyarYukleMenu.Items.Clear() Else AyarYukleMenu.ItemLinks.Clear()
             If Dt IsNot Nothing AndAlso Dt.Rows.Count Then
                 ' When a DX submenu was given it is used; otherwise the bar submenu is filled.
                 If DxAyarYukleMenu IsNot Nothing Then
-                    DxAyarYukleMenu.Items.Clear()
                     For I As Integer = 0 To Dt.Rows.Count - 1
                         Dim YeniAyar As DevExpress.Utils.Menu.DXMenuItem = New DevExpress.Utils.Menu.DXMenuItem
                         YeniAyar.Caption = NULA(Dt, I, "AYAR_ADI")
@@ -342,7 +342,6 @@ Public Module AyarlarModulu
                         DxAyarYukleMenu.Items.Add(YeniAyar)
                     Next
                 Else
-                    AyarYukleMenu.ItemLinks.Clear()
                     For I As Integer = 0 To Dt.Rows.Count - 1
                         Dim YeniAyar As DevExpress.XtraBars.BarButtonItem = New DevExpress.XtraBars.BarButtonItem
                         YeniAyar.Caption = NULA(Dt, I, "AYAR_ADI")

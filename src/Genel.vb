@@ -230,7 +230,7 @@ Partial Public Module Genel
         If Tip = 0 Then
             ' Ay is compared as a number, so "3" and "03" both give MART. Text that isn't numeric
             ' throws instead of reaching Case Else.
-            Select Case Ay
+            Select Case CDbl(Ay)
                 Case Is = 1
                     AyCevir = "OCAK"
                 Case Is = 2

@@ -17,6 +17,8 @@ Public Class GenelTests
         Assert.Equal("2024/03/05 14:07", TarihNetsisUzun("05.03.2024 14:07:09"))
         Assert.Equal("1900/01/01", TarihNetsis("tarih değil"))
         Assert.Equal("MART", AyCevir("3"))
+        Assert.Equal("MART", AyCevir("03"))
+        Assert.Throws(Of InvalidCastException)(Function() AyCevir("MART"))
         Assert.Null(AyCevir("13"))
         Assert.Equal("4", AyCevir("NİSAN", 1))
         Assert.Null(AyCevir("3", 2))

@@ -329,6 +329,13 @@ Public Class KayitTests
             Sil.PerformClick()
             Assert.Equal(-1, A.AyarIslem.AyarId)
             Assert.Equal(1, AyarSayisi(Sinif))
+
+            ' Son ayar da silinince yükleme menüsü boşalır.
+            Yukle.ItemLinks(0).Item.PerformClick()
+            Ortak.AcilacakPencerede(Sub(f) f.DialogResult = DialogResult.Yes)
+            Sil.PerformClick()
+            Assert.Equal(0, AyarSayisi(Sinif))
+            Assert.Empty(Yukle.ItemLinks)
         Finally
             AyarlarModulu.Ayarlar.KullaniciKodu = OncekiKod
         End Try
