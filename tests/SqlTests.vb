@@ -343,6 +343,27 @@ Public Class SqlTests
     End Sub
 
     <Fact>
+    Public Sub SqlFunctionEkle_SkalerFonksiyonKurulurVeCagrilir()
+        Sql_Kos("IF EXISTS (SELECT * FROM sys.objects WHERE name = 'SQLTEST_TOPLA') DROP FUNCTION dbo.SQLTEST_TOPLA", False, True)
+        For i As Integer = 1 To 2 ' ikinci kez: var olan dokunulmaz
+            Assert.True(Sql_Kos(Sql.SqlIslemleri.SqlFunctionEkle("SQLTEST_TOPLA", "FN", "CREATE FUNCTION dbo.SQLTEST_TOPLA(@A INT, @B NVARCHAR(10)) RETURNS NVARCHAR(20) AS BEGIN RETURN CAST(@A * 2 AS NVARCHAR(10)) + N'-' + @B END"), False, True))
+        Next
+        Assert.Equal("FN", NULA(Sql_Tablo("SELECT type FROM sys.objects WHERE name = 'SQLTEST_TOPLA'", False, True), 0, "type"))
+        Assert.Equal("14-J6", NULA(Sql_Tablo("SELECT dbo.SQLTEST_TOPLA(3 + 4, N'J6') AS T", False, True), 0, "T"))
+    End Sub
+
+    <Fact>
+    Public Sub SqlKosID_KimlikYalnizAyniKapsamdanVeArtimla()
+        Sql_Kos("IF EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'SQLTEST_KIMLIK') DROP TABLE SQLTEST_KIMLIK" & vbNewLine &
+                "IF EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'SQLTEST_KIMLIKSIZ') DROP TABLE SQLTEST_KIMLIKSIZ" & vbNewLine &
+                "CREATE TABLE SQLTEST_KIMLIK (ID INT IDENTITY(100,5) PRIMARY KEY, AD NVARCHAR(10)) CREATE TABLE SQLTEST_KIMLIKSIZ (AD NVARCHAR(10))", False, True)
+        Assert.Equal({"100", "105", "110"}, {1, 2, 3}.Select(Function(n) Sql_KosID("INSERT INTO SQLTEST_KIMLIK (AD) VALUES (N'K" & n & "')")))
+        ' Ekleme yapılmayan kapsamda ve kimlik sütunu olmayan tabloya eklemede SCOPE_IDENTITY() NULL'dır.
+        Assert.Equal("", Sql_KosID("UPDATE SQLTEST_KIMLIK SET AD = N'Y' WHERE ID = 105"))
+        Assert.Equal("", Sql_KosID("INSERT INTO SQLTEST_KIMLIKSIZ (AD) VALUES (N'Y')"))
+    End Sub
+
+    <Fact>
     Public Sub J11_VeritabaniListesi()
         Dim Liste = Sql.SqlIslemleri.DBIslemleri.DbListesi()
         Dim Vt = Liste.Single(Function(d) d.Name = Ortak.Ayar("A3"))

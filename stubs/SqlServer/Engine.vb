@@ -4,6 +4,8 @@
 Public Class Frame
     Public Vars As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
     Public Types As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    ''' <summary>SCOPE_IDENTITY(): the identity value last inserted in this scope.</summary>
+    Public ScopeId As Object = DBNull.Value
 
     Sub SetVar(name As String, v As Object)
         Dim ty As String = Nothing
@@ -18,7 +20,7 @@ Partial Public Class Session
     Private ReadOnly Conns As New Dictionary(Of String, SqliteConnection)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly Attached As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly TextCols As New Dictionary(Of String, HashSet(Of String))(StringComparer.OrdinalIgnoreCase)
-    Private ScopeId As Object = DBNull.Value, RowCount As Long, NeedDbList As Boolean, NoCount As Boolean
+    Private LastId As Object = DBNull.Value, RowCount As Long, NeedDbList As Boolean, NoCount As Boolean
     Private TranConn As SqliteConnection, TranCount As Integer, TranId As Long
     ''' <summary>Views that read other databases are kept in tsql_views and made as TEMP views on each connection; ViewGen tells sessions to remake them.</summary>
     Private Shared ViewGen As Integer
@@ -34,7 +36,7 @@ Partial Public Class Session
         If Not Conns.TryGetValue(name, c) Then
             c = New SqliteConnection("Data Source=" & Catalog.PathOf(name) & ";Version=3;Journal Mode=WAL;")
             c.Open()
-            Exec(c, "PRAGMA busy_timeout=30000; CREATE TABLE IF NOT EXISTS tsql_procs(name TEXT PRIMARY KEY COLLATE NOCASE, params TEXT, body TEXT);" &
+            Exec(c, "PRAGMA busy_timeout=30000; CREATE TABLE IF NOT EXISTS tsql_procs(name TEXT PRIMARY KEY COLLATE NOCASE, params TEXT, body TEXT, type TEXT NOT NULL DEFAULT 'P');" &
                  "CREATE TABLE IF NOT EXISTS tsql_views(name TEXT PRIMARY KEY COLLATE NOCASE, dbs TEXT, body TEXT);" & CatalogViews(name))
             Conns(name) = c
         End If
@@ -65,7 +67,7 @@ Partial Public Class Session
         Dim sub4 = " AS SELECT name, object_id, schema_id, type, type_desc FROM sys_objects WHERE type = "
         Return "CREATE TEMP TABLE sys_databases(database_id INT, name NVARCHAR(128), create_date DATETIME, compatibility_level TINYINT, collation_name NVARCHAR(128), user_access TINYINT, user_access_desc NVARCHAR(60), is_read_only BIT, is_auto_close_on BIT, is_auto_shrink_on BIT, state TINYINT, state_desc NVARCHAR(60), recovery_model_desc NVARCHAR(60));" &
             "CREATE TEMP VIEW sys_objects AS SELECT m.name COLLATE NOCASE AS name, m.rowid AS object_id, 1 AS schema_id, CASE m.type WHEN 'table' THEN 'U' ELSE 'V' END AS type, CASE m.type WHEN 'table' THEN 'USER_TABLE' ELSE 'VIEW' END AS type_desc" & src &
-            " UNION ALL SELECT name, 1000000 + rowid, 1, 'P', 'SQL_STORED_PROCEDURE' FROM main.tsql_procs;" &
+            " UNION ALL SELECT name, 1000000 + rowid, 1, type, CASE type WHEN 'P' THEN 'SQL_STORED_PROCEDURE' WHEN 'FN' THEN 'SQL_SCALAR_FUNCTION' WHEN 'IF' THEN 'SQL_INLINE_TABLE_VALUED_FUNCTION' ELSE 'SQL_TABLE_VALUED_FUNCTION' END FROM main.tsql_procs;" &
             "CREATE TEMP VIEW sys_tables" & sub4 & "'U'; CREATE TEMP VIEW sys_views" & sub4 & "'V'; CREATE TEMP VIEW sys_procedures" & sub4 & "'P';" &
             "CREATE TEMP VIEW INFORMATION_SCHEMA_TABLES AS SELECT " & cat & ", CASE m.type WHEN 'table' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE" & src & ";" &
             "CREATE TEMP VIEW INFORMATION_SCHEMA_VIEWS AS SELECT " & cat & ", m.sql AS VIEW_DEFINITION, 'NONE' AS CHECK_OPTION, 'NO' AS IS_UPDATABLE" & src & " AND m.type = 'view';" &
@@ -298,7 +300,17 @@ Partial Public Class Session
                 DoneStmt(0, 0, 0)
             Case Else
                 If t(0).U = "SELECT" AndAlso t.Count > 2 AndAlso t(1).K = "v"c AndAlso t(2).U = "=" Then AssignSelect(t, f) Else RunSql(Translate(t, f), f, t(0).U)
+                If t(0).U = "INSERT" AndAlso RowCount > 0 Then SetIdentity(t, f)
         End Select
+    End Sub
+
+    ''' <summary>After an INSERT into a table with IDENTITY, its last value becomes the scope's SCOPE_IDENTITY() and the session's @@IDENTITY.</summary>
+    Private Sub SetIdentity(t As List(Of Tok), f As Frame)
+        Dim j As Integer, name = NameAt(t, If(t(1).U = "INTO", 2, 1), j)
+        If CLng(Scalar("COUNT(*) FROM sqlite_master WHERE type = 'table' AND name = " & Lit(name) & " AND sql LIKE '%AUTOINCREMENT%'", Nothing)) = 0 Then Return
+        ' The row's identity is at or after the rowid SQLite gave it: an increment trigger moves it on.
+        f.ScopeId = Scalar("MIN(rowid) FROM " & Q(name) & " WHERE rowid >= last_insert_rowid()", Nothing)
+        LastId = f.ScopeId
     End Sub
 
     Private Function Scalar(expr As String, f As Frame, a As Object, b As Object) As Object
@@ -338,7 +350,6 @@ Partial Public Class Session
                 End If
             End If
         End Using
-        If verb = "INSERT" Then ScopeId = Scalar("last_insert_rowid()", Nothing)
     End Sub
 
     Private Shared Function ReadRows(r As SqliteDataReader) As List(Of Object())
@@ -443,7 +454,7 @@ Partial Public Class Session
     Private Function CallProc(name As String, names As List(Of String), vals As List(Of Object)) As Frame
         name = name.Split("."c).Last().Trim("["c, "]"c)
         Dim pr As String = Nothing, body As String = Nothing
-        Using c = Cmd("SELECT params, body FROM tsql_procs WHERE name = " & Lit(name), Nothing), r = c.ExecuteReader()
+        Using c = Cmd("SELECT params, body FROM tsql_procs WHERE type = 'P' AND name = " & Lit(name), Nothing), r = c.ExecuteReader()
             If r.Read() Then pr = r.GetString(0) : body = r.GetString(1)
         End Using
         If body Is Nothing Then Throw New TsqlError(2812, "Could not find stored procedure '" & name & "'.")
@@ -532,9 +543,9 @@ Partial Public Class Session
                     Dim name = NameAt(it, 0, j)
                     If Not DropView(name) AndAlso t(2).U <> "IF" Then Throw New TsqlError(3701, "Cannot drop the view '" & name & "', because it does not exist or you do not have permission.")
                 Next
-            Case "CREATE PROC", "CREATE PROCEDURE", "ALTER PROC", "ALTER PROCEDURE"
-                Dim name = NameAt(t, i + 1, j), a = j
-                While a < t.Count AndAlso t(a).U <> "AS" : a += 1 : End While
+            Case "CREATE PROC", "CREATE PROCEDURE", "ALTER PROC", "ALTER PROCEDURE", "CREATE FUNCTION", "ALTER FUNCTION"
+                Dim name = NameAt(t, i + 1, j), a = j, fn = what = "FUNCTION"
+                While a < t.Count AndAlso t(a).U <> If(fn, "RETURNS", "AS") : a += 1 : End While
                 If a + 1 >= t.Count Then Throw New TsqlError(102, "Incorrect syntax near '" & name & "'.")
                 Dim ps = t.GetRange(j, a - j)
                 If ps.Count > 0 AndAlso ps(0).U = "(" Then ps = ps.GetRange(1, CloseParen(ps, 0) - 1)
@@ -543,7 +554,9 @@ Partial Public Class Session
                 Dim exists = CLng(Scalar("COUNT(*) FROM tsql_procs WHERE name = " & Lit(name), Nothing)) > 0
                 If exists AndAlso Not alter Then Throw New TsqlError(2714, "There is already an object named '" & name & "' in the database.")
                 Dim pText = String.Join(" ", ps.Select(AddressOf TokText))
-                Exec(Conn(), "INSERT OR REPLACE INTO tsql_procs(name, params, body) VALUES (" & Lit(name) & ", " & Lit(pText) & ", " & Lit(src.Substring(t(a + 1).P)) & ")")
+                ' A function keeps what follows RETURNS; its type is SQL Server's: FN scalar, IF inline table-valued, TF table-valued.
+                Dim ty = If(Not fn, "P", If(t(a + 1).U = "TABLE", "IF", If(t(a + 1).K = "v"c, "TF", "FN")))
+                Exec(Conn(), "INSERT OR REPLACE INTO tsql_procs(name, params, body, type) VALUES (" & Lit(name) & ", " & Lit(pText) & ", " & Lit(src.Substring(t(a + 1).P)) & ", " & Lit(ty) & ")")
             Case "CREATE DATABASE" : Catalog.Create(t(i + 1).T)
             Case "ALTER DATABASE" : Catalog.SetOption(If(t(2).U = "CURRENT", Db, t(2).T), If(t.Count > 4 AndAlso t(3).U = "SET", t(4).U, ""), If(t.Count > 5, t(5).U, ""))
             Case "DROP DATABASE"
@@ -551,12 +564,12 @@ Partial Public Class Session
                 Dim c As SqliteConnection = Nothing
                 If n IsNot Nothing AndAlso Conns.TryGetValue(n, c) Then c.Close() : Conns.Remove(n)
                 Catalog.Drop(t(t.Count - 1).T)
-            Case "DROP PROC", "DROP PROCEDURE"
-                Dim ifx = t.Count > 3 AndAlso t(2).U = "IF"
+            Case "DROP PROC", "DROP PROCEDURE", "DROP FUNCTION"
+                Dim ifx = t.Count > 3 AndAlso t(2).U = "IF", fn = what = "FUNCTION"
                 For Each it In SplitTop(t, If(ifx, 4, 2), t.Count)
                     Dim name = NameAt(it, 0, j)
-                    Using c = Cmd("DELETE FROM tsql_procs WHERE name = " & Lit(name), Nothing)
-                        If c.ExecuteNonQuery() = 0 AndAlso Not ifx Then Throw New TsqlError(3701, "Cannot drop the procedure '" & name & "', because it does not exist or you do not have permission.")
+                    Using c = Cmd("DELETE FROM tsql_procs WHERE type " & If(fn, "<>", "=") & " 'P' AND name = " & Lit(name), Nothing)
+                        If c.ExecuteNonQuery() = 0 AndAlso Not ifx Then Throw New TsqlError(3701, "Cannot drop the " & If(fn, "function", "procedure") & " '" & name & "', because it does not exist or you do not have permission.")
                     End Using
                 Next
             Case "TRUNCATE TABLE" : Exec(Conn(), "DELETE FROM " & Translate(t.GetRange(2, t.Count - 2), f))
@@ -566,7 +579,7 @@ Partial Public Class Session
             Case "DROP INDEX"
                 Dim o = t.FindIndex(Function(x) x.U = "ON")
                 Exec(Conn(), "DROP INDEX " & If(t(2).U = "IF", "IF EXISTS ", "") & Q(NameAt(t, If(o > 0, o - 1, t.Count - 1), j)))
-            Case "CREATE FUNCTION", "ALTER FUNCTION", "CREATE TRIGGER", "ALTER TRIGGER"
+            Case "CREATE TRIGGER", "ALTER TRIGGER"
                 Throw New TsqlError(50000, t(0).U & " " & what & " is not supported by the SQL Server stand-in.")
             Case Else
                 Exec(Conn(), Translate(t, f))
@@ -593,7 +606,7 @@ Partial Public Class Session
     Private Sub CreateTable(t As List(Of Tok), f As Frame)
         Dim j As Integer, name = NameAt(t, 2, j)
         If j >= t.Count OrElse t(j).U <> "(" Then Throw New TsqlError(102, "Incorrect syntax near '" & name & "'.")
-        Dim defs As New List(Of String), pk As List(Of String) = Nothing, ident As String = Nothing, seed = 1L
+        Dim defs As New List(Of String), pk As List(Of String) = Nothing, ident As String = Nothing, seed = 1L, incr = 1L
         For Each it In SplitTop(t, j + 1, CloseParen(t, j))
             If it.Count = 0 Then Continue For
             Dim a = If(it(0).U = "CONSTRAINT", 2, 0)
@@ -606,7 +619,7 @@ Partial Public Class Session
                 defs.Add(Translate(StripOptions(it.GetRange(a, it.Count - a)), f))
             ElseIf u <> "INDEX" Then
                 Dim isId = False
-                defs.Add(ColDef(it, f, isId, seed, False))
+                defs.Add(ColDef(it, f, isId, seed, incr, False))
                 If isId Then ident = it(0).T
             End If
         Next
@@ -614,7 +627,9 @@ Partial Public Class Session
             defs.Add(If(ident Is Nothing, "PRIMARY KEY (", "UNIQUE (") & String.Join(", ", pk.Select(AddressOf Q)) & ")")
         End If
         Exec(Conn(), "CREATE " & If(name.StartsWith("#"), "TEMP ", "") & "TABLE " & Q(name) & " (" & String.Join(", ", defs) & ")")
-        If ident IsNot Nothing AndAlso seed <> 1 Then Exec(Conn(), "INSERT INTO sqlite_sequence(name, seq) VALUES (" & Lit(name) & ", " & (seed - 1) & ")")
+        If ident IsNot Nothing AndAlso seed <> incr Then Exec(Conn(), "INSERT INTO sqlite_sequence(name, seq) VALUES (" & Lit(name) & ", " & (seed - incr) & ")")
+        ' SQLite hands out the last value + 1; the trigger moves the new row on to the last value + increment.
+        If ident IsNot Nothing AndAlso incr <> 1 Then Exec(Conn(), "CREATE TRIGGER " & Q("tsql_identity_" & name) & " AFTER INSERT ON " & Q(name) & " BEGIN UPDATE " & Q(name) & " SET " & Q(ident) & " = NEW." & Q(ident) & " + " & (incr - 1) & " WHERE rowid = NEW.rowid; END")
     End Sub
 
     ''' <summary>Drops CLUSTERED/NONCLUSTERED, WITH (...) and ON [filegroup] from a constraint.</summary>
@@ -636,7 +651,7 @@ Partial Public Class Session
     End Function
 
     ''' <summary>One column definition in SQLite form; the T-SQL type is kept as the declared type.</summary>
-    Private Function ColDef(it As List(Of Tok), f As Frame, ByRef isId As Boolean, ByRef seed As Long, forAdd As Boolean) As String
+    Private Function ColDef(it As List(Of Tok), f As Frame, ByRef isId As Boolean, ByRef seed As Long, ByRef incr As Long, forAdd As Boolean) As String
         Dim i = 1, ty = "", notNull = False, hasDefault = False, extra As New StringBuilder, rest As New List(Of Tok)
         If i < it.Count AndAlso (it(i).K = "w"c OrElse it(i).K = "q"c) AndAlso it(i).U <> "AS" Then
             ty = it(i).T.ToUpperInvariant() : i += 1
@@ -653,6 +668,7 @@ Partial Public Class Session
                     isId = True : i += 1
                     If i < it.Count AndAlso it(i).U = "(" Then
                         If it(i + 1).K = "n"c Then seed = CLng(it(i + 1).T)
+                        If it(i + 2).U = "," AndAlso it(i + 3).K = "n"c Then incr = CLng(it(i + 3).T)
                         i = CloseParen(it, i) + 1
                     End If
                 Case "NOT"
@@ -689,7 +705,7 @@ Partial Public Class Session
                 For Each it In SplitTop(t, j + 1, t.Count)
                     If it.Count > 0 AndAlso it(0).U = "COLUMN" Then it.RemoveAt(0)
                     If it.Count = 0 OrElse {"CONSTRAINT", "PRIMARY", "UNIQUE", "FOREIGN", "CHECK", "DEFAULT", "INDEX"}.Contains(it(0).U) Then Continue For
-                    Exec(Conn(), "ALTER TABLE " & Q(name) & " ADD COLUMN " & ColDef(it, f, False, 0, True))
+                    Exec(Conn(), "ALTER TABLE " & Q(name) & " ADD COLUMN " & ColDef(it, f, False, 0, 0, True))
                 Next
             Case "DROP"
                 If j + 1 < t.Count AndAlso t(j + 1).U = "COLUMN" Then
@@ -745,7 +761,8 @@ Partial Public Class Session
                                 Exit While
                             End If
                         End While
-                        s = MapName(parts)
+                        s = If(parts.Count = 2 AndAlso j + 1 < t.Count AndAlso t(j + 1).U = "(", ScalarFunc(parts(1), t, j + 1, f), Nothing)
+                        If s Is Nothing Then s = MapName(parts) Else j = CloseParen(t, j + 1)
                         i = j
                     ElseIf x.K = "q"c Then
                         s = Q(x.T)
@@ -801,7 +818,7 @@ Partial Public Class Session
                                     s = If(u = "OBJECT_ID", "(SELECT object_id FROM sys_objects WHERE name = " & nm & If(k > i + 3 AndAlso t(k - 1).K = "s"c, " AND type = " & Lit(t(k - 1).T.Trim()), "") & ")", "(SELECT seq FROM sqlite_sequence WHERE name = " & nm & ")")
                                     i = k
                                 End If
-                            Case "SCOPE_IDENTITY" : If nx = "(" Then s = Lit(ScopeId) : i = CloseParen(t, i + 1)
+                            Case "SCOPE_IDENTITY" : If nx = "(" Then s = Lit(If(f Is Nothing, DBNull.Value, f.ScopeId)) : i = CloseParen(t, i + 1)
                             Case "DB_NAME" : If call0 Then s = Lit(Db) : i += 2
                             Case "SUSER_SNAME", "SUSER_NAME", "USER_NAME", "SYSTEM_USER", "CURRENT_USER"
                                 s = Lit(User)
@@ -822,6 +839,34 @@ Partial Public Class Session
         End While
         For Each l In limits : sb.Append(" LIMIT " & l.Value) : Next
         Return sb.ToString()
+    End Function
+
+    ''' <summary>dbo.name(args) at p of a scalar function whose body is one RETURN: its expression with the parameters replaced by the arguments, each cast to its declared type; Nothing when there is no such function.</summary>
+    Private Function ScalarFunc(name As String, t As List(Of Tok), p As Integer, f As Frame) As String
+        Dim pr As String = Nothing, body As String = Nothing
+        Using c = Cmd("SELECT params, body FROM tsql_procs WHERE type = 'FN' AND name = " & Lit(name), Nothing), r = c.ExecuteReader()
+            If r.Read() Then pr = r.GetString(0) : body = r.GetString(1)
+        End Using
+        If body Is Nothing Then Return Nothing
+        Dim b = Tokenize(body), st = b.FindIndex(Function(x) {"WITH", "AS", "BEGIN", "RETURN"}.Contains(x.U))
+        Dim l = Parser.Parse(body.Substring(b(b.FindIndex(Function(x) x.U = "BEGIN" OrElse x.U = "RETURN")).P))
+        If l.Count = 1 AndAlso l(0).Kind = "BLOCK" Then l = l(0).Body
+        If l.Count <> 1 OrElse l(0).Kind <> "RETURN" Then Throw New TsqlError(50000, "Function '" & name & "': only a body of one RETURN is supported by the SQL Server stand-in.")
+        Dim decl = Tokenize(pr), ps = SplitTop(decl, 0, decl.Count).Where(Function(x) x.Count > 0).ToList()
+        Dim args = SplitTop(t, p + 1, CloseParen(t, p)).Where(Function(x) x.Count > 0).ToList()
+        If args.Count <> ps.Count Then Throw New TsqlError(313, "An insufficient number of arguments were supplied for the procedure or function dbo." & name & ".")
+        Dim e As New List(Of Tok)
+        For Each x In l(0).Toks.Skip(1)
+            Dim a = If(x.K = "v"c, ps.FindIndex(Function(q) String.Equals(q(0).T, x.T, StringComparison.OrdinalIgnoreCase)), -1)
+            If a < 0 Then e.Add(x) Else e.AddRange(CastToks(args(a), ps(a).Skip(If(ps(a)(1).U = "AS", 2, 1)).TakeWhile(Function(y) y.U <> "=")))
+        Next
+        Return Translate(CastToks(e, b.Take(st)), f)
+    End Function
+
+    Private Shared Function CastToks(e As IEnumerable(Of Tok), ty As IEnumerable(Of Tok)) As List(Of Tok)
+        Dim l = Tokenize("CAST((")
+        l.AddRange(e) : l.AddRange(Tokenize(") AS")) : l.AddRange(ty) : l.AddRange(Tokenize(")"))
+        Return l
     End Function
 
     Private Function Prop(fn As String, p As String) As Object
@@ -851,7 +896,7 @@ Partial Public Class Session
     Private Function VarRef(v As String, f As Frame) As String
         Select Case v.ToUpperInvariant()
             Case "@@VERSION" : Return Lit("Microsoft SQL Server 2019 (RTM) - 15.0.2000.5 (stand-in on SQLite " & Conn().ServerVersion & ")")
-            Case "@@IDENTITY" : Return Lit(ScopeId)
+            Case "@@IDENTITY" : Return Lit(LastId)
             Case "@@ROWCOUNT" : Return RowCount.ToString()
             Case "@@TRANCOUNT" : Return TranCount.ToString()
             Case "@@SPID" : Return Spid.ToString()
