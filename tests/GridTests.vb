@@ -1,4 +1,4 @@
-' J23-J29: rehberler, veri gösterimleri, kod listeleri, grid görünümü, menüleri, verisi ve satırları, çok kelimeli filtre.
+' J23-J29: rehberler, veri gösterimleri, kod listeleri, grid görünümü, menüleri, verisi ve satırları, çok kelimeli filtre ve filtre satırı editörü.
 Imports System.Reflection
 Imports DevExpress.Data.Filtering
 Imports DevExpress.XtraEditors
@@ -612,6 +612,47 @@ Public Class GridTests
         Ad.OptionsFilter.AutoFilterCondition = AutoFilterCondition.Contains
         V.SetRowCellValue(GridControl.AutoFilterRowHandle, Ad, "ali veli")
         Assert.Equal({"C1"}, Kodlar(V))
+        Formu(V).Close()
+    End Sub
+
+    <Fact>
+    Public Sub J29_FiltreSatiriEditoru_YazilaniGecikmeyleSuzerVeriSatirinaYazar()
+        Dim Dt As DataTable = Cariler()
+        For i As Integer = 5 To 850 : Dt.Rows.Add("C" & i, "Kayıt " & i, i) : Next
+        Dim V As NFCustomGridControl.NFGridView = GridFormu(Dt, "Form_J29c", Gc:=New NFCustomGridControl)
+        V.EditValueChDelay = 200
+        V.OptionsView.ShowAutoFilterRow = True
+        V.Columns("AD").OptionsFilter.AutoFilterCondition = AutoFilterCondition.Like
+        V.FocusedRowHandle = GridControl.AutoFilterRowHandle
+        V.FocusedColumn = V.Columns("AD")
+        ' 850 x 3 >= 2500 hücre: yazınca açılan editörü NFGridView_ShownEditor bekletmeli yapar.
+        Cagir(V.GridControl, "OnKeyPress", New KeyPressEventArgs("a"c))
+        Dim Ed As BaseEdit = V.ActiveEditor
+        Assert.Equal(DevExpress.XtraEditors.Controls.EditValueChangedFiringMode.Buffered, Ed.Properties.EditValueChangedFiringMode)
+        Assert.Equal(200, Ed.Properties.EditValueChangedDelay)
+        Ed.Text = "ali veli"
+        Assert.Equal(850, V.RowCount)
+        Dim Son As Date = Date.Now.AddSeconds(5)
+        While V.RowCount = 850 AndAlso Date.Now < Son : Application.DoEvents() : End While
+        Assert.Equal({"C1", "C4"}, Kodlar(V))
+        Assert.Same(Ed, V.ActiveEditor)
+        ' Veri satırı: odaklı hücreye tıklamak editörü açar; Escape bırakır, Enter yazar.
+        V.FocusedRowHandle = 0
+        V.FocusedColumn = V.Columns("KOD")
+        Assert.Null(V.ActiveEditor)
+        Dim Degisen As Object = Nothing
+        AddHandler V.CellValueChanged, Sub(s, e) Degisen = e.Value
+        Dim P As Point = Nokta(V, 0)
+        Cagir(V.GridControl, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0))
+        Assert.Equal("C1", V.ActiveEditor.Text)
+        V.ActiveEditor.Text = "X"
+        Tus(V.ActiveEditor, Keys.Escape)
+        Assert.Null(V.ActiveEditor)
+        Cagir(V.GridControl, "OnKeyPress", New KeyPressEventArgs("Y"c))
+        Tus(V.ActiveEditor, Keys.Enter)
+        Assert.Null(V.ActiveEditor)
+        Assert.Equal({"Y", "C4"}, Kodlar(V))
+        Assert.Equal("Y", Degisen)
         Formu(V).Close()
     End Sub
 End Class

@@ -124,9 +124,28 @@ Namespace DevExpress.XtraEditors
                 If Text = _degerMetni Then OnEditValueChanged() Else Text = _degerMetni
             End Set
         End Property
+        ''' <summary>Default raises EditValueChanged at once; Buffered when typing pauses for EditValueChangedDelay ms.</summary>
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)
-            OnEditValueChanged()
+            If Properties.EditValueChangedFiringMode = DevExpress.XtraEditors.Controls.EditValueChangedFiringMode.Default Then
+                OnEditValueChanged()
+                Return
+            End If
+            If _bekleme Is Nothing Then
+                _bekleme = New Timer
+                AddHandler _bekleme.Tick, Sub()
+                                              _bekleme.Stop()
+                                              OnEditValueChanged()
+                                          End Sub
+            End If
+            _bekleme.Stop()
+            _bekleme.Interval = Math.Max(1, Properties.EditValueChangedDelay)
+            _bekleme.Start()
+        End Sub
+        Private _bekleme As Timer
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing AndAlso _bekleme IsNot Nothing Then _bekleme.Dispose()
+            MyBase.Dispose(disposing)
         End Sub
         Private Sub OnEditValueChanged()
             RaiseEvent EditValueChanged(Me, EventArgs.Empty)

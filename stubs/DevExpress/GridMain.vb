@@ -211,7 +211,9 @@ Namespace DevExpress.XtraGrid
 
         Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
             MyBase.OnKeyPress(e)
-            If _mainView IsNot Nothing Then _mainView.RaiseKeyPress(e)
+            If _mainView Is Nothing Then Return
+            _mainView.RaiseKeyPress(e)
+            If Not e.Handled Then _mainView.ProcessKey(e)
         End Sub
 
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)

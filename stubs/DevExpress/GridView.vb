@@ -297,6 +297,20 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Return New Rectangle(0, TopH + i * RowH, ViewRect.Width, RowH)
         End Function
 
+        ''' <summary>A displayed cell takes an editor in the auto-filter row, elsewhere when the view and the column allow editing (read-only by their ReadOnly).</summary>
+        Friend Overrides Function EditorBounds(ByVal rowHandle As Integer, ByVal column As GridColumn, ByRef [readOnly] As Boolean) As Rectangle
+            Dim rb As Rectangle = RowBounds(rowHandle)
+            If rb.IsEmpty Then Return Rectangle.Empty
+            If IsFilterRow(rowHandle) Then
+                If Not column.OptionsFilter.AllowAutoFilter Then Return Rectangle.Empty
+            ElseIf OptionsBehavior.Editable AndAlso column.OptionsColumn.AllowEdit Then
+                [readOnly] = OptionsBehavior.ReadOnly OrElse column.OptionsColumn.ReadOnly
+            Else
+                Return Rectangle.Empty
+            End If
+            Return ColumnBounds(column, rb.Y, rb.Height)
+        End Function
+
         Public Function CalcHitInfo(ByVal pt As Point) As GridHitInfo
             Dim hi As New GridHitInfo With {.HitPoint = pt}
             If _grid Is Nothing OrElse Not ViewRect.Contains(pt) Then Return hi
@@ -378,6 +392,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 c.SortOrder = nxt
                 EndUpdate()
             ElseIf hi.InRow Then
+                Dim onFocusedCell As Boolean = hi.InRowCell AndAlso hi.RowHandle = FocusedRowHandle AndAlso hi.Column Is FocusedColumn
                 If OptionsSelection.MultiSelect AndAlso (System.Windows.Forms.Control.ModifierKeys And Keys.Control) <> 0 AndAlso hi.RowHandle >= 0 Then
                     If IsRowSelected(hi.RowHandle) Then UnselectRow(hi.RowHandle) Else SelectRow(hi.RowHandle)
                 Else
@@ -385,6 +400,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 End If
                 FocusedRowHandle = hi.RowHandle
                 If hi.Column IsNot Nothing Then FocusedColumn = hi.Column
+                If onFocusedCell Then ShowEditor()
             End If
         End Sub
 

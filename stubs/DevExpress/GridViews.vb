@@ -211,6 +211,8 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
         Friend Overridable Sub ProcessKey(ByVal e As KeyEventArgs)
         End Sub
+        Friend Overridable Sub ProcessKey(ByVal e As KeyPressEventArgs)
+        End Sub
 
 #Region "Layout"
         Friend Overridable Function SaveLayoutCore() As XElement
@@ -309,6 +311,8 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private ReadOnly _unbound As New Dictionary(Of Object, Dictionary(Of GridColumn, Object))
         Private _topRow As Integer
         Private _focusKey As Object
+        Private _editor As DevExpress.XtraEditors.TextEdit
+        Private _editorModified As Boolean
 
         Public ReadOnly Property Columns As GridColumnCollection
 
@@ -455,7 +459,10 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
 
         Private Sub ChangeFocus(ByVal handle As Integer)
-            _focusKey = RowKey(handle)
+            Dim key As Object = RowKey(handle)
+            ' An open editor belongs to its record: it goes without writing when another record takes the focus here.
+            If _editor IsNot Nothing AndAlso key IsNot _focusKey Then HideEditor()
+            _focusKey = key
             If handle = _focused Then Return
             Dim old As Integer = _focused
             _focused = handle
@@ -574,6 +581,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                 Return _focused
             End Get
             Set(ByVal value As Integer)
+                If value <> _focused Then CloseEditor()
                 If value <> XtraGrid.GridControl.NewItemRowHandle AndAlso _newRow IsNot Nothing AndAlso _focused = XtraGrid.GridControl.NewItemRowHandle Then CommitNewRow()
                 If value >= 0 AndAlso value >= _rows.Count Then value = If(_rows.Count > 0, _rows.Count - 1, XtraGrid.GridControl.InvalidRowHandle)
                 ChangeFocus(value)
@@ -586,6 +594,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Get
             Set(ByVal value As GridColumn)
                 If value Is _focusedColumn Then Return
+                CloseEditor()
                 Dim old As GridColumn = _focusedColumn
                 _focusedColumn = value
                 RaiseEvent FocusedColumnChanged(Me, New FocusedColumnChangedEventArgs(old, value))
@@ -595,19 +604,72 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public ReadOnly Property ActiveEditor As DevExpress.XtraEditors.BaseEdit
             Get
-                Return Nothing
+                Return _editor
             End Get
         End Property
 
+        ''' <summary>Where the focused cell's editor goes, or empty when that cell takes none; GridView says.</summary>
+        Friend Overridable Function EditorBounds(ByVal rowHandle As Integer, ByVal column As GridColumn, ByRef [readOnly] As Boolean) As Rectangle
+            Return Rectangle.Empty
+        End Function
+
+        ''' <summary>Opens a TextEdit with the focused cell's value over the cell, then raises ShownEditor.</summary>
         Public Sub ShowEditor()
+            If _editor IsNot Nothing OrElse _focusedColumn Is Nothing OrElse _grid Is Nothing Then Return
+            MakeRowVisible(_focused)
+            Dim ro As Boolean
+            Dim b As Rectangle = EditorBounds(_focused, _focusedColumn, ro)
+            If b.IsEmpty Then Return
+            _editor = New DevExpress.XtraEditors.TextEdit With {.Bounds = b, .BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder}
+            _editor.EditValue = GetRowCellValue(_focused, _focusedColumn)
+            _editor.Properties.ReadOnly = ro
+            _editorModified = False
+            AddHandler _editor.TextChanged, Sub() _editorModified = True
+            AddHandler _editor.EditValueChanged, Sub(s, e)
+                                                     ' In the auto-filter row the value becomes the column's filter as the change fires.
+                                                     If s Is _editor AndAlso IsFilterRow(_focused) Then PostEditor()
+                                                 End Sub
+            AddHandler _editor.KeyDown, Sub(s, e)
+                                            If e.KeyCode = Keys.Enter Then CloseEditor() Else If e.KeyCode = Keys.Escape Then HideEditor() Else Return
+                                            e.Handled = True
+                                        End Sub
+            _grid.Controls.Add(_editor)
+            _editor.Focus()
+            _editor.SelectAll()
+            RaiseShownEditor()
         End Sub
+
+        ''' <summary>Closes the editor and drops a value not yet posted.</summary>
         Public Sub HideEditor()
+            Dim ed As DevExpress.XtraEditors.TextEdit = _editor
+            If ed Is Nothing Then Return
+            _editor = Nothing
+            Dim hadFocus As Boolean = ed.Focused
+            ed.Dispose()
+            If hadFocus AndAlso _grid IsNot Nothing Then _grid.Focus()
         End Sub
+
         Public Sub CloseEditor()
+            If PostEditor() Then HideEditor()
         End Sub
+
+        ''' <summary>Writes a changed editor value to its cell as SetRowCellValue does; the editor stays open.</summary>
         Public Function PostEditor() As Boolean
+            If _editor Is Nothing OrElse Not _editorModified Then Return True
+            _editorModified = False
+            SetRowCellValue(_focused, _focusedColumn, _editor.EditValue)
             Return True
         End Function
+
+        ''' <summary>Typing a character in the focused cell opens its editor with that character.</summary>
+        Friend Overrides Sub ProcessKey(ByVal e As KeyPressEventArgs)
+            If _editor IsNot Nothing OrElse Char.IsControl(e.KeyChar) Then Return
+            ShowEditor()
+            If _editor Is Nothing OrElse _editor.ReadOnly Then Return
+            _editor.Text = e.KeyChar
+            _editor.SelectionStart = _editor.TextLength
+            e.Handled = True
+        End Sub
 #End Region
 
 #Region "Cell values"
