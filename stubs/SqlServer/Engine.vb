@@ -454,9 +454,7 @@ Partial Public Class Session
     Private Function CallProc(name As String, names As List(Of String), vals As List(Of Object)) As Frame
         name = name.Split("."c).Last().Trim("["c, "]"c)
         Dim pr As String = Nothing, body As String = Nothing
-        Using c = Cmd("SELECT params, body FROM tsql_procs WHERE type = 'P' AND name = " & Lit(name), Nothing), r = c.ExecuteReader()
-            If r.Read() Then pr = r.GetString(0) : body = r.GetString(1)
-        End Using
+        Routine(name, "P", pr, body)
         If body Is Nothing Then Throw New TsqlError(2812, "Could not find stored procedure '" & name & "'.")
         Dim f As New Frame, decl = Tokenize(pr), idx = 0
         For Each p In SplitTop(decl, 0, decl.Count)
@@ -486,6 +484,13 @@ Partial Public Class Session
         End Try
         Return f
     End Function
+
+    ''' <summary>Parameters and body of the procedure or function of that type kept in tsql_procs; body stays Nothing when there is none.</summary>
+    Private Sub Routine(name As String, type As String, ByRef pr As String, ByRef body As String)
+        Using c = Cmd("SELECT params, body FROM tsql_procs WHERE type = " & Lit(type) & " AND name = " & Lit(name), Nothing), r = c.ExecuteReader()
+            If r.Read() Then pr = r.GetString(0) : body = r.GetString(1)
+        End Using
+    End Sub
 
     Private Sub UseDb(name As String)
         Dim n = Catalog.Find(name)
@@ -844,9 +849,7 @@ Partial Public Class Session
     ''' <summary>dbo.name(args) at p of a scalar function whose body is one RETURN: its expression with the parameters replaced by the arguments, each cast to its declared type; Nothing when there is no such function.</summary>
     Private Function ScalarFunc(name As String, t As List(Of Tok), p As Integer, f As Frame) As String
         Dim pr As String = Nothing, body As String = Nothing
-        Using c = Cmd("SELECT params, body FROM tsql_procs WHERE type = 'FN' AND name = " & Lit(name), Nothing), r = c.ExecuteReader()
-            If r.Read() Then pr = r.GetString(0) : body = r.GetString(1)
-        End Using
+        Routine(name, "FN", pr, body)
         If body Is Nothing Then Return Nothing
         Dim b = Tokenize(body), st = b.FindIndex(Function(x) {"WITH", "AS", "BEGIN", "RETURN"}.Contains(x.U))
         Dim l = Parser.Parse(body.Substring(b(b.FindIndex(Function(x) x.U = "BEGIN" OrElse x.U = "RETURN")).P))
