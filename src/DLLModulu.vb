@@ -400,6 +400,7 @@ Public Module DLLModulu
                     Dim RaporAsm As Reflection.Assembly = Yukle(DllYolu)
 
                     If RaporAsm Is Nothing Then
+                        If HataFirlat = True Then CursorGosterDefault()
                         Return ListRapor
                     End If
 
@@ -702,6 +703,7 @@ Public Module DLLModulu
                 End If
             Catch ex As Exception
                 If HataFirlat = True Then
+                    CursorGosterDefault()
                     NfBox("Beklenmeyen bir hata oluştu !", DllYolu & vbNewLine & HataMesajiVer(ex))
                 End If
 
@@ -795,6 +797,8 @@ Public Module DLLModulu
                         End Try
 
                         If AcilisKontrol = False Then
+                            If HataFirlat = True Then CursorGosterDefault()
+                            If TypeOf RaporInstance Is IDisposable Then CType(RaporInstance, IDisposable).Dispose()
                             RaporAsm = Nothing
                             SinifTipi = Nothing
                             RaporInstance = Nothing

@@ -118,7 +118,7 @@ Public Module DevExpressFonksiyonlari
     Public Sub DxTreeCopy(ByVal sender As Object, ByVal e As KeyEventArgs)
         If TypeOf sender Is DevExpress.XtraTreeList.TreeList AndAlso e.Control AndAlso e.KeyCode = Keys.C Then
             Dim Tree As DevExpress.XtraTreeList.TreeList = CType(sender, DevExpress.XtraTreeList.TreeList)
-            Clipboard.SetText(CStr(Tree.FocusedNode(Tree.FocusedColumn.VisibleIndex)))
+            Clipboard.SetText(CStr(Tree.FocusedNode(Tree.FocusedColumn)))
             e.Handled = True
         End If
     End Sub
@@ -197,9 +197,11 @@ Public Module DevExpressFonksiyonlari
         Public Property DataSource() As DataTable
             Get
                 ' Returns Nothing when the view or its control is missing. The bound source must
-                ' be a DataTable, or Nothing, to be read here.
+                ' be a DataTable, a DataView (as DataSourceYukle binds; its table is returned) or
+                ' Nothing, to be read here.
                 If Grid Is Nothing Then Return Nothing
                 If Grid.GridControl Is Nothing Then Return Nothing
+                If TypeOf Grid.GridControl.DataSource Is DataView Then Return CType(Grid.GridControl.DataSource, DataView).Table
 
                 Return Grid.GridControl.DataSource
             End Get
@@ -228,7 +230,7 @@ Public Module DevExpressFonksiyonlari
 #Region "DataSourceSutunlu"
         Public Property DataSourceSutunlu() As DataTable
             Get
-                Return Grid.GridControl.DataSource
+                Return DataSource
             End Get
             Set(ByVal value As DataTable)
                 Dim Dt As New DataTable
@@ -689,7 +691,7 @@ Public Module DevExpressFonksiyonlari
             ' matching row is deleted, not just the first.
             For R As Integer = Dgv.DataRowCount - 1 To 0 Step -1
                 If Deger.GetType Is GetType(String) Then
-                    If CStr(Deger).Equals(CStr(Dgv.GetRowCellValue(R, Column)), StringComparison.CurrentCultureIgnoreCase) Then
+                    If CStr(Deger).Equals(Convert.ToString(Dgv.GetRowCellValue(R, Column)), StringComparison.CurrentCultureIgnoreCase) Then
                         Dgv.DeleteRow(R)
                         Durum = True
                     End If
@@ -925,6 +927,7 @@ Public Module DevExpressFonksiyonlari
                              Sub()
                                  Dim Frm As New Form_GridAyar(Grid)
                                  Frm.ShowDialog()
+                                 Frm.Dispose()
                              End Sub)
         End Function
 
@@ -943,6 +946,7 @@ Public Module DevExpressFonksiyonlari
                                  Dim Frm As New Form_GridSutunAyar(Me.Grid)
                                  Frm.FocusedCol = Curs
                                  Frm.ShowDialog()
+                                 Frm.Dispose()
                              End Sub)
         End Function
 
@@ -1006,11 +1010,11 @@ Public Module DevExpressFonksiyonlari
         ''' <summary>
         ''' Unlike SatirFocus, this does not stop at a match: the last matching row gets focus.
         ''' Nothing changes when no row matches. The comparison is the late-bound = against a
-        ''' String.
+        ''' String; empty (Nothing or DBNull) cells are skipped.
         ''' </summary>
         Public Shared Sub Focuslan(ByVal Grid As GridView, ByVal Deger As String, ByVal Column As GridColumn)
             For I As Integer = 0 To Grid.RowCount - 1
-                If Grid.GetRowCellValue(I, Column) Is Nothing Then Continue For
+                If Grid.GetRowCellValue(I, Column) Is Nothing OrElse IsDBNull(Grid.GetRowCellValue(I, Column)) Then Continue For
                 If Grid.GetRowCellValue(I, Column) = Deger Then
                     Grid.FocusedRowHandle = I
                 End If
@@ -2132,6 +2136,7 @@ Public Module DevExpressFonksiyonlari
                              Sub()
                                  Dim Frm As New Form_GridAyar(Pivot)
                                  Frm.ShowDialog()
+                                 Frm.Dispose()
                              End Sub)
         End Function
 
@@ -2148,6 +2153,7 @@ Public Module DevExpressFonksiyonlari
                                  Dim Frm As New Form_GridSutunAyar(Pivot)
                                  Frm.FocusedCol = Curs
                                  Frm.ShowDialog()
+                                 Frm.Dispose()
                              End Sub)
         End Function
 

@@ -138,31 +138,25 @@ Partial Public Module Genel
                 Dim uncompressedData As Byte()
                 Dim dArentPath As String
 
-                If ZipStream.Read(lenBytes, 0, 4) < 4 Then Return False
+                If TamOku(ZipStream, lenBytes, 4) < 4 Then Return False
 
                 length = BitConverter.ToInt32(lenBytes, 0)
 
                 ReDim lenBytes(1)
 
                 For i As Integer = 0 To length - 1
-                    ZipStream.Read(lenBytes, 0, 2)
+                    TamOku(ZipStream, lenBytes, 2)
                     sb.Append(BitConverter.ToChar(lenBytes, 0))
                 Next
 
                 filename = sb.ToString()
 
                 ReDim lenBytes(3)
-                ZipStream.Read(lenBytes, 0, 4)
+                TamOku(ZipStream, lenBytes, 4)
                 length = BitConverter.ToInt32(lenBytes, 0)
 
                 ReDim uncompressedData(length - 1)
-
-                Dim okunan As Integer = 0
-                Do While okunan < uncompressedData.Length
-                    Dim adet As Integer = ZipStream.Read(uncompressedData, okunan, uncompressedData.Length - okunan)
-                    If adet = 0 Then Exit Do
-                    okunan += adet
-                Loop
+                TamOku(ZipStream, uncompressedData, length)
 
                 ' An empty target means the current directory. The trailing separator keeps
                 ' "C:\Out" from matching "C:\Output\...".
@@ -187,6 +181,20 @@ Partial Public Module Genel
                 End Using
 
                 Return True
+            End Function
+
+            ''' <summary>
+            ''' Reads until Adet bytes are in or the stream ends, since the decompressing stream may
+            ''' return fewer bytes than asked at its buffer boundaries. Returns the count read.
+            ''' </summary>
+            Private Shared Function TamOku(ByVal ZipStream As IO.Compression.GZipStream, ByVal Tampon As Byte(), ByVal Adet As Integer) As Integer
+                Dim okunan As Integer = 0
+                Do While okunan < Adet
+                    Dim Gelen As Integer = ZipStream.Read(Tampon, okunan, Adet - okunan)
+                    If Gelen = 0 Then Exit Do
+                    okunan += Gelen
+                Loop
+                Return okunan
             End Function
 
             Public Shared Function Dosya(ByVal DosyaYolu As String, ByVal Tip As TipEnum) As Exception

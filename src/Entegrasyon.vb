@@ -401,8 +401,12 @@ Public Class Entegrasyon
                     Genel.NetLog.Hata(New Exception("Netsis Session bilgileri alınırken bir hata oluştu !", ex))
                 End Try
 
-                ' If the query fails, the session is not recorded.
-                If Tablolar Is Nothing Then Exit Sub
+                ' If the query fails, the session is not recorded; a connection made here is
+                ' closed first, since the Finally below is not reached.
+                If Tablolar Is Nothing Then
+                    If BaglantiAcildi = True Then Baglanti.Dispose()
+                    Exit Sub
+                End If
 
                 ' Only "E" maps to 'E'. Any other value, or a missing branch row, maps to 'H'.
                 SessionBilgileri.Add("'" & IIf(Sql.NULA(Tablolar(0), 0, "MERKEZMI") = "E", "E", "H") & "'")

@@ -119,7 +119,8 @@ Public Class Form_HataGoster
     End Sub
     ''' <summary>
     ''' Recursion ends on Nothing. Inner levels are called with True so each one adds its own
-    ''' message before its children.
+    ''' message before its children. An ordinary exception adds nothing of its own here: its message
+    ''' and inner chain are already shown by IEGoster.
     ''' </summary>
     Private Sub LoaderExGoster(Node As DevExpress.XtraTreeList.Nodes.TreeListNode, Ex As Exception, Optional ExMesYaz As Boolean = False)
         If Ex Is Nothing Then Exit Sub
@@ -134,9 +135,7 @@ Public Class Form_HataGoster
                 _Nd.SetValue(0, _Ex.Message)
                 LoaderExGoster(_Nd, _Ex.InnerException, True)
             Next
-        Else
-            _Nd = Node.Nodes.Add(Ex.Message)
-            _Nd.SetValue(0, Ex.Message)
+        ElseIf ExMesYaz Then
             LoaderExGoster(_Nd, Ex.InnerException, True)
         End If
     End Sub
@@ -195,7 +194,7 @@ Public Class Form_HataGoster
             DialogResult = Windows.Forms.DialogResult.OK
             Close()
         ElseIf Buton Is WUP.Butonlar(TorriFenUIButtonPanel.EButonlar.Yedek1) Then 'Mesaj Kopyala
-            Clipboard.SetText(TXT_MESAJ.Text)
+            If Not String.IsNullOrEmpty(TXT_MESAJ.Text) Then Clipboard.SetText(TXT_MESAJ.Text)
         ElseIf Buton Is WUP.Butonlar(TorriFenUIButtonPanel.EButonlar.Yedek2) Then 'Mail Gonder
             Try
                 Dim Konu As String = Ayarlar.ProgramAdi & " - Hata İletisi"

@@ -42,7 +42,7 @@ Partial Class Form_NfBox
         Me.LBL_MESAJ.Appearance.Options.UseFont = True
         Me.LBL_MESAJ.Appearance.Options.UseTextOptions = True
         Me.LBL_MESAJ.Appearance.TextOptions.VAlignment = DevExpress.Utils.VertAlignment.Top
-        Me.LBL_MESAJ.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.NoWrap
+        Me.LBL_MESAJ.Appearance.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap
         Me.LBL_MESAJ.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.None
         Me.LBL_MESAJ.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
         Me.LBL_MESAJ.Dock = System.Windows.Forms.DockStyle.Fill

@@ -98,7 +98,9 @@ Public Class Form_NfBox
 
             LBL_BASLIK.Font = New Font(LBL_BASLIK.Font.Name, CInt(10 * scaleOrani), LBL_BASLIK.Font.Style)
             LBL_BASLIK.Padding = New Padding(LBL_BASLIK.Padding.Left * IIf(scaleOrani > 3, 3, scaleOrani), LBL_BASLIK.Padding.Top, LBL_BASLIK.Padding.Right, LBL_BASLIK.Padding.Bottom)
-            LBL_BASLIK.Height = LBL_BASLIK.CreateGraphics.MeasureString(LBL_BASLIK.Text, LBL_BASLIK.Font).Height
+            Using g As Graphics = LBL_BASLIK.CreateGraphics
+                LBL_BASLIK.Height = g.MeasureString(LBL_BASLIK.Text, LBL_BASLIK.Font).Height
+            End Using
 
             LBL_MESAJ.Font = New Font(LBL_MESAJ.Font.Name, CInt(8 * scaleOrani), LBL_MESAJ.Font.Style)
             LBL_MESAJ.Padding = New Padding(LBL_MESAJ.Padding.Left * IIf(scaleOrani > 3, 3, scaleOrani), LBL_MESAJ.Padding.Top, LBL_MESAJ.Padding.Right, LBL_MESAJ.Padding.Bottom)
@@ -311,6 +313,7 @@ Public Class Form_NfBox
             ' The message is measured wrapped at the label's inner width. The total is title plus
             ' message plus button panel, line and this control's own padding.
             yukseklik += g.MeasureString(LBL_MESAJ.Text, LBL_MESAJ.Font, (LBL_MESAJ.Width - (LBL_MESAJ.Padding.Left + LBL_MESAJ.Padding.Right))).Height + LBL_MESAJ.Padding.Top + LBL_MESAJ.Padding.Bottom
+            g.Dispose()
 
             yukseklik += WUP.Height + LBL_CIZGI.Height + Me.Padding.Top + Me.Padding.Bottom
 

@@ -28,8 +28,9 @@ Public Class Form_NfBoxDetay
             Clipboard.SetText(TXT_MESAJ.Text)
         ElseIf e.Button Is WUP.Buttons(1) Then
             Try
-                ' If starting the mail client fails, the error is ignored.
-                Process.Start("mailto:" & AyarlarModulu.Ayarlar.NFDestekMail & "?subject=" & AyarlarModulu.Ayarlar.ProgramAdi & " - Hata İletisi&body=" & TXT_MESAJ.Text.Replace("'", "'''").Replace(vbCrLf, "%0A"))
+                ' If starting the mail client fails, the error is ignored. Subject and body are
+                ' URL-encoded as in Form_HataGoster, with spaces put back.
+                Process.Start("mailto:" & AyarlarModulu.Ayarlar.NFDestekMail & "?subject=" & Net.WebUtility.UrlEncode(AyarlarModulu.Ayarlar.ProgramAdi & " - Hata İletisi").Replace("+", " ") & "&body=" & Net.WebUtility.UrlEncode(Replace(TXT_MESAJ.Text, vbCrLf, vbLf)).Replace("+", " "))
             Catch ex As Exception
             End Try
         Else

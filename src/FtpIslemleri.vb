@@ -91,12 +91,13 @@ Public Class FtpIslemleri
     End Sub
 
     ''' <summary>
-    ''' Does nothing while the timer is running, so within a batch the start time stays that of the
-    ''' first file. Each real start reports a speed of 0 at once.
+    ''' Does nothing while the timer is running, so within a batch the start time and byte count
+    ''' stay those of the first file. Each real start resets both and reports a speed of 0 at once.
     ''' </summary>
     Private Sub IndirmeTimerBaslat()
         If TimerIndirmeHizOlcer.Enabled = False Then
             IndirmeBaslangic = Date.Now
+            IndirilenDosyaBoyutu = 0
             TimerIndirmeHizOlcer.Enabled = True
             RaiseEvent IndirmeHiz(0)
         End If
@@ -105,6 +106,7 @@ Public Class FtpIslemleri
     Private Sub YuklemeTimerBaslat()
         If TimerYuklemeHizOlcer.Enabled = False Then
             YuklemeBaslangic = Date.Now
+            YuklenenDosyaBoyutu = 0
             TimerYuklemeHizOlcer.Enabled = True
             RaiseEvent YuklemeHiz(0)
         End If
@@ -390,12 +392,13 @@ Public Class FtpIslemleri
             prequest.UseBinary = True
             prequest.KeepAlive = False
             If AnonimBaglanti = False Then prequest.Credentials = New NetworkCredential(KullaniciAdi, Parola)
-            Dim reader As New StreamReader(prequest.GetResponse().GetResponseStream(), Encoding.Default)
-            '08-24-17  09:54AM                 1870644 7.dat
-            '08-24-17  02:34PM                       21 Data
-            Dim line() As String = reader.ReadToEnd.ToString.Split(vbNewLine)
-            reader.Close()
-            reader.Dispose()
+            Dim line() As String
+            Using reader As New StreamReader(prequest.GetResponse().GetResponseStream(), Encoding.Default)
+                '08-24-17  09:54AM                 1870644 7.dat
+                '08-24-17  02:34PM                       21 Data
+                line = reader.ReadToEnd.ToString.Split(vbNewLine)
+                reader.Close()
+            End Using
             prequest.Abort()
             prequest = Nothing
             ' The last element, the text after the final line break, is never parsed. When the
@@ -643,7 +646,9 @@ Public Class FtpIslemleri
 
             Dim byteStream As Stream = prequest.GetRequestStream()
 
-            Dim fstream As FileStream = New FileStream(Dosyab.Yolu, FileMode.Open)
+            ' Opened for reading only, so a read-only file or one another program reads can be
+            ' sent; Using closes it when the transfer fails.
+            Using fstream As FileStream = New FileStream(Dosyab.Yolu, FileMode.Open, FileAccess.Read)
             Dim long_read As Integer = 0
             ' As with downloads, the buffer holds YuklemeHizi + 1 bytes.
             Dim buffer(YuklemeHizi) As Byte
@@ -671,7 +676,7 @@ Public Class FtpIslemleri
             Loop While long_read <> 0
             fstream.Flush()
             fstream.Close()
-            fstream.Dispose()
+            End Using
             byteStream.Close()
             byteStream.Dispose()
             prequest.Abort()
@@ -812,7 +817,7 @@ Public Class FtpIslemleri
     Public Sub DosyalariIndir()
         ' Resets the byte counter so the speed covers this batch only. The timer is started before
         ' the loop, so each DosyaIndir leaves it running and does not add files back to the list.
-        ' Otherwise IndirilenDosyaBoyutu is reset only by Temizle.
+        ' A single DosyaIndir resets IndirilenDosyaBoyutu when it starts the timer.
         IndirilenDosyaBoyutu = 0
         BirdenFazlaIndirme = True
         IndirmeTimerBaslat()

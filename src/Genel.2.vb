@@ -122,6 +122,7 @@ Partial Public Module Genel
 		InvokeYap(If(Owner Is Nothing, AnaForm, Owner), Sub()
 															Dim frmNfBox As New Form_NfBox(Owner, Mesaj, Tur, Tip)
 															Donen = Form_NfBox.SonucVer(frmNfBox.ShowDialog(Owner))
+															frmNfBox.Dispose()
 														End Sub)
 		' Donen is set only inside the delegate. If the delegate has not run by the time
 		' InvokeYap returns, this is Sonuc's default value.
@@ -135,6 +136,7 @@ Partial Public Module Genel
 		InvokeYap(If(Owner Is Nothing, AnaForm, Owner), Sub()
 															Dim frmNfBox As New Form_NfBox(Owner, Mesaj, Detay)
 															frmNfBox.ShowDialog(Owner)
+															frmNfBox.Dispose()
 														End Sub)
 		Return Form_NfBox.Sonuc.Tamam
 	End Function
@@ -209,7 +211,9 @@ Partial Public Module Genel
 								  CursorGosterDefault(True)
 							  End Sub
 
-		Return frm.ShowDialog
+		Rehber = frm.ShowDialog
+		' A form made here is disposed; one the caller passed stays the caller's.
+		If RehberForm Is Nothing Then frm.Dispose()
 	End Function
 	''' <summary>
 	''' Builds the picker without showing it, so a caller can adjust it and pass it back as
@@ -521,6 +525,7 @@ Partial Public Module Genel
 
 		frm.Controls.Add(Grid)
 		frm.ShowDialog()
+		frm.Dispose()
 
 	End Sub
 
@@ -590,6 +595,7 @@ Partial Public Module Genel
 		frm.Controls.Add(Panel)
 
 		frm.ShowDialog()
+		frm.Dispose()
 	End Sub
 	''' <summary>
 	''' The parameter shadows the Cursor type, so Cursor.Current here is the shared property

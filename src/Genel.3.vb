@@ -131,9 +131,10 @@ Partial Public Module Genel
     ''' Under UAC, administrator membership is reported only for an elevated process.
     ''' </summary>
     Public Function AppRoleKontrol(ByVal Role As System.Security.Principal.WindowsBuiltInRole) As Boolean
-        Dim WindowsIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
-        Dim WindowsPrincipal As System.Security.Principal.WindowsPrincipal = New System.Security.Principal.WindowsPrincipal(WindowsIdentity)
-        Return WindowsPrincipal.IsInRole(Role)
+        Using WindowsIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
+            Dim WindowsPrincipal As System.Security.Principal.WindowsPrincipal = New System.Security.Principal.WindowsPrincipal(WindowsIdentity)
+            Return WindowsPrincipal.IsInRole(Role)
+        End Using
     End Function
 
     ''' <summary>
@@ -195,9 +196,10 @@ Partial Public Module Genel
         Dim timer As New Timer With {.Interval = Sure}
 
         AddHandler timer.Tick, Sub(sender As Object, e As EventArgs)
-                                   ' The timer is disabled before Method is called, so it runs
-                                   ' once even if Method is slow or pumps messages.
+                                   ' The timer is disabled and disposed before Method is called,
+                                   ' so it runs once even if Method is slow or pumps messages.
                                    timer.Enabled = False
+                                   timer.Dispose()
 
                                    Method.Invoke()
                                End Sub

@@ -171,6 +171,7 @@ Partial Public Module Genel
             KullaniciAdi = _KullaniciAdi
             Parola = _Parola
             Port = _Port
+            If Not String.IsNullOrEmpty(_DosyaEki) Then EkListesi.Add(_DosyaEki)
         End Sub
 
         Public Sub Gonder()
@@ -277,7 +278,7 @@ Partial Public Module Genel
             Dim SmtpGonder As New SmtpClient()
             SmtpGonder.Host = MailSunucu
             SmtpGonder.Port = Port
-            SmtpGonder.EnableSsl = True
+            SmtpGonder.EnableSsl = EnableSSL
             If String.IsNullOrEmpty(Domain) Then
                 SmtpGonder.Credentials = New NetworkCredential(KullaniciAdi, Parola)
             Else
@@ -384,6 +385,7 @@ Partial Public Module Genel
                 If iconPathValue.Length < 5 Then
                     iconPathValue = "shell32.dll,0"
                 End If
+                If Not iconPathValue.Contains(",") Then iconPathValue &= ",0"
             Catch ex As Exception
             End Try
             Return CType(getIconFromEx(iconPathValue.Split(","c)(0).Trim(" "c).Trim(Char.ConvertFromUtf32(&H22)), CInt(iconPathValue.Split(","c)(1).Trim(" "c))), Icon)

@@ -400,12 +400,13 @@ Partial Public Module Genel
 
         Function ToXML(Yol As String) As Boolean
             Try
-                ' An existing file at this path is replaced.
+                ' ToXMLStr returns an empty string instead of throwing, so a failed serialization
+                ' returns False here before the file is touched. Otherwise an existing file at this
+                ' path is replaced.
+                Dim Xml As String = ToXMLStr()
+                If String.IsNullOrEmpty(Xml) Then Return False
                 Dim IO As New StreamWriter(Yol)
-                ' A failed serialization does not reach this Catch, because ToXMLStr returns an
-                ' empty string instead of throwing, so an empty file is written and True is still
-                ' returned.
-                IO.Write(ToXMLStr())
+                IO.Write(Xml)
                 IO.Flush()
                 IO.Close()
                 IO.Dispose()

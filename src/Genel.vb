@@ -157,7 +157,8 @@ Partial Public Module Genel
             HesaplananTarih = DateAdd(DateInterval.Second, -SaatiSureyeCevir(KarakterAl(Sure, 8, KarakterAlSil.Sondan), SureCevirIslemEnum.Saniye), DateAdd(DateInterval.Day, -CInt(Sure.Split(":")(0)), Date.Now.Date).Date)
         Else
             'saat olarak şimdiki tarih ekle
-            HesaplananTarih = CDate(Date.Now.Date & " " & Sure)
+            ' A "mm:ss" text, as SureyiSaateCevir gives under one hour, is read as minutes and seconds.
+            HesaplananTarih = CDate(Date.Now.Date & " " & If(Sure.Split(":"c).Length = 2, "00:" & Sure, Sure))
         End If
 
         'hedef tarihten şimdiki zaman küçükmüyse
@@ -199,16 +200,15 @@ Partial Public Module Genel
             ' in [0, 1) and never reaches 1.
             Dim Oran As Double = (BitConverter.ToUInt64(Bayt, 0) >> 11) / 9007199254740992.0
 
-            ' A letter is taken first and whenever the last two characters are digits, otherwise a
-            ' digit, so the text runs letter, digit, digit, e.g. "Q47T2" for length 5. Letters
-            ' range only from O to Z (Int of a value in (79, 90]) and digits only from 1 to 9; Boy
-            ' of 0 or less gives an empty string.
-            If String.IsNullOrEmpty(Sifre_Uret) OrElse IsNumeric(Right(Sifre_Uret, 2)) Then
+            ' Each character is drawn alike from the 36 of A to Z and 0 to 9, so letters and digits
+            ' come in no fixed order; Boy of 0 or less gives an empty string.
+            Dim Sira As Integer = Int(36 * Oran)
+            If Sira < 26 Then
                 'harf sec
-                Sifre_Uret = Sifre_Uret & Chr(Int(((-11) * Oran) + 90))
+                Sifre_Uret = Sifre_Uret & Chr(65 + Sira)
             Else
                 'rakam sec
-                Sifre_Uret = Sifre_Uret & Chr(Int(((9) * Oran) + 49))
+                Sifre_Uret = Sifre_Uret & Chr(48 + Sira - 26)
             End If
         Next
     End Function
@@ -485,9 +485,9 @@ Partial Public Module Genel
         If Deger = Nothing Then Return Nothing
         If Basamakla Then
             If BirimGetir Then
-                ' This branch always appends "TL", not Birim. N2 groups by the current culture, so
-                ' 1234567.891 gives "1.234.567,89 TL" under tr-TR.
-                Return String.Format("{0:N2} {1}", Math.Round(CDbl(Deger), 2), "TL")
+                ' N2 groups by the current culture, so 1234567.891 with Birim "TL" gives
+                ' "1.234.567,89 TL" under tr-TR.
+                Return String.Format("{0:N2} {1}", Math.Round(CDbl(Deger), 2), Birim)
             Else
                 Return String.Format("{0:N2}", Math.Round(CDbl(Deger), 2))
             End If

@@ -56,6 +56,7 @@ Public Class ImageIslem
         Dim myEncoderParameters As New System.Drawing.Imaging.EncoderParameters(1)
         myEncoderParameters.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 100L)
         YeniResim.Save(ms, GetEncoderInfo("image/jpeg"), myEncoderParameters)
+        YeniResim.Dispose()
         Dim Donen As Byte() = ms.ToArray
         ms.Close()
         ms.Dispose()
@@ -96,7 +97,9 @@ Public Class ImageIslem
         ms.Write(Img, 0, Img.Length)
         ' GDI+ needs a stream-backed image's stream to stay open, so a new Bitmap copy is made
         ' before the stream is closed.
-        Dim YeniResim As New Bitmap(Bitmap.FromStream(ms))
+        Dim Gecici As Image = Bitmap.FromStream(ms)
+        Dim YeniResim As New Bitmap(Gecici)
+        Gecici.Dispose()
         ms.Close()
         ms.Dispose()
         ms = Nothing

@@ -301,6 +301,7 @@ Public Module ModulGrafikIslemleri
                         Chart.ExportToXls(Dosya.FileName)
                 End Select
             End If
+            Dosya.Dispose()
         End Sub
     End Class
 

@@ -31,7 +31,8 @@ Public Class NFScript
         ImportListe.Add(GetType(NFScript).Namespace)
     End Sub
     Public Sub AddImport(ByVal ClassName As String)
-        ImportListe.Add(ClassName)
+        ' A namespace already in the list is not added again; a repeated Imports line does not compile.
+        If Not ImportListe.Contains(ClassName) Then ImportListe.Add(ClassName)
     End Sub
     Public Sub AddReference(AsmName As String)
         If Not AsmVarMi(AsmName) Then

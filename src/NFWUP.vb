@@ -265,7 +265,7 @@ Partial Public Class NFWUP
     ''' Standard names are reserved for the ekle_ methods, and custom names must also be unique.
     ''' </summary>
     Public Function ekle_Diger(adi As String, caption As String, image As DevExpress.Utils.Svg.SvgImage, Optional handler As Action = Nothing) As clsButon
-        If {butonAdi.yeniKayit, butonAdi.kaydet, butonAdi.sil, butonAdi.yenile, butonAdi.klavye, butonAdi.kayitYapan, butonAdi.yazdir, butonAdi.tamam, butonAdi.cikis}.Contains(adi) Then Throw New Exception("Varsayılan buton adlarını kullanamazsınız !")
+        If {butonAdi.yeniKayit, butonAdi.kaydet, butonAdi.sil, butonAdi.yenile, butonAdi.klavye, butonAdi.kayitYapan, butonAdi.yazdir, butonAdi.tamam, butonAdi.cikis}.Any(Function(s) Genel.StrEqual(adi, s, StringComparison.CurrentCultureIgnoreCase)) Then Throw New Exception("Varsayılan buton adlarını kullanamazsınız !")
         If butonVarMi(adi) Then Throw New Exception(adi & " adlı buton zaten var !")
         Dim rtn As New clsButon(Me, handler) With {
             .adi = adi,
@@ -391,6 +391,7 @@ Partial Public Class NFWUP
 
     Private Sub TorriFenUIButtonPanel_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         RemoveHandler NFEvents.TemaAyarla, AddressOf TemaAyarla
+        If grap IsNot Nothing Then grap.Dispose()
     End Sub
 
     Private Sub Ekle_UstCizgi()
@@ -445,13 +446,15 @@ Partial Public Class NFWUP
         <System.ComponentModel.DefaultValue(1500)>
         Public Property IslemBasariliSure As Integer = 1500
 
+        ' Kept in its own field: the label's Visible reads False while the panel is not shown.
+        Private _UstCizgiGoster As Boolean = True
         <System.ComponentModel.DefaultValue(True)>
         Public Property UstCizgiGoster As Boolean
             Get
-                ' No separate field holds this value. It lives in the label's Visible property.
-                Return Nesne.UstCizgi.Visible
+                Return _UstCizgiGoster
             End Get
             Set(ByVal value As Boolean)
+                _UstCizgiGoster = value
                 Nesne.UstCizgi.Visible = value
                 Nesne.Yenile()
             End Set
@@ -813,6 +816,7 @@ Partial Public Class NFWUP
         '-- Referans alınan Host nesnesindeki tetikleyicilerden ayrılıyor.
         If Host IsNot Nothing Then
             RemoveHandler Host.LoadComplete, AddressOf DesignerHostLoaded
+            RemoveHandler Host.TransactionClosed, AddressOf YuklemeTamamlandi
             Host = Nothing
         End If
         '-- Designer'de elimizdeki nesneyi temizliyoruz.

@@ -24,6 +24,11 @@ Partial Public Module Genel
 
         Private Shared _Dt As DataTable = Nothing
         ''' <summary>
+        ''' Serialises what LogEkle does on the callers' threads: row adds with no UIContext and the
+        ''' text file writes, with the settings they read.
+        ''' </summary>
+        Private Shared ReadOnly LogKilit As New Object
+        ''' <summary>
         ''' Created on first use. The column order must match the argument order of Dt.Rows.Add in
         ''' LogEkle.
         ''' </summary>
@@ -61,37 +66,41 @@ Partial Public Module Genel
                                    If AcikMi() = True OrElse SurekliLog = True Then Dt.Rows.Add(Tip, Zaman, Mesaj, Ex, Sure, Stack, sqlParam)
                                End Sub, Nothing)
             Else
-                If AcikMi() = True OrElse SurekliLog = True Then Dt.Rows.Add(Tip, Zaman, Mesaj, Ex, Sure, Stack, sqlParam)
+                SyncLock LogKilit
+                    If AcikMi() = True OrElse SurekliLog = True Then Dt.Rows.Add(Tip, Zaman, Mesaj, Ex, Sure, Stack, sqlParam)
+                End SyncLock
             End If
 
             '→ Log'u notepad'e yazdır.
-            If NotepadYaz = True Then
-                Dim LogYazi As String = String.Empty
-                LogYazi &= "Log Tipi: " & LogTipiAciklama(Tip) & vbCrLf
-                ' Day.month.year with a 24-hour clock. Sure is appended in parentheses only when
-                ' non-empty, e.g. " (1,235 ms.)".
-                LogYazi &= "Zaman: " & $"{Zaman:dd.MM.yyyy HH:mm:ss}"
-                If String.IsNullOrEmpty(Sure) = False Then LogYazi &= " (" & Sure & ")"
-                LogYazi &= vbCrLf & "Mesaj: " & Mesaj & vbCrLf
-                If String.IsNullOrEmpty(Trim(Stack)) = False Then LogYazi &= "StackTrace: " & Stack
-                Try
-                    Dim klasor As String = IO.Path.Combine(AppPath, "NetLog")
-                    ' One file per day per process, e.g. NetLog_<yyyyMMdd>_4312.txt for process
-                    ' 4312. The date is taken at write time, not from Zaman.
-                    Dim dosya As String = String.Format("NetLog_{1:yyyyMMdd}_{0}.txt", Process.GetCurrentProcess.Id, Date.Now.Date)
-                    If IO.Directory.Exists(klasor) = False Then IO.Directory.CreateDirectory(klasor)
-                    ' Opened in append mode and closed after every entry, so no handle stays open
-                    ' between entries. Any failure in this block is swallowed and the caller
-                    ' continues.
-                    With My.Computer.FileSystem.OpenTextFileWriter(IO.Path.Combine(klasor, dosya), True)
-                        .WriteLine(LogYazi)
-                        .Flush()
-                        .Close()
-                    End With
-                Catch ex2 As Exception
+            SyncLock LogKilit
+                If NotepadYaz = True Then
+                    Dim LogYazi As String = String.Empty
+                    LogYazi &= "Log Tipi: " & LogTipiAciklama(Tip) & vbCrLf
+                    ' Day.month.year with a 24-hour clock. Sure is appended in parentheses only when
+                    ' non-empty, e.g. " (1,235 ms.)".
+                    LogYazi &= "Zaman: " & $"{Zaman:dd.MM.yyyy HH:mm:ss}"
+                    If String.IsNullOrEmpty(Sure) = False Then LogYazi &= " (" & Sure & ")"
+                    LogYazi &= vbCrLf & "Mesaj: " & Mesaj & vbCrLf
+                    If String.IsNullOrEmpty(Trim(Stack)) = False Then LogYazi &= "StackTrace: " & Stack
+                    Try
+                        Dim klasor As String = IO.Path.Combine(AppPath, "NetLog")
+                        ' One file per day per process, e.g. NetLog_<yyyyMMdd>_4312.txt for process
+                        ' 4312. The date is taken at write time, not from Zaman.
+                        Dim dosya As String = String.Format("NetLog_{1:yyyyMMdd}_{0}.txt", Process.GetCurrentProcess.Id, Date.Now.Date)
+                        If IO.Directory.Exists(klasor) = False Then IO.Directory.CreateDirectory(klasor)
+                        ' Opened in append mode and closed after every entry, so no handle stays open
+                        ' between entries; the lock above keeps two threads from opening it at once.
+                        ' Any failure in this block is swallowed and the caller continues.
+                        With My.Computer.FileSystem.OpenTextFileWriter(IO.Path.Combine(klasor, dosya), True)
+                            .WriteLine(LogYazi)
+                            .Flush()
+                            .Close()
+                        End With
+                    Catch ex2 As Exception
 
-                End Try
-            End If
+                    End Try
+                End If
+            End SyncLock
 
         End Sub
 

@@ -272,13 +272,16 @@ Public Class Parametre
 
     ''' <summary>
     ''' Builds the SQL literal text that is put straight into the statement. Nothing, DBNull and ""
-    ''' give NULL. DATETIME, INT or DECIMAL values that fail to parse also give NULL. Any type not
-    ''' matched here gives an empty string.
+    ''' give NULL. DATETIME (or DATE), INT or DECIMAL values that fail to parse also give NULL. The
+    ''' type is matched in capitals. For any other type (BIT, FLOAT, BIGINT, ...) a number is written
+    ''' in invariant form and anything else as a string literal that SQL Server converts.
     ''' </summary>
     Private Function DegerCevir(Deger As Object, VeriTipi As String) As String
         If Deger Is Nothing OrElse Deger Is DBNull.Value OrElse String.IsNullOrEmpty(Deger) Then
             Return "NULL"
-        ElseIf VeriTipi = "DATETIME" Then
+        End If
+        VeriTipi = VeriTipi.ToUpperInvariant()
+        If VeriTipi = "DATETIME" OrElse VeriTipi = "DATE" Then
             Dim _cevirilecek As String = Deger
             Dim _tarihdeger As Date = Date.Now
             If Date.TryParse(_cevirilecek, _tarihdeger) Then
@@ -309,7 +312,8 @@ Public Class Parametre
             Return Sql.SqlGuvenlikStr(Deger.ToString)
         End If
 
-        Return String.Empty
+        If IsNumeric(Deger) Then Return CDec(Deger).ToString(Globalization.CultureInfo.InvariantCulture)
+        Return Sql.SqlGuvenlikStr(Convert.ToString(Deger, Globalization.CultureInfo.InvariantCulture))
     End Function
 
     ''' <summary>

@@ -171,15 +171,15 @@ Public Class RegeditIslemleri
             ' Comparing an Integer with Nothing means comparing with 0, so a cached 0 counts as
             ' not loaded and is read again.
             If _AktifSirketYili.HasValue = False OrElse _AktifSirketYili.Value = Nothing Then
-                ' A missing entry reads as the current year. Saving the current year deletes the
-                ' entry, because OpsiyonelInt drops values equal to the default. In a later year
-                ' the getter therefore returns that later year.
-                _AktifSirketYili = OpsiyonelInt("AktifSirketYili", Nothing, Now.Year)
+                ' A missing entry reads as the current year. The entry is stored against a default
+                ' of 0, so a saved current year stays that year in later years too.
+                _AktifSirketYili = OpsiyonelInt("AktifSirketYili", Nothing, 0)
+                If _AktifSirketYili.Value = 0 Then _AktifSirketYili = Now.Year
             End If
             Return _AktifSirketYili.Value
         End Get
         Set(value As Integer)
-            OpsiyonelInt("AktifSirketYili", Nothing, Now.Year) = value
+            OpsiyonelInt("AktifSirketYili", Nothing, 0) = value
             _AktifSirketYili = value
         End Set
     End Property

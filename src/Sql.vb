@@ -699,7 +699,9 @@ Public Module Sql
         ElseIf SifirNull AndAlso CInt(Deger) = 0 Then
             Return "NULL"
         Else
-            Return Deger
+            ' The whole number is written, so "12,7" (a Turkish decimal) gives 13 and no comma
+            ' reaches the statement.
+            Return CLng(Deger)
         End If
     End Function
 
@@ -1300,8 +1302,9 @@ Public Module Sql
 
             If Baglanti Is Nothing Then
                 Baglanti = New SqlClient.SqlConnection(BaglantiKodu)
-                Baglanti.Open()
             End If
+            ' Close leaves the connection object in place, so a closed one is opened again.
+            If Baglanti.State = ConnectionState.Closed Then Baglanti.Open()
 
             If SqlCom Is Nothing Then
                 SqlCom = New SqlClient.SqlCommand
@@ -1319,6 +1322,8 @@ Public Module Sql
             'Command'i Her Defasında Tazele. 
             'Sql Injection (Sql Komutu Birden Fazla Yerden Kullanılır) Olmaması İçin.
             If SqlCom IsNot Nothing Then
+                ' The parameters are let go, so the next command after Open can take them.
+                SqlCom.Parameters.Clear()
                 SqlCom.Dispose()
                 SqlCom = Nothing
             End If
@@ -1502,6 +1507,7 @@ Public Module Sql
 
                 If NetLogKullan Then NetLog.Sql(Sq, Bas, BaglantiKodu, Parametreler)
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 If TransactionAutoRollBack Then TransactionGeriAl()
 
                 SqlHatasiFirlat(ex, Sq, NfBoxHata, ExceptionHata, NetLogKullan)
@@ -1541,6 +1547,7 @@ Public Module Sql
 
                 If NetLogKullan Then NetLog.Sql(Sq, Bas, BaglantiKodu, Parametreler)
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 If TransactionAutoRollBack Then TransactionGeriAl()
 
                 SqlHatasiFirlat(ex, Sq, NfBoxHata, ExceptionHata, NetLogKullan)

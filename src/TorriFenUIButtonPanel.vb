@@ -191,14 +191,16 @@ Partial Public Class TorriFenUIButtonPanel : Inherits WindowsUIButtonPanel
         <DefaultValue(1500)>
         Property IslemBasariliSure As Integer = 1500
         ''' <summary>
-        ''' There is no backing field. The value lives in UstCizgi.Visible.
+        ''' Kept in its own field: UstCizgi.Visible reads False while the panel is not shown.
         ''' </summary>
+        Private _UstCizgiGoster As Boolean = True
         <DefaultValue(True)>
         Property UstCizgiGoster As Boolean
             Get
-                Return Nesne.UstCizgi.Visible
+                Return _UstCizgiGoster
             End Get
             Set(value As Boolean)
+                _UstCizgiGoster = value
                 Nesne.UstCizgi.Visible = value
                 Nesne.Yenile()
             End Set
@@ -426,6 +428,7 @@ Partial Public Class TorriFenUIButtonPanel : Inherits WindowsUIButtonPanel
 
         If Host IsNot Nothing Then
             RemoveHandler Host.LoadComplete, AddressOf DesignerHostLoaded
+            RemoveHandler Host.TransactionClosed, AddressOf YuklemeTamamlandi
             Host = Nothing
         End If
 
@@ -448,8 +451,9 @@ Partial Public Class TorriFenUIButtonPanel : Inherits WindowsUIButtonPanel
     End Sub
     Private Sub TorriFenUIButtonPanel_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         ' The theme handler added in OnCreateControl is removed here so TemaAyarla is not called
-        ' on a disposed panel.
+        ' on a disposed panel; the Graphics kept for measuring is released.
         RemoveHandler NFEvents.TemaAyarla, AddressOf TemaAyarla
+        If grap IsNot Nothing Then grap.Dispose()
     End Sub
     ''' <summary>
     ''' Each value is the position of a button in Buttons, not an ID. InitializeComponent adds the

@@ -127,15 +127,16 @@ Partial Public Module Genel
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            ' The writer closes first, since closing it ends the open elements into MemoryStream.
+            If _Xml IsNot Nothing Then
+                _Xml.Close()
+                _Xml = Nothing
+            End If
+
             If _MemoryStream IsNot Nothing Then
                 _MemoryStream.Close()
                 _MemoryStream.Dispose()
                 _MemoryStream = Nothing
-            End If
-
-            If _Xml IsNot Nothing Then
-                _Xml.Close()
-                _Xml = Nothing
             End If
         End Sub
 

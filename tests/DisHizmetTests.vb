@@ -43,7 +43,10 @@ Public Class DisHizmetTests
         AddHandler Ftp.YuklemeHata, Sub(ex) Olaylar.Add("hata " & ex.Message)
         Dim A As FtpIslemleri.YeniDosya = YerelDosya("a.txt", 10)
         Dim B As FtpIslemleri.YeniDosya = YerelDosya("b.bin", 100000)
-        Ftp.DosyaYukle(A)
+        ' Başka bir programın okumak için açık tuttuğu dosya da yüklenir.
+        Using Tutan As New IO.FileStream(A.Yolu, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            Ftp.DosyaYukle(A)
+        End Using
         B.FtpAdi = "Alt Klasor/ikinci dosya.bin"
         Ftp.DosyaYukle(B)
         Assert.Equal({"yüklendi a.txt", "yüklendi Alt Klasor/ikinci dosya.bin"}, Olaylar)
@@ -188,6 +191,11 @@ Public Class DisHizmetTests
             Assert.Contains(vbLf & "Merhaba dünya", Ileti)
             Assert.Contains("<b>Merhaba</b> dünya", Ileti)
         Next
+        ' Kurucuya verilen dosya eki de gönderilir.
+        Dim Ekli As New Genel.Mail(Ayar("D3"), Ayar("D1"), Ayar("D4"), CInt(Ayar("D5")), Ek) With {.Baslik = "Kurucu eki " & Anahtar, .Mesaj = "m"}
+        Ekli.MailListe.Add("alici@localhost")
+        Ekli.Gonder()
+        Assert.Contains("filename=""ek dosya.txt""", GelenIleti("Kurucu eki " & Anahtar))
 
         Dim Kalip As Genel.Mail = AyarlarModulu.Ayarlar.YeniAktivasyonMaili()
         Kalip.MailListe.Add("alici@localhost")
@@ -227,10 +235,11 @@ Public Class DisHizmetTests
     End Function
 
     <Fact>
-    Public Sub Mail_SSLSecimiHazirKalipHepSSLVeReddedilenGonderim()
+    Public Sub Mail_SSLSecimiIkiGonderimdeDeVeReddedilenGonderim()
         Dim Yeni As Func(Of Integer, Genel.Mail) = Function(Port) New Genel.Mail("localhost", "x@localhost", "mailparola", Port) With {.EnableSSL = False, .Baslik = "b", .Mesaj = "m"}
         Assert.StartsWith("AUTH", EhlodanSonrakiKomut(Sub(Port) Yeni(Port).Gonder()))
-        Assert.Equal("STARTTLS", EhlodanSonrakiKomut(Sub(Port) Yeni(Port).HazirKalipGonder()))
+        Assert.StartsWith("AUTH", EhlodanSonrakiKomut(Sub(Port) Yeni(Port).HazirKalipGonder()))
+        Assert.Equal("STARTTLS", EhlodanSonrakiKomut(Sub(Port) Call New Genel.Mail("localhost", "x@localhost", "mailparola", Port).HazirKalipGonder()))
 
         Dim Yanlis As New Genel.Mail("localhost", "x@localhost", "yanlis", 2525)
         Yanlis.MailListe.Add("alici@localhost")

@@ -188,7 +188,9 @@ Public Class DiyalogTests
         Assert.Equal({"Genel", "Stack Trace", "Inner Exception", "Diğer"}, Sekmeler)
         Assert.True(Yigin > 0)
         Assert.Contains("System.FormatException", Agac)
-        Assert.Contains("iç hata", Agac)
+        ' Her ileti ağaçta bir kez yer alır.
+        Assert.Single(Agac, "iç hata")
+        Assert.Single(Agac, Function(s) s.StartsWith("Adet geçersiz"))
         Assert.Contains(Diger.Rows.Cast(Of DataRow), Function(r) r("ADI").ToString = "ParamName" AndAlso r("ACIKLAMA").ToString = "adet")
         Assert.Equal(Alanlar("TXT_MESAJ"), Pano)
         Assert.Equal(DialogResult.OK, Sonuc)
@@ -205,11 +207,13 @@ Public Class DiyalogTests
         NetLog.HataGoster(New Exception("fırlatılmadı"))
         Assert.Equal({"Genel", "Inner Exception"}, Sekmeler)
         Assert.False(Pencere.Visible)
+        ' İletisi boş hatada Mesaj Kopyala bir şey yapmaz, hata vermez.
         Pencerede(Sub(f)
+            Tikla(f, "Yedek 1")
             Tikla(f, "Çıkış")
             Sonuc = f.DialogResult
         End Sub)
-        NetLog.HataGoster(New Exception("yine"))
+        NetLog.HataGoster(New Exception(""))
         Assert.Equal(DialogResult.Cancel, Sonuc)
     End Sub
 

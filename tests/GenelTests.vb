@@ -49,6 +49,8 @@ Public Class GenelTests
         Assert.Equal(90000, SaatiSureyeCevir("1:01:00:00"))
         Assert.Equal(25, SaatiSureyeCevir("1:01:00:00", Enums.SureCevirIslemEnum.Saat))
         Assert.Equal(90, SaatiSureyeCevir("01:30:00", Enums.SureCevirIslemEnum.Dakika))
+        ' Bir saatin altındaki "dk:sn" metni de geri okunur.
+        Assert.Equal(125, SaatiSureyeCevir(SureyiSaateCevir(125)))
     End Sub
 
     ' --- J41 metin ve sayı ---
@@ -69,11 +71,16 @@ Public Class GenelTests
         Assert.False(StrEqual(" a", "a"))
         Assert.Equal("1.234.567,89 TL", DegerFormatla("1234567,891 TL", True, "TL", True))
         Assert.Equal("12,50 kg", DegerFormatla("12,5kg", True, "kg"))
+        Assert.Equal("1.234,50 kg", DegerFormatla("1234,5", True, "kg", True))
         Assert.Equal("12,50", DegerFormatla("12,5", False, "kg"))
         Assert.Equal("$1,234.50", ParaFormatla(1234.5, Enums.ParaBirimleri.Dolar))
         Assert.Matches("^1\.234,50\s€$", ParaFormatla(1234.5, Enums.ParaBirimleri.Euro))
         Assert.Contains("1.234,5", ParaFormatla(1234.5, Enums.ParaBirimleri.TurkLirasi, 1))
-        Assert.Matches("^([O-Z][1-9][1-9]){3}$", Sifre_Uret(9))
+        ' Her karakter A-Z ve 0-9'un tümünden, sabit bir sıra olmadan seçilir.
+        Dim Sifre As String = Sifre_Uret(3000)
+        Assert.Matches("^[A-Z0-9]{3000}$", Sifre)
+        Assert.All("AN0Z9", Sub(c) Assert.Contains(c.ToString(), Sifre))
+        Assert.Matches("[A-Z]{3}", Sifre)
         Assert.Equal("", Sifre_Uret(0))
         Assert.Equal("ABC010", FisNo.SeriArtir("ABC009"))
     End Sub
@@ -231,6 +238,11 @@ Public Class GenelTests
         Assert.Equal(Xml.XmlNodeType.Text, Oku.Tip())
         Assert.Equal("Çağrı & ünlü", Oku.GetValue)
         Assert.False(Oku.Read())
+
+        ' Bitir yalnız en içteki öğeyi kapatır; açık kalan kök Dispose'da kapanır, hata vermez.
+        Dim Y As New XmlIslemleri
+        Y.Baslat("Kok") : Y.YeniElement("Ic") : Y.Bitir()
+        Y.Dispose()
     End Sub
 
     Public Class Kisi
@@ -255,6 +267,9 @@ Public Class GenelTests
         Assert.Equal(K.Tutar, Geri.Tutar)
         Assert.Equal(K.Etiketler, Geri.Etiketler)
         Assert.Null(New ClsSerialize(New Kisi) With {.HataGoster = False}.XMLToCls())
+        ' Serileştirilemeyen nesne: False döner, var olan dosyaya dokunulmaz.
+        Assert.False(New ClsSerialize(New Dictionary(Of String, String)) With {.HataGoster = False}.ToXML(Yol))
+        Assert.Equal(K.Ad, CType(New ClsSerialize(New Kisi, IO.File.ReadAllText(Yol)).XMLToCls(), Kisi).Ad)
     End Sub
 
     ' --- J44 resimler ---

@@ -439,10 +439,15 @@ Public Class GridTests
         Assert.Equal(1, V.FocusedRowHandle)
         DxGrid.Focuslan(V, "Yok", Ad)
         Assert.Equal(1, V.FocusedRowHandle)
+        ' Boş (DBNull) hücreler Focuslan'da da SatirSil'de de atlanır.
+        V.SetRowCellValue(0, "AD", DBNull.Value)
+        DxGrid.Focuslan(V, "Veli Ali", Ad)
+        Assert.Equal(2, V.FocusedRowHandle)
+        Assert.False(DxGrid.SatirSil(V, Ad, "Yok"))
         ' SatirSil eşleşen tüm satırları siler; boş değer silmez.
         Assert.False(DxGrid.SatirSil(V, Ad, DBNull.Value))
         Assert.True(DxGrid.SatirSil(V, Ad, "ali veli"))
-        Assert.Equal({"C3", "C4"}, Kodlar(V))
+        Assert.Equal({"C1", "C3", "C4"}, Kodlar(V))
         ' degerBosMu yalnız Nothing, DBNull ve ""; GridDegerBosMu metni boş olanı da sayar.
         Assert.Equal({True, False, False}, {degerBosMu(DBNull.Value), degerBosMu(0), degerBosMu(New Char() {})})
         Assert.Equal({True, False}, {GridDegerBosMu(New Char() {}), GridDegerBosMu(" ")})
@@ -474,6 +479,9 @@ Public Class GridTests
         Dt.DefaultView.Sort = "BAKIYE DESC"
         DxGrid.DataSourceYukle(W, Dt)
         Assert.Equal({"C4", "C3", "C2", "C1"}, Kodlar(W))
+        Assert.Same(Dt, DxW.DataSource)
+        DxW.SatirlariTemizle()
+        Assert.Equal(0, W.RowCount)
         DxGrid.DataSourceYukle(W, Dt.Clone())
         Assert.Null(W.GridControl.DataSource)
         ' DataSourceInvoke başka iş parçacığından çağrılır, formun iş parçacığında bağlar.
@@ -507,6 +515,10 @@ Public Class GridTests
         Agac.FocusedColumn = Agac.Columns("AD")
         Formu(V).Controls.Add(Agac)
         AddHandler Agac.KeyDown, AddressOf DxTreeCopy
+        Tus(Agac, Keys.Control Or Keys.C)
+        Assert.Equal("Kök", Clipboard.GetText())
+        ' Gizli sütun varken de odaktaki sütunun değeri kopyalanır.
+        Agac.Columns("KOD").Visible = False
         Tus(Agac, Keys.Control Or Keys.C)
         Assert.Equal("Kök", Clipboard.GetText())
         Formu(V).Close()

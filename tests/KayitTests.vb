@@ -458,12 +458,15 @@ Public Class KayitTests
         RegeditIslemleri.OpsiyonelBoolOrtak("SurekliLog", "ConsoleParam", False) = True
         Try
             NetLog.Bilgi("tutulan")
+            ' İzleyici kapalıyken birçok iş parçacığından gelen kayıtların hepsi tutulur.
+            Threading.Tasks.Parallel.For(0, 400, Sub(i) NetLog.Bilgi("paralel"))
             Entegrasyon.SessionGuncelle(New Sql.SqlIslemleri(SqlSunucu, "TORRIFEN", "sa", "Deneme.1234", False), "KAYITYOKVT", "KAYITYOKVT", Enums.EntegrasyonTipi.Trade, 1, 1)
             Dim Dt As DataTable = IzleyiciAc()
             Dim Mesajlar = Function() Dt.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("TIP")) & CStr(r("MESAJ"))).ToList()
             Assert.True(Bekle(Function() Mesajlar().Contains("Itutulan")))
             Assert.Contains("ESession kaydı sırasında bir hata oluştu !", Mesajlar())
             Assert.DoesNotContain("Itutulmayan", Mesajlar())
+            Assert.Equal(400, Mesajlar().Where(Function(m) m = "Iparalel").Count())
             Assert.True(Bul(Of CheckBox)(Izleyici(), "CHK_SUREKLI").Checked)
             IzleyicideTikla("CHK_SUREKLI", False)
             Assert.False(RegeditIslemleri.OpsiyonelBoolOrtak("SurekliLog", "ConsoleParam", False))

@@ -159,6 +159,8 @@ Public Class SqlTests
         Assert.Equal("J7A", NULA(Liste(0), 0, "KOD"))
         Assert.Equal(2, NULI(Liste(1), 0, "N"))
         S.Close()
+        ' Kapatılan bağlantı bir sonraki sorguda yeniden açılır.
+        Assert.Equal("J7A", S.Vt_Bilgi("SQLTEST_CARI", "KOD", "WHERE ID = @ID"))
         S.Dispose()
         ' Kapatılınca kaydedilmemiş transaction geri alınır.
         S = New Sql.SqlIslemleri With {.ExceptionHata = True}
@@ -247,6 +249,7 @@ Public Class SqlTests
         Assert.Equal("NULL", SqlGuvenlikDbl(0, True))
         Assert.Equal("7", SqlGuvenlikInt(7))
         Assert.Equal("NULL", SqlGuvenlikInt("0", True))
+        Assert.Equal("13", SqlGuvenlikInt("12,7"))
         Assert.Equal("CONVERT(DATETIME, '25.03.2014', 104)", SqlGuvenlikTarih(#3/25/2014 10:11:12 PM#))
         Assert.Equal("CONVERT(DATETIME, '25.03.2014 22:11:12:000', 104)", SqlGuvenlikTarihUzun(#3/25/2014 10:11:12 PM#))
         Assert.Equal("NULL", SqlGuvenlikTarih("tarih değil"))
@@ -410,6 +413,9 @@ Public Class SqlTests
         L.Add("SQLTEST_TUTAR", "DECIMAL(18,2)", 12.5)
         L.Add("SQLTEST_TARIH", "DATETIME", #3/25/2014#)
         L.Add("SQLTEST_METIN", "NVARCHAR(50)", "Veli")
+        L.Add("SQLTEST_BIT", "BIT", True)
+        L.Add("SQLTEST_ORAN", "FLOAT", 0.25)
+        L.Add("SQLTEST_KUCUK", "int", 7)
         Assert.True(L.DegerYazListe())
         Dim Oku As New Parametre
         For Each A In L.AlanListesi : Oku.Add(A.AlanAdi, A.VeriTipi) : Next
@@ -418,6 +424,9 @@ Public Class SqlTests
         Assert.Equal(12.5, Oku.ListeOku("SQLTEST_TUTAR"))
         Assert.Equal(#3/25/2014#, CDate(Oku.ListeOku("SQLTEST_TARIH")))
         Assert.Equal("Veli", Oku.ListeOku("SQLTEST_METIN"))
+        Assert.Equal(0.25, CDbl(Oku.ListeOku("SQLTEST_ORAN")))
+        Assert.Equal(7, CInt(Oku.ListeOku("SQLTEST_KUCUK")))
+        Assert.True(CBool(Oku.ListeOku("SQLTEST_BIT")))
         Assert.True(Oku.ListeYaz("SQLTEST_SAYI", Nothing))
         Assert.False(Oku.ListeYaz("YOK", 1))
         Assert.True(Oku.DegerYazListe())
