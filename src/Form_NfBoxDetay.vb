@@ -25,7 +25,7 @@ Public Class Form_NfBoxDetay
 
     Private Sub WUP_ButtonClick(sender As Object, e As DevExpress.XtraBars.Docking2010.ButtonEventArgs) Handles WUP.ButtonClick
         If e.Button Is WUP.Buttons(0) Then
-            Clipboard.SetText(TXT_MESAJ.Text)
+            If Not String.IsNullOrEmpty(TXT_MESAJ.Text) Then Clipboard.SetText(TXT_MESAJ.Text)
         ElseIf e.Button Is WUP.Buttons(1) Then
             Try
                 ' If starting the mail client fails, the error is ignored. Subject and body are

@@ -127,9 +127,10 @@ Partial Public Module Genel
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            ' The writer closes first, since closing it ends the open elements into MemoryStream.
+            ' The writer closes first, since closing it ends the open elements into MemoryStream;
+            ' after Aktar that stream is already closed and the writer is only let go.
             If _Xml IsNot Nothing Then
-                _Xml.Close()
+                If _MemoryStream Is Nothing OrElse _MemoryStream.CanWrite Then _Xml.Close()
                 _Xml = Nothing
             End If
 

@@ -239,10 +239,13 @@ Public Class GenelTests
         Assert.Equal("Çağrı & ünlü", Oku.GetValue)
         Assert.False(Oku.Read())
 
-        ' Bitir yalnız en içteki öğeyi kapatır; açık kalan kök Dispose'da kapanır, hata vermez.
-        Dim Y As New XmlIslemleri
-        Y.Baslat("Kok") : Y.YeniElement("Ic") : Y.Bitir()
-        Y.Dispose()
+        ' Bitir yalnız en içteki öğeyi kapatır; açık kalan kök Dispose'da kapanır, Aktar'dan sonra da hata vermez.
+        For Each Aktarilsin In {False, True}
+            Dim Y As New XmlIslemleri
+            Y.Baslat("Kok") : Y.YeniElement("Ic") : Y.Bitir()
+            If Aktarilsin Then Y.Aktar(Yol)
+            Y.Dispose()
+        Next
     End Sub
 
     Public Class Kisi
