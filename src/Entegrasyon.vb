@@ -326,18 +326,18 @@ Public Class Entegrasyon
     End Function
 
     ''' <summary>
-    ''' The codes here repeat the EntegrasyonTipi values by hand, for example Trade = 8. The order
+    ''' The codes here are the EntegrasyonTipi values, for example Trade = 8. The order
     ''' of the list is the display order, not the numeric order.
     ''' </summary>
     Public Shared Function EntegrasyonListesi() As List(Of EntegrasyonListeClass)
         Return New List(Of EntegrasyonListeClass) From {
-                New EntegrasyonListeClass(0, "Entegrasyon Yok"),
-                New EntegrasyonListeClass(8, "Trade"),
-                New EntegrasyonListeClass(3, "TorriFen Kobi"),
-                New EntegrasyonListeClass(7, "Logo"),
-                New EntegrasyonListeClass(1, "Netsis"),
-                New EntegrasyonListeClass(4, "Mikro"),
-                New EntegrasyonListeClass(5, "Eta")
+                New EntegrasyonListeClass(Enums.EntegrasyonTipi.Yok, "Entegrasyon Yok"),
+                New EntegrasyonListeClass(Enums.EntegrasyonTipi.Trade, "Trade"),
+                New EntegrasyonListeClass(Enums.EntegrasyonTipi.TorriFenERP, "TorriFen Kobi"),
+                New EntegrasyonListeClass(Enums.EntegrasyonTipi.Logo, "Logo"),
+                New EntegrasyonListeClass(Enums.EntegrasyonTipi.Netsis, "Netsis"),
+                New EntegrasyonListeClass(Enums.EntegrasyonTipi.Mikro, "Mikro"),
+                New EntegrasyonListeClass(Enums.EntegrasyonTipi.Eta, "Eta")
                 }
     End Function
 

@@ -295,7 +295,7 @@ Public Class Form_NfBox
                 frmDetay = Nothing
                 formEkran.Dispose()
             Else
-                DevexUI.UcUI(Nothing, "Hata Detayı", -1, frmDetay)
+                DevexUI.UcUI(Nothing, "Hata Detayı", DevexUI.ETip.Yok, frmDetay)
             End If
         ElseIf e.Button Is btnIptal() Then
             CObj(Parent).DialogResult = Windows.Forms.DialogResult.Cancel

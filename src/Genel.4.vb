@@ -388,7 +388,7 @@ Partial Public Module Genel
                 If Not iconPathValue.Contains(",") Then iconPathValue &= ",0"
             Catch ex As Exception
             End Try
-            Return CType(getIconFromEx(iconPathValue.Split(","c)(0).Trim(" "c).Trim(Char.ConvertFromUtf32(&H22)), CInt(iconPathValue.Split(","c)(1).Trim(" "c))), Icon)
+            Return CType(getIconFromEx(iconPathValue.Split(","c)(0).Trim(" "c).Trim(ControlChars.Quote), CInt(iconPathValue.Split(","c)(1).Trim(" "c))), Icon)
         End Function
     End Class
 

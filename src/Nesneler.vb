@@ -54,9 +54,9 @@ Public Module Nesneler
             Dim Metin As String
 
             Select Case bildirimSekli
-                Case 0
+                Case NFToolTip.bildirimSekli.kayit
                     Metin = "Kayıt saklandı."
-                Case 1
+                Case NFToolTip.bildirimSekli.sil
                     Metin = "Kayıt silindi."
                 Case Else
                     ' Any value outside the enum shows the title with empty text.

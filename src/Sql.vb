@@ -1705,9 +1705,9 @@ Public Module Sql
             Dim SorguTemp As String = String.Empty
 
             'Trimle
-            SorguTemp = Replace(Sorgu, Chr(0), String.Empty)
-            SorguTemp = Replace(SorguTemp, Chr(10), String.Empty)
-            SorguTemp = Replace(SorguTemp, Chr(13), String.Empty)
+            SorguTemp = Replace(Sorgu, ControlChars.NullChar, String.Empty)
+            SorguTemp = Replace(SorguTemp, ControlChars.Lf, String.Empty)
+            SorguTemp = Replace(SorguTemp, ControlChars.Cr, String.Empty)
             SorguTemp = KarakterAl(Trim(Replace(SorguTemp, vbNewLine, String.Empty)), Baslangic.Length, Enums.KarakterAlSil.Bastan)
 
             'Baslangic ile Sorguyu Karşılaştır.
