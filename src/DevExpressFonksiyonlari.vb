@@ -78,7 +78,7 @@ Public Module DevExpressFonksiyonlari
         Ms.Seek(0, System.IO.SeekOrigin.Begin)
 
         Dim Sr As New System.IO.StreamReader(Ms)
-        Sonuc = Sr.ReadToEnd().ToString()
+        Sonuc = Sr.ReadToEnd()
 
         Ms.Close()
         Ms.Dispose()
@@ -599,9 +599,7 @@ Public Module DevExpressFonksiyonlari
         ''' </summary>
         Public Sub SatirlariTemizle()
             If Grid.DataSource IsNot Nothing Then
-                Dim DT As New DataTable
-
-                DT = DataSource
+                Dim DT As DataTable = DataSource
 
                 If DT IsNot Nothing Then
                     DT.Rows.Clear()
@@ -1075,7 +1073,7 @@ Public Module DevExpressFonksiyonlari
         Public Shared Sub KopyalaKisayol(ByVal sender As Object, ByVal e As KeyEventArgs)
             If TypeOf sender Is GridControl AndAlso e.Control AndAlso e.KeyCode = Keys.C Then
                 Dim view As GridView = TryCast(sender.FocusedView, GridView)
-                If view.GetFocusedDisplayText() IsNot Nothing AndAlso CObj(view.GetFocusedDisplayText()) IsNot DBNull.Value AndAlso view.GetFocusedDisplayText().ToString() <> Nothing Then
+                If view.GetFocusedDisplayText() IsNot Nothing AndAlso CObj(view.GetFocusedDisplayText()) IsNot DBNull.Value AndAlso view.GetFocusedDisplayText() <> Nothing Then
                     Clipboard.SetText(view.GetFocusedDisplayText())
                     e.Handled = True
                 End If

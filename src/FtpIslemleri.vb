@@ -76,7 +76,6 @@ Public Class FtpIslemleri
     Private Sub TimerIndirmeHizOlcer_Tick() Handles TimerIndirmeHizOlcer.Tick
         TimerIndirmeHizOlcer.Interval = 2000
         Dim zaman As TimeSpan = Date.Now - IndirmeBaslangic
-        Dim sure As Double = CLng(zaman.TotalMilliseconds / 1000)
         RaiseEvent IndirmeHiz(CLng((IndirilenDosyaBoyutu / zaman.TotalMilliseconds) * 1000))
     End Sub
 
@@ -86,7 +85,6 @@ Public Class FtpIslemleri
     Private Sub TimerYuklemeHizOlcer_Tick() Handles TimerYuklemeHizOlcer.Tick
         TimerYuklemeHizOlcer.Interval = 2000
         Dim zaman As TimeSpan = Date.Now - YuklemeBaslangic
-        Dim sure As Double = CLng(zaman.TotalMilliseconds / 1000)
         RaiseEvent YuklemeHiz(CLng((YuklenenDosyaBoyutu / zaman.TotalMilliseconds) * 1000))
     End Sub
 
@@ -396,7 +394,7 @@ Public Class FtpIslemleri
             Using reader As New StreamReader(prequest.GetResponse().GetResponseStream(), Encoding.Default)
                 '08-24-17  09:54AM                 1870644 7.dat
                 '08-24-17  02:34PM                       21 Data
-                line = reader.ReadToEnd.ToString.Split(vbNewLine)
+                line = reader.ReadToEnd.Split(vbNewLine)
                 reader.Close()
             End Using
             prequest.Abort()
@@ -441,7 +439,7 @@ Public Class FtpIslemleri
                     ' A line without "<DIR>" is a file. Its name is whatever follows the first
                     ' token, the size, so names with spaces survive. For example, "1870644 7.dat"
                     ' is 13 characters; removing the 7 digits of 1870644 leaves "7.dat".
-                    If line(i).Length = line(i).ToString.Replace("<DIR>", "").Length Then
+                    If line(i).Length = line(i).Replace("<DIR>", "").Length Then
                         'Yolda bulunan dosyaysa
                         DosyaAdi = Microsoft.VisualBasic.Right(line(i).Trim, line(i).Trim.Length - CLng(line(i).Trim.Split(" ")(0).Trim).ToString.Length).Trim
                         If Yol.Trim = FtpYolu.Trim Then Klasor = String.Empty Else Klasor = Left(Yol.Trim.Replace(FtpYolu, ""), Yol.Trim.Replace(FtpYolu, "").Length - 1)

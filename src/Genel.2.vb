@@ -427,7 +427,6 @@ Partial Public Module Genel
 
 		If System.IO.File.Exists(YoleKitStr) Then
 			Dim NewProcessStartInfo As New ProcessStartInfo(YoleKitStr)
-			Dim NewProcess As New Process
 			' The current start parameters follow the switch after one space, and are omitted
 			' entirely when empty.
 			NewProcessStartInfo.Arguments = "/gizliyenidenbaslat" & IIf(String.IsNullOrEmpty(AppStr), String.Empty, " " & AppStr)

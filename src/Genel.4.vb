@@ -437,11 +437,11 @@ Partial Public Module Genel
 
     Public Class FisNo
         Public Shared Function SeriArtir(Numara As String) As String
-            Dim SifreTamamla As Integer = Numara.Length
+            Dim NumaraHanesi As Integer = Numara.Length
             Dim _NetNumara As String = Numara
 
             Dim SeriOnTakisi As String = Nothing
-            For F As Integer = 0 To Numara.ToString.Length - 1
+            For F As Integer = 0 To Numara.Length - 1
                 Dim Karakter As Char = Numara(F)
                 If Karakter.ToString <> "0" Then 'Sıfır harici bir karakterse
                     SeriOnTakisi &= KarakterAl(Numara, F, Enums.KarakterAlSil.Bastan)
@@ -451,7 +451,7 @@ Partial Public Module Genel
             Next
 
             'Seri Takibinde Bas taraftaki String karakter hariç Sayi arıyorum
-            For i As Integer = Numara.ToString.Length - 1 To 0 Step -1
+            For i As Integer = Numara.Length - 1 To 0 Step -1
                 Dim Karakter As Char = Numara(i)
                 Dim KarakterDegeri As Integer = 0
                 If Not Integer.TryParse(Karakter.ToString, KarakterDegeri) Then 'Sayi degil yani harfse
@@ -462,7 +462,7 @@ Partial Public Module Genel
             Next
 
             'Son kisim seri kısmındaki olası sıfır ları kaldır.
-            For i As Integer = 0 To Numara.ToString.Length - 1
+            For i As Integer = 0 To Numara.Length - 1
                 Dim Karakter As Char = Numara(i)
                 If Karakter.ToString <> "0" Then 'Sıfır harici bir karakterse
                     SeriOnTakisi &= KarakterAl(Numara, i, Enums.KarakterAlSil.Bastan)
@@ -475,14 +475,14 @@ Partial Public Module Genel
                 Case String.IsNullOrEmpty(Numara)
                     SeriArtir = _NetNumara
                 Case CLng(Numara) = 0 'Sadece sifir
-                    SeriArtir = SeriOnTakisi & SifirTamamla(1, SifreTamamla - Len(SeriOnTakisi))
-                Case (SeriOnTakisi & CLng(Numara) + 1).ToString.Length = SifreTamamla 'Degilse normal akista devam et
+                    SeriArtir = SeriOnTakisi & SifirTamamla(1, NumaraHanesi - Len(SeriOnTakisi))
+                Case (SeriOnTakisi & CLng(Numara) + 1).ToString.Length = NumaraHanesi 'Degilse normal akista devam et
                     SeriArtir = SeriOnTakisi & CLng(Numara) + 1
                 Case Else
                     If KarakterAl(SeriOnTakisi, 1, Enums.KarakterAlSil.Sondan) = "0" Then
                         SeriOnTakisi = KarakterSil(SeriOnTakisi, 1, Enums.KarakterAlSil.Sondan)
                     End If
-                    SeriArtir = KarakterAl(SeriOnTakisi & CLng(Numara) + 1, SifreTamamla, Enums.KarakterAlSil.Bastan)
+                    SeriArtir = KarakterAl(SeriOnTakisi & CLng(Numara) + 1, NumaraHanesi, Enums.KarakterAlSil.Bastan)
             End Select
         End Function
     End Class

@@ -34,8 +34,7 @@ Public Module ModulGrafikIslemleri
             ' Numbers from Count + 1, so with 4 series on the chart the value passed is 5. The
             ' series is not added to the chart here, so two calls before adding one build the same
             ' name.
-            Dim Donen As New DevExpress.XtraCharts.Series("Series" & Genel.SifirTamamla(Chart.Series.Count + 1, 3), Tip)
-            Return Donen
+            Return New DevExpress.XtraCharts.Series("Series" & Genel.SifirTamamla(Chart.Series.Count + 1, 3), Tip)
         End Function
         Public Function YeniSeriesDeger(ByVal Isim As String, ByVal Deger As Double) As DevExpress.XtraCharts.SeriesPoint
             ' Builds a point with the given argument and a single value.

@@ -853,8 +853,7 @@ Public Class RegeditIslemleri
                 ' saves the result. If the lookup fails it returns empty, and every later read
                 ' tries again.
                 If String.IsNullOrEmpty(KayitliVersiyon) Then
-                    KayitliVersiyon = NetOpenXVersiyonBul(True)
-                    Return KayitliVersiyon
+                    Return NetOpenXVersiyonBul(True)
                 Else
                     Return KayitliVersiyon
                 End If

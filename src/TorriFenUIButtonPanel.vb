@@ -293,11 +293,10 @@ Partial Public Class TorriFenUIButtonPanel : Inherits WindowsUIButtonPanel
             grap = lblIslemTamam.CreateGraphics()
             PictureIslemTamam.Controls.Add(lblIslemTamam)
         End If
-        Dim x As New Genel.MetinBoyutu(grap, lblIslemTamam.Font)
-        Dim yukse As Integer = x.Genislik(lblIslemTamam.Text)
+        Dim metinGenisligi As Integer = New Genel.MetinBoyutu(grap, lblIslemTamam.Font).Genislik(lblIslemTamam.Text)
         ' Example with Width 300, text width 140 and image width 48: 150 + 70 - 24 = 196. The
         ' label is docked right, so its text starts at x 104.
-        lblIslemTamam.Width = Width / 2 + yukse / 2 - PictureIslemTamam.SvgImageSize.Width / 2
+        lblIslemTamam.Width = Width / 2 + metinGenisligi / 2 - PictureIslemTamam.SvgImageSize.Width / 2
         HideProgressPanel()
         With PictureIslemTamam
             If .Properties.PictureAlignment <> ContentAlignment.MiddleLeft Then .Properties.PictureAlignment = ContentAlignment.MiddleLeft
