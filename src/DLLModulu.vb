@@ -1018,18 +1018,18 @@ Public Module DLLModulu
                     End If
 
                     Try
-                        Dim ListeExcludeAssembly As New List(Of System.Reflection.AssemblyName)
-                        Dim ExcludeAssemblyName As Reflection.AssemblyName() = RaporAsm.GetReferencedAssemblies()
+                        Dim ListeReferans As New List(Of System.Reflection.AssemblyName)
+                        Dim ReferansAdlari As Reflection.AssemblyName() = RaporAsm.GetReferencedAssemblies()
 
-                        For Each anExclude In ExcludeAssemblyName
-                            ListeExcludeAssembly.Add(anExclude)
+                        For Each referans In ReferansAdlari
+                            ListeReferans.Add(referans)
                         Next
 
                         If HataFirlat = True Then
                             CursorGosterDefault()
                         End If
 
-                        Return ListeExcludeAssembly
+                        Return ListeReferans
                     Catch ex As Exception
                         If HataFirlat = True Then
                             NfBox("Bağımlılık listesi alınırken bir hata oluştu !", HataMesajiVer(ex))
@@ -1288,11 +1288,11 @@ Public Module DLLModulu
         Public Shared Function GetPublicKeyToken(ByVal Asm As Reflection.Assembly) As String
             Dim data As Byte() = Asm.GetName.GetPublicKeyToken()
             If data Is Nothing OrElse data.Length = 0 Then Return "None"
-            Dim str As String = String.Empty
+            Dim Sonuc As String = String.Empty
             For i = 0 To data.GetLength(0) - 1
-                str &= String.Format("{0:x2}", data(i))
+                Sonuc &= String.Format("{0:x2}", data(i))
             Next
-            Return str
+            Return Sonuc
         End Function
 
         ''' <summary>

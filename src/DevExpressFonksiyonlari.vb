@@ -642,19 +642,19 @@ Public Module DevExpressFonksiyonlari
             End If
 
             Dim Durum As Boolean = False
-            Dim Veripp As Object
+            Dim HucreDegeri As Object
 
             For R As Integer = 0 To Dgv.RowCount - 1
-                Veripp = Dgv.GetRowCellValue(R, Column)
-                If IsNothing(Veripp) OrElse IsDBNull(Veripp) Then Continue For
+                HucreDegeri = Dgv.GetRowCellValue(R, Column)
+                If IsNothing(HucreDegeri) OrElse IsDBNull(HucreDegeri) Then Continue For
 
                 If Deger.GetType Is GetType(String) Then
                     ' Strings match case-insensitively in the current culture.
-                    If CStr(Veripp).Equals(CStr(Deger), StringComparison.CurrentCultureIgnoreCase) Then Durum = True
+                    If CStr(HucreDegeri).Equals(CStr(Deger), StringComparison.CurrentCultureIgnoreCase) Then Durum = True
                 Else
                     ' The late-bound = also matches equal numbers of different types: Integer 5
                     ' against Long 5 fails Equals but passes =.
-                    If Veripp.Equals(Deger) OrElse Veripp = Deger Then Durum = True
+                    If HucreDegeri.Equals(Deger) OrElse HucreDegeri = Deger Then Durum = True
                 End If
 
                 If Durum Then
@@ -720,14 +720,14 @@ Public Module DevExpressFonksiyonlari
             If Dt Is Nothing OrElse Dt.Rows.Count = 0 Then
                 Dgv.GridControl.DataSource = Nothing
             Else
-                Dim ESKI_KAYIRKAZMASI As Integer = Dgv.TopRowIndex
+                Dim ESKI_UST_SATIR As Integer = Dgv.TopRowIndex
                 Dim ESKI_FOCUS As Integer = Dgv.FocusedRowHandle
 
                 Dgv.GridControl.BeginUpdate()
 
                 Dgv.GridControl.DataSource = Dt.DefaultView
                 Dgv.FocusedRowHandle = ESKI_FOCUS
-                Dgv.TopRowIndex = ESKI_KAYIRKAZMASI
+                Dgv.TopRowIndex = ESKI_UST_SATIR
 
                 Dgv.GridControl.EndUpdate()
             End If
@@ -1027,26 +1027,26 @@ Public Module DevExpressFonksiyonlari
         ''' included, is written as RTF. In the Excel filter anything but ".xlsx" is written as XLS.
         ''' </summary>
         Public Sub Aktar()
-            Dim Kayityoluu As New SaveFileDialog
-            Kayityoluu.Title = "Kayıt Yolu..."
-            Kayityoluu.Filter = ("Word Dosyası|*.doc;*.docx|Excel Dosyası|*.xls;*.xlsx|Pdf (*.pdf)|*.pdf")
-            Kayityoluu.FilterIndex = 2
+            Dim Dialog As New SaveFileDialog
+            Dialog.Title = "Kayıt Yolu..."
+            Dialog.Filter = ("Word Dosyası|*.doc;*.docx|Excel Dosyası|*.xls;*.xlsx|Pdf (*.pdf)|*.pdf")
+            Dialog.FilterIndex = 2
 
-            If Kayityoluu.ShowDialog = DialogResult.OK Then
-                If Kayityoluu.FilterIndex = 1 Then
-                    If New System.IO.FileInfo(Kayityoluu.FileName).Extension = ".docx" Then
-                        Grid.GridControl.ExportToDocx(Kayityoluu.FileName)
+            If Dialog.ShowDialog = DialogResult.OK Then
+                If Dialog.FilterIndex = 1 Then
+                    If New System.IO.FileInfo(Dialog.FileName).Extension = ".docx" Then
+                        Grid.GridControl.ExportToDocx(Dialog.FileName)
                     Else
-                        Grid.GridControl.ExportToRtf(Kayityoluu.FileName)
+                        Grid.GridControl.ExportToRtf(Dialog.FileName)
                     End If
-                ElseIf Kayityoluu.FilterIndex = 2 Then
-                    If New System.IO.FileInfo(Kayityoluu.FileName).Extension = ".xlsx" Then
-                        Grid.GridControl.ExportToXlsx(Kayityoluu.FileName)
+                ElseIf Dialog.FilterIndex = 2 Then
+                    If New System.IO.FileInfo(Dialog.FileName).Extension = ".xlsx" Then
+                        Grid.GridControl.ExportToXlsx(Dialog.FileName)
                     Else
-                        Grid.GridControl.ExportToXls(Kayityoluu.FileName)
+                        Grid.GridControl.ExportToXls(Dialog.FileName)
                     End If
                 Else
-                    Grid.GridControl.ExportToPdf(Kayityoluu.FileName)
+                    Grid.GridControl.ExportToPdf(Dialog.FileName)
                 End If
             End If
         End Sub
@@ -1101,12 +1101,12 @@ Public Module DevExpressFonksiyonlari
 
                                                       Dim DxG As New DxGrid(Grid)
 
-                                                      Dim Ekstraa_ As Boolean = False
+                                                      Dim GrupBasladi As Boolean = False
                                                       If GridAyarMenuEkle Then
                                                           With DxG.Menu_GridAyar(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -1115,9 +1115,9 @@ Public Module DevExpressFonksiyonlari
 
                                                       If GridSutunAyarMenuEkle Then
                                                           With DxG.Menu_GridAyarSutun(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -1126,9 +1126,9 @@ Public Module DevExpressFonksiyonlari
 
                                                       If GorunumuSifirlaMenuEkle Then
                                                           With DxG.menu_GorunumSifirlaLocal(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -1159,12 +1159,12 @@ Public Module DevExpressFonksiyonlari
 
                                                       Dim DxG As New DxGrid(Grid)
 
-                                                      Dim Ekstraa_ As Boolean = False
+                                                      Dim GrupBasladi As Boolean = False
                                                       If GridAyarMenuEkle Then
                                                           With DxG.Menu_GridAyar(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -1173,9 +1173,9 @@ Public Module DevExpressFonksiyonlari
 
                                                       If GridSutunAyarMenuEkle Then
                                                           With DxG.Menu_GridAyarSutun(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -1184,9 +1184,9 @@ Public Module DevExpressFonksiyonlari
 
                                                       If GorunumuSifirlaMenuEkle Then
                                                           With DxG.menu_GorunumSifirlaLocal(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -1729,17 +1729,17 @@ Public Module DevExpressFonksiyonlari
             End Sub
 
 #Region "Property Tanımlamaları"
-            Private _GridDrag As Boolean = False
+            Private _Surukleniyor As Boolean = False
             Private _SatirIndex As Integer = -1
             Public Property CizgiKalemi As Pen = Pens.Blue
             Private Property Surukleniyor As Boolean
                 Get
-                    Return _GridDrag
+                    Return _Surukleniyor
                 End Get
                 Set(ByVal value As Boolean)
                     ' Setting False ends a drag: the target is reset, which repaints without the
                     ' insertion line, and the scroll timer is stopped.
-                    _GridDrag = value
+                    _Surukleniyor = value
                     If value = False Then
                         SatirIndex = -1
                         If ScInfo IsNot Nothing Then
@@ -2203,12 +2203,12 @@ Public Module DevExpressFonksiyonlari
 
                                                       Dim DxG As New DxPGrid(Grid)
 
-                                                      Dim Ekstraa_ As Boolean = False
+                                                      Dim GrupBasladi As Boolean = False
                                                       If GridAyarMenuEkle Then
                                                           With DxG.Menu_GridAyar(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -2217,9 +2217,9 @@ Public Module DevExpressFonksiyonlari
 
                                                       If GridSutunAyarMenuEkle Then
                                                           With DxG.Menu_GridAyarSutun(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If
@@ -2228,9 +2228,9 @@ Public Module DevExpressFonksiyonlari
 
                                                       If GorunumuSifirlaMenuEkle Then
                                                           With DxG.Menu_GorunumuSifirla(e.Menu)
-                                                              If Not Ekstraa_ Then
+                                                              If Not GrupBasladi Then
                                                                   .BeginGroup = True
-                                                                  Ekstraa_ = True
+                                                                  GrupBasladi = True
                                                               Else
                                                                   .BeginGroup = False
                                                               End If

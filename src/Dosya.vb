@@ -96,7 +96,7 @@ Partial Public Module Genel
                 End Using
             End Sub
 
-            Private Shared Sub DosyaZiple(ByVal DosyaYolu As String, ByVal DosyaAdi As String, ByVal ZipStream As IO.Compression.GZipStream)
+            Private Shared Sub DosyaZiple(ByVal Dizin As String, ByVal DosyaAdi As String, ByVal ZipStream As IO.Compression.GZipStream)
                 AyarlarModulu.Ayarlar.AyarKontrol()
 
                 Dim chars As Char() = DosyaAdi.ToCharArray
@@ -109,7 +109,7 @@ Partial Public Module Genel
                     ZipStream.Write(BitConverter.GetBytes(c), 0, 2)
                 Next
 
-                Dim uncompressedData As Byte() = IO.File.ReadAllBytes(Path.Combine(DosyaYolu, DosyaAdi))
+                Dim uncompressedData As Byte() = IO.File.ReadAllBytes(Path.Combine(Dizin, DosyaAdi))
 
                 ZipStream.Write(BitConverter.GetBytes(uncompressedData.Length), 0, 4)
                 ZipStream.Write(uncompressedData, 0, uncompressedData.Length)
@@ -136,7 +136,7 @@ Partial Public Module Genel
                 Dim filename As String
                 Dim sb As New Text.StringBuilder
                 Dim uncompressedData As Byte()
-                Dim dArentPath As String
+                Dim ustDizin As String
 
                 If TamOku(ZipStream, lenBytes, 4) < 4 Then Return False
 
@@ -170,9 +170,9 @@ Partial Public Module Genel
                     Throw New Exception("Arşivdeki dosya yolu hedef klasörün dışını gösteriyor !")
                 End If
 
-                dArentPath = Path.GetDirectoryName(sPath)
-                If Not Directory.Exists(dArentPath) Then
-                    Directory.CreateDirectory(dArentPath)
+                ustDizin = Path.GetDirectoryName(sPath)
+                If Not Directory.Exists(ustDizin) Then
+                    Directory.CreateDirectory(ustDizin)
                 End If
 
                 ' An existing file with the same name is overwritten.

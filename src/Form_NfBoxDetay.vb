@@ -60,8 +60,8 @@ Public Class Form_NfBoxDetay
 
             ' Vertically this lands 20 px below true centre. Example: parent 600×400, panel 318
             ' high gives x = 300 − 200 = 100, y = 200 − 139 = 61.
-            Dim _x As New Point(FW / 2 - UW / 2, Me.ParentForm.Height / 2 - (Me.Height / 2 - 20))
-            If Me.Location <> _x Then Me.Location = _x
+            Dim konum As New Point(FW / 2 - UW / 2, Me.ParentForm.Height / 2 - (Me.Height / 2 - 20))
+            If Me.Location <> konum Then Me.Location = konum
         End If
     End Sub
 #End Region

@@ -95,8 +95,8 @@ Partial Public Module Genel
             ' preview are not carried over. If listeParam is Nothing, no parameters are sent.
             dll.ClearParam()
             If listeParam IsNot Nothing Then
-                For Each cmpWhere As KeyValuePair(Of String, Object) In listeParam
-                    dll.AddParam(cmpWhere.Key, cmpWhere.Value)
+                For Each param As KeyValuePair(Of String, Object) In listeParam
+                    dll.AddParam(param.Key, param.Value)
                 Next
             End If
         End Sub

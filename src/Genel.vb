@@ -381,11 +381,11 @@ Partial Public Module Genel
     ''' Parametre kontrol
     ''' </summary>
     Public Function ParametreKontrol(ByVal Parametre As String) As Boolean
-        Dim Sdr As List(Of String) = AppExecParameter()
-        For I As Integer = 0 To Sdr.Count - 1
+        Dim ParamList As List(Of String) = AppExecParameter()
+        For I As Integer = 0 To ParamList.Count - 1
             ' Matches the end of each argument, so "debug" also hits "/debug" and "nodebug". Under
             ' a Turkish culture, "i" and "I" are not case variants.
-            If Right(Sdr.Item(I), Parametre.Length).Equals(Parametre, StringComparison.CurrentCultureIgnoreCase) Then Return True
+            If Right(ParamList.Item(I), Parametre.Length).Equals(Parametre, StringComparison.CurrentCultureIgnoreCase) Then Return True
         Next
         Return False
     End Function
@@ -393,12 +393,12 @@ Partial Public Module Genel
     ''' Parametre değerini döndürür.
     ''' </summary>
     Public Function ParametreDegerKontrol(ByVal Parametre As String) As String
-        Dim Sdr As List(Of String) = AppExecParameter()
-        For I As Integer = 0 To Sdr.Count - 1
+        Dim ParamList As List(Of String) = AppExecParameter()
+        For I As Integer = 0 To ParamList.Count - 1
             ' The name must equal the whole part before the first "=", and the value stops at a
             ' second "=", so "a=b=c" gives "b". The first match wins. No match and an empty value
             ' both return String.Empty.
-            If UBound(Sdr.Item(I).Split("=")) > 0 AndAlso Sdr.Item(I).Split("=")(0).Equals(Parametre, StringComparison.CurrentCultureIgnoreCase) Then Return Sdr.Item(I).Split("=")(1)
+            If UBound(ParamList.Item(I).Split("=")) > 0 AndAlso ParamList.Item(I).Split("=")(0).Equals(Parametre, StringComparison.CurrentCultureIgnoreCase) Then Return ParamList.Item(I).Split("=")(1)
         Next
         Return String.Empty
     End Function

@@ -46,13 +46,13 @@ Public Class Mobil
         Private Const OPEN_EXISTING = 3
         Private Const IOCTL_VIDEO_SET_DISPLAY_BRIGHTNESS = &H23049C
         Public Shared Sub SetBrightness(ByRef Brightness As BRIGHTNESS)
-            Dim a As IntPtr
+            Dim Tutamac As IntPtr
             Dim Name As String = "\\.\LCD"
             ' The handle is opened and closed on every call, so nothing stays open between calls.
-            a = CreateFile(Name, GENERIC_READ, SHARE_ALL, IntPtr.Zero, OPEN_EXISTING, 0, IntPtr.Zero)
+            Tutamac = CreateFile(Name, GENERIC_READ, SHARE_ALL, IntPtr.Zero, OPEN_EXISTING, 0, IntPtr.Zero)
             ' The structure goes in by reference as the input buffer. Its size is 3 bytes.
-            DeviceIoControl(a, IOCTL_VIDEO_SET_DISPLAY_BRIGHTNESS, Brightness, Marshal.SizeOf(Brightness), IntPtr.Zero, 0, Nothing, IntPtr.Zero)
-            CloseHandle(a)
+            DeviceIoControl(Tutamac, IOCTL_VIDEO_SET_DISPLAY_BRIGHTNESS, Brightness, Marshal.SizeOf(Brightness), IntPtr.Zero, 0, Nothing, IntPtr.Zero)
+            CloseHandle(Tutamac)
         End Sub
         ''' <summary>
         ''' The field order and Byte sizes are the byte layout the driver reads, so keep them as

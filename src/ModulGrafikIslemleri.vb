@@ -277,9 +277,9 @@ Public Module ModulGrafikIslemleri
         ''' </summary>
         Public Sub PastaBaslikEkle(ByVal Series As DevExpress.XtraCharts.Series, ByVal Text As String)
             If TypeOf Series.View Is DevExpress.XtraCharts.PieSeriesView Or TypeOf Series.View Is DevExpress.XtraCharts.Pie3DSeriesView Then
-                Dim Titles As New DevExpress.XtraCharts.SeriesTitle
-                Titles.Text = Text
-                CObj(Series.View).Titles.Add(Titles)
+                Dim Baslik As New DevExpress.XtraCharts.SeriesTitle
+                Baslik.Text = Text
+                CObj(Series.View).Titles.Add(Baslik)
             End If
         End Sub
         ''' <summary>

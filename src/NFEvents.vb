@@ -104,23 +104,23 @@ Public Class NFEvents
 
     Public Shared Sub RaiseManuelEvent(Modul As String, Cls As String, Kod As String, Deger As Object)
 
-        Dim Tip As String = String.Empty
+        Dim DegerMetni As String = String.Empty
         ' A Nothing Deger makes GetType throw, and a value CStr cannot convert throws too. Both
         ' land in the Catch, so the value is simply left out of the log.
         Try
             If Deger.GetType() Is GetType(String) Then
-                Tip = CStr(Deger)
+                DegerMetni = CStr(Deger)
             Else
-                Tip = CStr(Deger)
+                DegerMetni = CStr(Deger)
             End If
             ' An empty string also gets no Deger line. For example, Deger = 5 adds the line Deger:
             ' "5".
-            If Not String.IsNullOrEmpty(Tip) Then Tip = vbNewLine & "Deger: """ & Tip & """"
+            If Not String.IsNullOrEmpty(DegerMetni) Then DegerMetni = vbNewLine & "Deger: """ & DegerMetni & """"
         Catch ex As Exception
-            Tip = String.Empty
+            DegerMetni = String.Empty
         End Try
         ' The log is written before raising, so the entry exists even if a handler throws.
-        Genel.NetLog.Bilgi("RaiseManuelEvent" & vbNewLine & vbNewLine & "Modul: """ & Modul & """" & vbNewLine & "Cls: """ & Cls & """" & vbNewLine & "Kod: """ & Kod & """" & Tip)
+        Genel.NetLog.Bilgi("RaiseManuelEvent" & vbNewLine & vbNewLine & "Modul: """ & Modul & """" & vbNewLine & "Cls: """ & Cls & """" & vbNewLine & "Kod: """ & Kod & """" & DegerMetni)
         ' Deger reaches handlers as passed, including Nothing, whatever happened while formatting
         ' the log.
         RaiseEvent ManuelEvent(Modul, Cls, Kod, Deger)

@@ -382,14 +382,14 @@ Partial Public Class NFWUP
     ''' The overlays copied BackColor only when they were created, so later changes must be pushed
     ''' to them here.
     ''' </summary>
-    Private Sub TorriFenUIButtonPanel_BackColorChanged() Handles Me.BackColorChanged
+    Private Sub NFWUP_BackColorChanged() Handles Me.BackColorChanged
         If ProgressPanel IsNot Nothing Then ProgressPanel.BackColor = Me.BackColor
         If PictureIslemTamam IsNot Nothing Then PictureIslemTamam.BackColor = Me.BackColor
         Yenile()
     End Sub
 
 
-    Private Sub TorriFenUIButtonPanel_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+    Private Sub NFWUP_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         RemoveHandler NFEvents.TemaAyarla, AddressOf TemaAyarla
         If grap IsNot Nothing Then grap.Dispose()
     End Sub
@@ -827,11 +827,11 @@ Partial Public Class NFWUP
 
     '-- SelectService nesnesi işaretlendiğinde tetikleyecek erkini belirlemek için olusturuldu.
     '-- desiner dokunuşlarını vermek için bu kullanılıyor.
-    Private ea As Integer = 0
+    Private secimSayaci As Integer = 0
     Private Sub Selection(sender As Object, e As EventArgs)
         If DesignSelectService.GetComponentSelected(Me) Then
-            If ea < 2 Then
-                ea += 1
+            If secimSayaci < 2 Then
+                secimSayaci += 1
             End If
         End If
     End Sub

@@ -176,7 +176,7 @@ Partial Public Module Genel
             formAciliyor = True
 
             'Formu Yeni bir Thread Aç
-            Dim paramlar As Threading.ThreadStart = Sub()
+            Dim formBaslat As Threading.ThreadStart = Sub()
                                                          Try
                                                              Dim f As New Form_NetLog
                                                              AddHandler f.Shown, Sub() formAciliyor = False
@@ -186,7 +186,7 @@ Partial Public Module Genel
                                                          End Try
                                                      End Sub
 
-            Dim yarat_bas As New Threading.Thread(paramlar)
+            Dim yarat_bas As New Threading.Thread(formBaslat)
             yarat_bas.SetApartmentState(Threading.ApartmentState.STA)
             yarat_bas.Start()
         End Sub

@@ -822,16 +822,16 @@ Public Class RegeditIslemleri
 
 
         Public Shared Function NetOpenXVersiyonBul(Optional VersiyonKaydet As Boolean = True) As String
-            Dim retval As String = String.Empty
+            Dim versiyon As String = String.Empty
             SplashScreen.Goster("Lütfen Bekleyin", "NetOpenX versiyonu alınıyor...")
             Dim oNetsis As Object = Nothing
             Try
                 ' Late-bound COM. The ProgID must be registered on the machine, otherwise
                 ' CreateObject throws and the message box below is shown.
                 oNetsis = CreateObject("NetOpenX50.Kernel")
-                retval = oNetsis.Version
+                versiyon = oNetsis.Version
                 ' Only a non-empty version is saved, so a failed lookup leaves no entry behind.
-                If VersiyonKaydet AndAlso String.IsNullOrEmpty(retval) = False Then : NetopenXVersiyon = retval : End If
+                If VersiyonKaydet AndAlso String.IsNullOrEmpty(versiyon) = False Then : NetopenXVersiyon = versiyon : End If
             Catch ex As Exception
                 NfBox("NetopenX versiyon bilgisi okunamadı! Lütfen NetopenX'in kayıtlı olduğundan emin olun.", ex.Message)
             Finally
@@ -843,7 +843,7 @@ Public Class RegeditIslemleri
                 ' Inside Finally, so the splash also closes when the lookup fails.
                 SplashScreen.Gizle()
             End Try
-            Return retval
+            Return versiyon
         End Function
 
         Public Shared Property NetopenXVersiyon As String

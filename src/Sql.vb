@@ -2171,13 +2171,13 @@ Public Module Sql
 
         Public Function Exists(Optional Kosul As String = "") As String
             If String.IsNullOrEmpty(Kosul) Then Kosul = DataTableKosulGetir()
-            Dim digerTabla As String = String.Empty
+            Dim Girinti As String = String.Empty
 
-            If tabKullan Then digerTabla = vbTab
+            If tabKullan Then Girinti = vbTab
 
             Return "IF EXISTS(SELECT * FROM " & TabloAdi & IIf(String.IsNullOrEmpty(Kosul), String.Empty, " ") & Kosul & ") BEGIN" & vbNewLine &
-            digerTabla & Replace(Update(Kosul), vbNewLine, vbNewLine & digerTabla) & vbNewLine & "END ELSE BEGIN" & vbNewLine &
-            digerTabla & Replace(Insert, vbNewLine, vbNewLine & digerTabla) & vbNewLine & "END"
+            Girinti & Replace(Update(Kosul), vbNewLine, vbNewLine & Girinti) & vbNewLine & "END ELSE BEGIN" & vbNewLine &
+            Girinti & Replace(Insert, vbNewLine, vbNewLine & Girinti) & vbNewLine & "END"
         End Function
 
         Private Function DataTableKosulGetir() As String

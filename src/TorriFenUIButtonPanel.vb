@@ -135,11 +135,11 @@ Partial Public Class TorriFenUIButtonPanel : Inherits WindowsUIButtonPanel
     ''' overlays are hidden.
     ''' </summary>
     Private Sub UstCizgiGizle() Handles ProgressPanel.VisibleChanged, PictureIslemTamam.VisibleChanged
-        Dim SeritGizle As Boolean = True
-        If ProgressPanel_Visible() Then SeritGizle = False
-        If IslemTamam_Visible() Then SeritGizle = False
+        Dim SeritGoster As Boolean = True
+        If ProgressPanel_Visible() Then SeritGoster = False
+        If IslemTamam_Visible() Then SeritGoster = False
 
-        If SeritGizle Then
+        If SeritGoster Then
             If UstCizgi.Dock <> DockStyle.Top Then UstCizgi.Dock = DockStyle.Top
         Else
             If UstCizgi.Dock = DockStyle.Top Then UstCizgi.Dock = DockStyle.None
@@ -359,7 +359,7 @@ Partial Public Class TorriFenUIButtonPanel : Inherits WindowsUIButtonPanel
     Private Host As IDesignerHost                                                                                           '//IDesignerHost arayüzüne olan işaretçi.
     Private Designer As IDesigner                                                                                           '/// IDesigner arayüzüne olan işaretçi.
     Private DesignSelectService As ISelectionService
-    Private ds As Integer
+    Private secimSayaci As Integer
 
     Private Sub DesignCreate()
         ButtonInterval = 20
@@ -437,8 +437,8 @@ Partial Public Class TorriFenUIButtonPanel : Inherits WindowsUIButtonPanel
 
     End Sub
     Private Sub Selection(sender As Object, e As EventArgs)
-        If DesignSelectService.GetComponentSelected(Me) AndAlso ds < 2 Then
-            ds += 1
+        If DesignSelectService.GetComponentSelected(Me) AndAlso secimSayaci < 2 Then
+            secimSayaci += 1
         End If
     End Sub
 #End Region

@@ -203,13 +203,13 @@ Partial Public Module Genel
             Public Function Read() As Boolean
                 ' Reading stops at the end tag of that element or at the end of the document. A
                 ' nested element with the same name ends the loop early.
-                Dim r As Boolean = Reader.Read
+                Dim Okundu As Boolean = Reader.Read
 
                 If Reader.NodeType = XmlNodeType.EndElement AndAlso
                    Reader.Name = Element Then
 
                     Return False
-                ElseIf r = False Then
+                ElseIf Okundu = False Then
                     Return False
                 Else
                     Return True
