@@ -1,4 +1,4 @@
-' J30-J33: dışa aktarım ve yazdırma, .repx raporları, grafikler, dizayn basımı.
+' Dışa aktarım ve yazdırma, .repx raporları, grafikler, dizayn basımı.
 Imports DevExpress.XtraCharts
 Imports DevExpress.XtraGrid
 Imports DevExpress.XtraGrid.Views.Grid
@@ -63,7 +63,7 @@ Public Class AktarimTests
 #End Region
 
     <Fact>
-    Public Sub J30_DisaAktarim_SecilenDosyayaGridSatirlariYazilir()
+    Public Sub DisaAktarim_SecilenDosyayaGridSatirlariYazilir()
         Dim Klasor As String = Ortak.GeciciKlasor("J30")
         Dim Gv As GridView = Grid()
 
@@ -113,7 +113,7 @@ Public Class AktarimTests
     End Sub
 
     <Fact>
-    Public Sub J31_Rapor_RepxYuklenirParametreAlirOnizlenirYazdirilir()
+    Public Sub Rapor_RepxYuklenirParametreAlirOnizlenirYazdirilir()
         Dim R As New DevexpressRapor(Repx("Fatura.repx"))
         Assert.True(R.RaporYuklendimi())
         Assert.False(R.Report.RequestParameters)
@@ -153,7 +153,7 @@ Public Class AktarimTests
     End Sub
 
     <Fact>
-    Public Sub J32_Grafik_VeridenSeriTopNBaslikPaneRegresyonAktar()
+    Public Sub Grafik_VeridenSeriTopNBaslikPaneRegresyonAktar()
         Dim Chart As New ChartControl
         Dim G As New GrafikIslemleri(Chart)
         Dim Seri As Series = G.YeniSeries(SeriesTipVer(Enums.GrafikTipi.Sutun))
@@ -209,7 +209,7 @@ Public Class AktarimTests
     End Sub
 
     <Fact>
-    Public Sub J33_DizaynBasim_RaporModulunuYukleyipDegerleriVerirDizaynKlasoruOkunur()
+    Public Sub DizaynBasim_RaporModulunuYukleyipDegerleriVerirDizaynKlasoruOkunur()
         ' TorriFenRapor.dll ev sahibi programın klasöründen (AppPath: test çalıştırıcısının yanı) yüklenir.
         Dim Veri As DataTable = Grid().GridControl.DataSource
         Using D As New dizaynBasim("Fatura.repx") With {.yaziciAdi = "Yazıcı 1", .veriTabani = "TORRIFEN", .kopyaSayisi = 2, .datatable = Veri}

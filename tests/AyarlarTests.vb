@@ -1,4 +1,4 @@
-' J1-J4: ayarların yüklenmesi, şifreleme, kayıt defteri ayarları, pencere yeri.
+' Ayarların yüklenmesi, şifreleme, kayıt defteri ayarları, pencere yeri.
 Public Class AyarlarTests
     Public Sub New()
         Ortak.AyarlariYukle()

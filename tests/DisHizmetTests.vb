@@ -1,10 +1,10 @@
-' J34 (FtpIslemleri, stubs/Ftp üzerinde) ve J35 (Genel.Mail, .ci/run'ın başlattığı aiosmtpd üzerinde).
+' FtpIslemleri (stubs/Ftp üzerinde) ve Genel.Mail (.ci/run'ın başlattığı aiosmtpd üzerinde).
 Public Class DisHizmetTests
     Public Sub New()
         Ortak.AyarlariYukle()
     End Sub
 
-    ' --- J34 FTP ---
+    ' --- FTP ---
     Private Shared Function YeniFtpKlasoru(Ad As String) As FtpIslemleri
         Dim Ftp As FtpIslemleri = AyarlarModulu.Ayarlar.YeniSunucuFtp(AyarlarModulu.Ayarlar.NFFtp & "/" & Ad & Guid.NewGuid().ToString("N").Substring(0, 6))
         Assert.Null(Ftp.FtpKlasorOlustur())
@@ -148,7 +148,7 @@ Public Class DisHizmetTests
         Assert.Equal("silme hatası", Olaylar.Last())
     End Sub
 
-    ' --- J35 Mail ---
+    ' --- Mail ---
     ''' <summary>Alınan iletiyi (başlığında Anahtar geçen) Maildir'den okur; quoted-printable metni çözer.</summary>
     Private Shared Function GelenIleti(Anahtar As String) As String
         Dim Klasor As String = IO.Path.Combine(Ortak.GeciciKlasor("posta"), "new")

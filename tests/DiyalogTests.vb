@@ -1,4 +1,4 @@
-' J17-J22: mesaj kutusu, hata penceresi, flyout diyaloğu, bekleme ekranı, işlem çubukları, ipucu/uyarı/olaylar.
+' Mesaj kutusu, hata penceresi, flyout diyaloğu, bekleme ekranı, işlem çubukları, ipucu/uyarı/olaylar.
 ' Diyaloglar Ortak.AcilacakPencerede ile, düğmesine tıklanarak ya da tuşu gönderilerek kapatılır.
 
 Public Class DiyalogTests
@@ -58,9 +58,9 @@ Public Class DiyalogTests
         Return Kosul()
     End Function
 
-    ' --- J17 mesaj kutusu ---
+    ' --- mesaj kutusu ---
     <Fact>
-    Public Sub J17_NfBoxSor_TiklananDugmeninSonucunuDoner()
+    Public Sub NfBoxSor_TiklananDugmeninSonucunuDoner()
         Dim Dugmeler As String() = Nothing, Baslik As String = Nothing, Mesaj As String = Nothing
         Pencerede(Sub(f)
             Dim Kutu = Altlar(Of Form_NfBox)(f).Single()
@@ -76,7 +76,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J17_TurVeTipeGoreDugmelerVeBaslik_SahipliVeSahipsiz()
+    Public Sub TurVeTipeGoreDugmelerVeBaslik_SahipliVeSahipsiz()
         Using Sahip As New Form With {.Size = New Size(800, 600)}
             Sahip.Show()
             For Each Ornek In {(Form_NfBox.Tur.Tamam, Form_NfBox.Tip.Hata, "Hata", {"Tamam"}, "Tamam", Form_NfBox.Sonuc.Tamam),
@@ -101,7 +101,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J17_Tuslar_HarfEscVeOklar()
+    Public Sub Tuslar_HarfEscVeOklar()
         Dim Acik As Boolean
         ' Gizli düğmenin harfi (E) bir şey yapmaz; T Tamam'dır.
         Pencerede(Sub(f)
@@ -126,7 +126,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J17_Detay_NfBoxDetayKopyalarVeKapanir()
+    Public Sub Detay_NfBoxDetayKopyalarVeKapanir()
         Dim Dugmeler As String() = Nothing, Metin As String = Nothing, Pano As String = Nothing, DetayBaslik As String = Nothing
         Pencerede(Sub(f)
             Dim Kutu = Altlar(Of Form_NfBox)(f).Single()
@@ -150,7 +150,7 @@ Public Class DiyalogTests
         Assert.Equal("Ayrıntı: bağlantı koptu", Pano)
     End Sub
 
-    ' --- J18 hata penceresi ---
+    ' --- hata penceresi ---
     Private Shared Function Firlat(Of T As Exception)(Hata As T) As T
         Try
             Throw Hata
@@ -160,7 +160,7 @@ Public Class DiyalogTests
     End Function
 
     <Fact>
-    Public Sub J18_HataGoster_SekmelerDoluKopyalaVeTamam()
+    Public Sub HataGoster_SekmelerDoluKopyalaVeTamam()
         Dim Ic = Firlat(New FormatException("iç hata"))
         Dim Hata = Firlat(New ArgumentException("Adet geçersiz", "adet", Ic))
         Dim Alanlar As New Dictionary(Of String, String), Sekmeler As String() = Nothing, Yigin As Integer, Agac As New List(Of String)
@@ -197,7 +197,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J18_HataGoster_FirlatilmamisHatadaBosSekmelerGizli_EscVeCikisKapatir()
+    Public Sub HataGoster_FirlatilmamisHatadaBosSekmelerGizli_EscVeCikisKapatir()
         Dim Sekmeler As String() = Nothing, Sonuc As DialogResult, Pencere As Form = Nothing
         Pencerede(Sub(f)
             Pencere = f
@@ -217,9 +217,9 @@ Public Class DiyalogTests
         Assert.Equal(DialogResult.Cancel, Sonuc)
     End Sub
 
-    ' --- J19 flyout diyaloğu ---
+    ' --- flyout diyaloğu ---
     <Fact>
-    Public Sub J19_NfBoxUI_TiklananKomutunSonucu()
+    Public Sub NfBoxUI_TiklananKomutunSonucu()
         Dim Dugmeler As String() = Nothing, Yazilar As String() = Nothing
         Pencerede(Sub(f)
             Dugmeler = Gorunen(f)
@@ -232,7 +232,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J19_UcUI_KosulKapanmayiEngeller_StilVeDugmeKumeleri()
+    Public Sub UcUI_KosulKapanmayiEngeller_StilVeDugmeKumeleri()
         Dim Uc As New DevExpress.XtraEditors.XtraUserControl With {.Size = New Size(200, 100)}
         Dim Ebeveyn As Control = Nothing, VazgecSonrasiAcik As Boolean, Dugmeler As String() = Nothing
         Pencerede(Sub(f)
@@ -257,7 +257,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J19_FlyOutPanel_SahibininUzerindeKontroluGosterir()
+    Public Sub FlyOutPanel_SahibininUzerindeKontroluGosterir()
         Using Sahip As New Form With {.Size = New Size(600, 400)}
             Sahip.Show()
             Dim Uc As New DevExpress.XtraEditors.XtraUserControl With {.Size = New Size(250, 80)}
@@ -273,9 +273,9 @@ Public Class DiyalogTests
         End Using
     End Sub
 
-    ' --- J20 bekleme ekranı ---
+    ' --- bekleme ekranı ---
     <Fact>
-    Public Sub J20_SplashScreen_GosterBilgiGizle()
+    Public Sub SplashScreen_GosterBilgiGizle()
         Dim Acik = Function() Application.OpenForms.OfType(Of SplashScreen).Where(Function(f) f.Visible).ToList()
         SplashScreen.Goster("Lütfen Bekleyin", "Aktarılıyor...")
         SplashScreen.Goster("Lütfen Bekleyin", "Hâlâ aktarılıyor...")
@@ -291,7 +291,7 @@ Public Class DiyalogTests
         SplashScreen.Gizle()
     End Sub
 
-    ' --- J21 işlem çubukları ---
+    ' --- işlem çubukları ---
     Private Shared Function Cubuk(Sahip As Form) As TorriFenUIButtonPanel
         ' Ev sahibi formun tasarımcısı gibi düğmeleri EButonlar sırasıyla ekler.
         Dim P As New TorriFenUIButtonPanel
@@ -303,7 +303,7 @@ Public Class DiyalogTests
     End Function
 
     <Fact>
-    Public Sub J21_TorriFenUIButtonPanel_TiklamaIlerlemeVeTamamIsareti()
+    Public Sub TorriFenUIButtonPanel_TiklamaIlerlemeVeTamamIsareti()
         Using Sahip As New Form
             Dim P = Cubuk(Sahip)
             Sahip.Show()
@@ -335,7 +335,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J21_KapaliVeGizliDugmeTiklanmaz()
+    Public Sub KapaliVeGizliDugmeTiklanmaz()
         Using Sahip As New Form
             Dim P = Cubuk(Sahip)
             Sahip.Show()
@@ -359,7 +359,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J21_NFWUP_EkleKisayolKayitBilgisiTemizle()
+    Public Sub NFWUP_EkleKisayolKayitBilgisiTemizle()
         Using Sahip As New Form
             Dim P As New NFWUP
             Sahip.Controls.Add(P)
@@ -400,9 +400,9 @@ Public Class DiyalogTests
         End Using
     End Sub
 
-    ' --- J22 ipucu, uyarı, olaylar ---
+    ' --- ipucu, uyarı, olaylar ---
     <Fact>
-    Public Sub J22_NFToolTip_GosterVeToolTipGizle()
+    Public Sub NFToolTip_GosterVeToolTipGizle()
         Dim Acik = Function() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.GetType().Name = "IpucuFormu").ToList()
         Using Ipucu As New NFToolTip
             Ipucu.Goster("Stok", "Miktar güncellendi", New Bitmap(16, 16), New Point(200, 200))
@@ -419,7 +419,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J22_AlertNesne_DugmeTiklamaVeKapanincaKendiniAtar()
+    Public Sub AlertNesne_DugmeTiklamaVeKapanincaKendiniAtar()
         Dim Uyari As New AlertNesne, Tiklanan As String = Nothing, Atildi As Boolean
         Uyari.ButonEkle(New AlertNesne.YeniButon With {.Name = "Aç", .Hint = "Aç"})
         AddHandler Uyari.ButtonClick, Sub(s, e) Tiklanan = e.Button.Name
@@ -439,7 +439,7 @@ Public Class DiyalogTests
     End Sub
 
     <Fact>
-    Public Sub J22_NFEvents_HerRaiseIsleyicisineUlasir_TemaIkiCubugaDa()
+    Public Sub NFEvents_HerRaiseIsleyicisineUlasir_TemaIkiCubugaDa()
         Dim Bagli As New List(Of (Reflection.EventInfo, [Delegate]))
         Using Sahip As New Form With {.Text = "Cari"}
             Dim Cubuk1 = Cubuk(Sahip), Cubuk2 As New NFWUP

@@ -1,5 +1,5 @@
-' J40-J47: genel yardımcılar (tarih ve süre, metin ve sayı, program kimliği ve anahtarlar, dosya/zip/XML,
-' resim, arayüz ve zamanlama, ekran). J47 (WindowsKontrol klavyesi) Windows programı ister: testi yok.
+' Genel yardımcılar (tarih ve süre, metin ve sayı, program kimliği ve anahtarlar, dosya/zip/XML,
+' resim, arayüz ve zamanlama, ekran). WindowsKontrol klavyesi Windows programı ister: testi yok.
 Public Class GenelTests
     Public Sub New()
         Ortak.AyarlariYukle()
@@ -10,7 +10,7 @@ Public Class GenelTests
         Return Ortak.GeciciKlasor(Ad)
     End Function
 
-    ' --- J40 tarih ve süre ---
+    ' --- tarih ve süre ---
     <Fact>
     Public Sub Tarih_NetsisAyVeSureCevirme()
         Assert.Equal("2024/03/05", TarihNetsis("05.03.2024"))
@@ -53,7 +53,7 @@ Public Class GenelTests
         Assert.Equal(125, SaatiSureyeCevir(SureyiSaateCevir(125)))
     End Sub
 
-    ' --- J41 metin ve sayı ---
+    ' --- metin ve sayı ---
     <Fact>
     Public Sub Metin_BicimlerSifreVeSeriNo()
         Assert.Equal("07", SifirTamamla("7", 2))
@@ -140,7 +140,7 @@ Public Class GenelTests
         Assert.Equal("", HataMesajiVer(Nothing))
     End Sub
 
-    ' --- J42 program kimliği ve anahtarlar ---
+    ' --- program kimliği ve anahtarlar ---
     <Fact>
     Public Sub Program_KimlikVeModulAdlari()
         Dim Exe As String = AppFullPath()
@@ -182,7 +182,7 @@ Public Class GenelTests
         AppExit()
     End Sub
 
-    ' --- J43 dosya, zip, XML ---
+    ' --- dosya, zip, XML ---
     <Fact>
     Public Sub Dosya_VarlikUzantiKullanimVeBoyut()
         Dim Yol As String = IO.Path.Combine(BosKlasor("GenelDosya"), "veri.txt")
@@ -275,7 +275,7 @@ Public Class GenelTests
         Assert.Equal(K.Ad, CType(New ClsSerialize(New Kisi, IO.File.ReadAllText(Yol)).XMLToCls(), Kisi).Ad)
     End Sub
 
-    ' --- J44 resimler ---
+    ' --- resimler ---
     Private Shared Function OrnekResim(Genislik As Integer, Yukseklik As Integer) As Bitmap
         ' 16 piksellik tek renkli kareler: JPEG (kalite 100) bunları birebir geri verir.
         Dim B As New Bitmap(Genislik, Yukseklik)
@@ -321,7 +321,7 @@ Public Class GenelTests
         Assert.NotNull(DosyaIcon(GetType(GenelTests).Assembly.Location))
     End Sub
 
-    ' --- J45 arayüz ve zamanlama ---
+    ' --- arayüz ve zamanlama ---
     <Fact>
     Public Sub Arayuz_ImlecOdakOrtalamaFontSureVeMetinBoyutu()
         CursorGosterDefault(True)
@@ -433,7 +433,7 @@ Public Class GenelTests
         Assert.Equal({"C1|10", "C1|5", "C2|1"}, Kopya.Rows.Cast(Of DataRow).Select(Function(r) r("CARI") & "|" & r("TUTAR")))
     End Sub
 
-    ' --- J46 ekran (pil ve parlaklık Windows çağrıları ister: testi yok) ---
+    ' --- ekran (pil ve parlaklık Windows çağrıları ister: testi yok) ---
     <Fact>
     Public Sub Mobil_EkranBoyutuVeYonu()
         If Environment.GetEnvironmentVariable("TORRIFEN_COCUK") = "Mobil_EkranBoyutuVeYonu" Then

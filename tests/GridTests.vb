@@ -1,4 +1,4 @@
-' J23-J29: rehberler, veri gösterimleri, kod listeleri, grid görünümü, menüleri, verisi ve satırları, çok kelimeli filtre ve filtre satırı editörü.
+' Rehberler, veri gösterimleri, kod listeleri, grid görünümü, menüleri, verisi ve satırları, çok kelimeli filtre ve filtre satırı editörü.
 Imports System.Reflection
 Imports DevExpress.Data.Filtering
 Imports DevExpress.XtraEditors
@@ -121,7 +121,7 @@ Public Class GridTests
 #End Region
 
     <Fact>
-    Public Sub J23_Rehber_SecilenSatirKutularaVeGridSatirinaYazilir()
+    Public Sub Rehber_SecilenSatirKutularaVeGridSatirinaYazilir()
         SqlHazirla()
         Dim Kod As New TextEdit, Ad As New TextEdit
         RehberdeSec("Ayşe")
@@ -148,7 +148,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J23_Rehber_HazirFormSatirSiniriVazgecYeniSatirVeSorguDegisimi()
+    Public Sub Rehber_HazirFormSatirSiniriVazgecYeniSatirVeSorguDegisimi()
         SqlHazirla()
         Dim Kod As New TextEdit, Gorulen As Integer
         Dim Frm As Form_Rehber = RehberFormYeni("Cariler", "SELECT KOD, AD FROM TEST_CARI", Kod)
@@ -190,7 +190,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J24_VeriGosterimleri_TabloVeSorguSonucuGriddeGosterilir()
+    Public Sub VeriGosterimleri_TabloVeSorguSonucuGriddeGosterilir()
         Dim Satir As Integer, Metin As String = Nothing
         Ortak.AcilacakPencerede(Sub(f)
             Metin = f.Text
@@ -220,7 +220,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J25_KodListeleri_DoldurKodlaSecKodVeSqlDegeriVer()
+    Public Sub KodListeleri_DoldurKodlaSecKodVeSqlDegeriVer()
         Dim Cmb As New ComboBoxEdit
         Cmb.Properties.Items.Add(ComboBoxKodTanimClassStr.YeniItem("TL", "Türk Lirası"))
         Cmb.Properties.Items.Add(ComboBoxKodTanimClassStr.YeniItem("O'N", "Tırnaklı"))
@@ -248,7 +248,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J26_Gorunum_KapanistaKayitDefterineYazilirAcilistaGelirSifirlanir()
+    Public Sub Gorunum_KapanistaKayitDefterineYazilirAcilistaGelirSifirlanir()
         Const Anahtar As String = "TorriFenTests_Form_J26_DGV_TEST"
         RegeditIslemleri.OpsiyonelStrOrtak(Anahtar, "Gorunum", String.Empty) = String.Empty
         Dim Ac = Function() As GridView
@@ -276,7 +276,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J26_Gorunum_VeritabanindaKullaniciVeVersiyonIleSaklanir()
+    Public Sub Gorunum_VeritabanindaKullaniciVeVersiyonIleSaklanir()
         SqlHazirla()
         Const Sinif As String = "TorriFenTests_Form_J26db_DGV_TEST"
         Sql_Kos("IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'TBLAYAR') CREATE TABLE TBLAYAR (ID INT IDENTITY(1,1) PRIMARY KEY, RAPOR NVARCHAR(100), CLASS NVARCHAR(200), KUL_ID INT, AYAR_ADI NVARCHAR(100), XML NVARCHAR(MAX), VARSAYILAN NVARCHAR(1))" & vbCrLf &
@@ -319,7 +319,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J26_Pivot_GorunumSaklanirBaslikMenusuAyarlarVeSifirlar()
+    Public Sub Pivot_GorunumSaklanirBaslikMenusuAyarlarVeSifirlar()
         RegeditIslemleri.OpsiyonelStrOrtak("TorriFenTests_Form_J26p_PG_TEST", "Gorunum", String.Empty) = String.Empty
         Dim Ac = Function() As PivotGridControl
             Dim F As New TestFormu With {.Name = "Form_J26p"}
@@ -361,7 +361,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J27_SagTikMenusu_OgelerCalisirAyarFormlariGridiDegistirir()
+    Public Sub SagTikMenusu_OgelerCalisirAyarFormlariGridiDegistirir()
         Dim V As GridView = GridFormu(Cariler(), "Form_J27")
         Dim DxG As New DxGrid(V)
         Dim Satirda As Boolean, Silinen As Object = Nothing, Dizayn As DxGrid.ClsDxAyarKaydet = Nothing
@@ -402,7 +402,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J28_GridVerisi_YukleBulSilOkuTemizle()
+    Public Sub GridVerisi_YukleBulSilOkuTemizle()
         Dim V As GridView = GridFormu(Nothing, "Form_J28")
         V.Columns.AddVisible("A")
         V.Columns.AddVisible("B")
@@ -424,7 +424,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J28_SatirBulmaSilmeVeBoslukKurallari()
+    Public Sub SatirBulmaSilmeVeBoslukKurallari()
         Dim V As GridView = GridFormu(Cariler(), "Form_J28a")
         Dim Bakiye = V.Columns("BAKIYE"), Ad = V.Columns("AD")
         ' Boş değer aranmaz; sayı türü farklı da olsa eşleşir; bulunamayınca odak kalmaz.
@@ -455,7 +455,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J28_SutunluYuklemeEslestirmeTurVeBaskaIsParcacigindan()
+    Public Sub SutunluYuklemeEslestirmeTurVeBaskaIsParcacigindan()
         Dim V As GridView = GridFormu(Nothing, "Form_J28b")
         V.Columns.AddVisible("")
         V.Columns.AddVisible("")
@@ -496,7 +496,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J28_KopyalaKisayollari()
+    Public Sub KopyalaKisayollari()
         Dim V As GridView = GridFormu(Cariler(), "Form_J28d")
         AddHandler V.GridControl.KeyDown, AddressOf DxGrid.DxGridCopy
         V.FocusedRowHandle = 1
@@ -525,7 +525,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J28_SutunHatalari_KontrolVeListe()
+    Public Sub SutunHatalari_KontrolVeListe()
         Dim V As GridView = GridFormu(Cariler(), "Form_J28e")
         Dim DxG As New DxGrid(V)
         V.FocusedRowHandle = 1
@@ -551,7 +551,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J28_SutunBaslikCheckBox_SecimSiralamadaKalirBaslikHepsiniSecer()
+    Public Sub SutunBaslikCheckBox_SecimSiralamadaKalirBaslikHepsiniSecer()
         Dim V As GridView = GridFormu(Cariler(), "Form_J28f")
         Dim Secim As New DxGrid.SutunBaslikCheckBox(V)
         Dim Degisim As Integer
@@ -573,7 +573,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J28_GridDrag_SatirAsagiVeYukariTasinir()
+    Public Sub GridDrag_SatirAsagiVeYukariTasinir()
         Dim V As GridView = GridFormu(Cariler(), "Form_J28g")
         Dim Surukle As New DxGrid.GridDrag(V)
         Dim Tamam As Integer
@@ -597,7 +597,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J29_CokKelimeliFiltre_AliVeliSiraliEslesenleriBirakir()
+    Public Sub CokKelimeliFiltre_AliVeliSiraliEslesenleriBirakir()
         Dim Dt As DataTable = Cariler()
         Dt.Rows.Add("C5", "Vali Velican", 50)
         Dim V As GridView = GridFormu(Dt, "Form_J29", Gc:=New NFCustomGridControl)
@@ -610,7 +610,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J29_CokKelimeliFiltre_YuzdeliDesenVeBaskaKosulDegismez()
+    Public Sub CokKelimeliFiltre_YuzdeliDesenVeBaskaKosulDegismez()
         Dim V As GridView = GridFormu(Cariler(), "Form_J29b", Gc:=New NFCustomGridControl)
         Dim Ad = V.Columns("AD")
         Ad.OptionsFilter.AutoFilterCondition = AutoFilterCondition.Like
@@ -628,7 +628,7 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub J29_FiltreSatiriEditoru_YazilaniGecikmeyleSuzerVeriSatirinaYazar()
+    Public Sub FiltreSatiriEditoru_YazilaniGecikmeyleSuzerVeriSatirinaYazar()
         Dim Dt As DataTable = Cariler()
         For i As Integer = 5 To 850 : Dt.Rows.Add("C" & i, "Kayıt " & i, i) : Next
         Dim V As NFCustomGridControl.NFGridView = GridFormu(Dt, "Form_J29c", Gc:=New NFCustomGridControl)

@@ -1,4 +1,4 @@
-' J13-J16: kullanıcı ve grup yetkileri, entegrasyon bağlamı ve oturum kaydı, TBLAYAR'da saklanan ayarlar, NetLog.
+' Kullanıcı ve grup yetkileri, entegrasyon bağlamı ve oturum kaydı, TBLAYAR'da saklanan ayarlar, NetLog.
 ' SQL yerine geçen sunucu netwb.ayar'daki (TORRIFEN); kendi satırları "kayittest"/"KAYIT..." adlarıyla.
 Imports DevExpress.Utils.Menu
 Imports DevExpress.XtraBars
@@ -70,7 +70,7 @@ Public Class KayitTests
     End Sub
 #End Region
 
-#Region "J13 KullYetki"
+#Region "KullYetki"
     Private Shared Sub YetkiHazirla()
         Ortak.SqlHazirla()
         Dim Tablolar As String = ""
@@ -104,7 +104,7 @@ Public Class KayitTests
     End Sub
 
     <Fact>
-    Public Sub J13_KullaniciYetkileriGrubunkilerleBirlesir()
+    Public Sub KullaniciYetkileriGrubunkilerleBirlesir()
         YetkiHazirla()
         Dim Y As New KullYetki("kayittest", False)
         ' Kullanıcının kendi hakları, gruptan gelen yeni kayıt hakkı ve gruptan eklenen form.
@@ -132,7 +132,7 @@ Public Class KayitTests
     End Sub
 
     <Fact>
-    Public Sub J13_YetkisizBilinmeyenKullaniciGrupsuzVeYonetici()
+    Public Sub YetkisizBilinmeyenKullaniciGrupsuzVeYonetici()
         YetkiHazirla()
         ' Grupsuz yükleme yalnız kullanıcının kendi haklarını görür.
         Dim Kendi As New KullYetki("kayittest", False, False)
@@ -161,9 +161,9 @@ Public Class KayitTests
     End Sub
 #End Region
 
-#Region "J14 Entegrasyon"
+#Region "Entegrasyon"
     <Fact>
-    Public Sub J14_EntegrasyonBaglamiSirketKontroluVeOturum()
+    Public Sub EntegrasyonBaglamiSirketKontroluVeOturum()
         Ortak.SqlHazirla("KAYITANA", "KAYITSIRKET")
         Dim OncekiTip = RegeditIslemleri.EntegrasyonTipi
         Dim Onceki() As String = {RegeditIslemleri.ServerIp, RegeditIslemleri.ServerVeriTabani, RegeditIslemleri.ServerKullaniciAdi, RegeditIslemleri.ServerParola, RegeditIslemleri.AktifSirket}
@@ -237,7 +237,7 @@ Public Class KayitTests
     End Sub
 
     <Fact>
-    Public Sub J14_SirketYiliBulVeTurlereGoreSirketKurallari()
+    Public Sub SirketYiliBulVeTurlereGoreSirketKurallari()
         Genel.SirketListe.Add(New SirketListeClass("KAYITSIRKET", 2023))
         Genel.SirketListe.Add(New SirketListeClass("KAYITSIRKET", 2024))
         Try
@@ -258,9 +258,9 @@ Public Class KayitTests
     End Sub
 #End Region
 
-#Region "J15 Ayarlar"
+#Region "Ayarlar"
     <Fact>
-    Public Sub J15_AyarMenusuKaydederYuklerVeSiler()
+    Public Sub AyarMenusuKaydederYuklerVeSiler()
         Const Sinif As String = "KayitTests_Ayar"
         AyarTablosu(Sinif)
         Dim OncekiKod As String = AyarlarModulu.Ayarlar.KullaniciKodu
@@ -342,7 +342,7 @@ Public Class KayitTests
     End Sub
 
     <Fact>
-    Public Sub J15_GridAyarMenusuIptalRetVeBosAd()
+    Public Sub GridAyarMenusuIptalRetVeBosAd()
         Const Sinif As String = "KayitTests_Grid"
         AyarTablosu(Sinif)
         Dim OncekiKod As String = AyarlarModulu.Ayarlar.KullaniciKodu
@@ -390,9 +390,9 @@ Public Class KayitTests
     End Sub
 #End Region
 
-#Region "J16 NetLog"
+#Region "NetLog"
     <Fact>
-    Public Sub J16_NetLogIzleyiciKayitlarDosyaVeHataGoster()
+    Public Sub NetLogIzleyiciKayitlarDosyaVeHataGoster()
         Ortak.SqlHazirla()
         Dim Dt As DataTable = IzleyiciAc()
         Try
@@ -450,7 +450,7 @@ Public Class KayitTests
     End Sub
 
     <Fact>
-    Public Sub J16_SurekliLogVeAyarlarYuklenmedenHicbirSeyYok()
+    Public Sub SurekliLogVeAyarlarYuklenmedenHicbirSeyYok()
         Ortak.SqlHazirla()
         ' İzleyici kapalıyken kayıtlar yalnız SurekliLog açıksa tutulur; yutulan oturum hatası da kayda geçer.
         RegeditIslemleri.OpsiyonelBoolOrtak("SurekliLog", "ConsoleParam", False) = False

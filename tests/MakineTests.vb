@@ -1,4 +1,4 @@
-' J36-J38: makine kimliği (WMI yerine geçen stubs/System.Management), Netsis sürümü (CreateObject ile
+' Makine kimliği (WMI yerine geçen stubs/System.Management), Netsis sürümü (CreateObject ile
 ' stubs/NetOpenX), çalışma anında VB betikleri (Mono'nun VBCodeProvider'ı ve stubs/vbnc).
 Imports System.IO
 
@@ -24,7 +24,7 @@ Public Class MakineTests
             Where(Function(s) s.Split(":"c)(0).Trim() = Alan).Select(Function(s) s.Substring(s.IndexOf(":"c) + 1).Trim()).FirstOrDefault()
     End Function
 
-    ' --- J36 makine kimliği ---
+    ' --- makine kimliği ---
     <Fact>
     Public Sub Makine_MacDiskVeIslemciBuMakinedenOkunur()
         Dim Liste = Kartlar()
@@ -68,7 +68,7 @@ Public Class MakineTests
         Assert.Equal(EkranVar, DonanimBilgileri.EkranKartiId(DonanimBilgileri.EkranKarti.Name) <> "")
     End Sub
 
-    ' --- J37 Netsis sürümü ---
+    ' --- Netsis sürümü ---
     <Fact>
     Public Sub Netsis_NetOpenXSurumuBulunurVeKaydedilir()
         Dim Beklenen As String = Reflection.AssemblyName.GetAssemblyName(Path.Combine(AppPath(), "NetOpenX.dll")).Version.ToString()
@@ -107,7 +107,7 @@ Public Class MakineTests
         Assert.Equal(Onceki, RegeditIslemleri.OpsiyonelStr("NetopenXVersiyon", "Netsis"))
     End Sub
 
-    ' --- J38 betikler ---
+    ' --- betikler ---
     Private Const Betik As String =
         "Public Class Hesap" & vbLf &
         "    Public Function Calistir(Ad As String) As String" & vbLf &

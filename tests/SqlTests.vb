@@ -1,4 +1,4 @@
-' J5-J12: bağlantı cümleleri, tek seferlik sorgular, SqlIslemleri, hücre erişimi, SQL değişmezleri ve Netsis
+' Bağlantı cümleleri, tek seferlik sorgular, SqlIslemleri, hücre erişimi, SQL değişmezleri ve Netsis
 ' çevrimleri, SQL metin kurucuları, veritabanı listesi, parametre tablosu; SQL Server yerine geçen sunucuya karşı.
 Imports System.Data.SqlClient
 
@@ -37,7 +37,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J5_BaglantiCumlesiKayitDefterindenKurulur()
+    Public Sub BaglantiCumlesiKayitDefterindenKurulur()
         Assert.Equal(Ortak.Ayar("A2"), Sql.SqlServer())
         Assert.Equal(Ortak.Ayar("A3"), SqlAnaVeriTabani())
         Assert.Equal(Ortak.Ayar("A4"), SqlKullaniciAdi())
@@ -76,7 +76,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J6_TekSeferlikSorgular()
+    Public Sub TekSeferlikSorgular()
         Temizle("J6")
         Assert.True(Sql_Kos("INSERT INTO SQLTEST_CARI (KOD, AD) VALUES (N'J6A', N'Ayşe')"))
         Dim Id As String = Sql_KosID("INSERT INTO SQLTEST_CARI (KOD, AD) VALUES (N'J6B', N'Şükrü')")
@@ -136,7 +136,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J7_SqlIslemleri_ParametreVeTransaction()
+    Public Sub SqlIslemleri_ParametreVeTransaction()
         Temizle("J7")
         Dim S As New Sql.SqlIslemleri With {.ExceptionHata = True}
         S.ParametreEkle("@KOD", "J7A")
@@ -188,7 +188,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J8_HucreErisimi()
+    Public Sub HucreErisimi()
         Temizle("J8")
         Dim Resim As New Bitmap(3, 2)
         Dim S As New Sql.SqlIslemleri With {.ExceptionHata = True}
@@ -237,7 +237,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J9_SqlDegismezleriVeNetsisCevrimi()
+    Public Sub SqlDegismezleriVeNetsisCevrimi()
         Temizle("J9")
         Assert.Equal("'O''Neil'", SqlGuvenlik("O'Neil"))
         Assert.Equal("NULL", SqlGuvenlik(""))
@@ -293,7 +293,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J10_SqlMetinKuruculari()
+    Public Sub SqlMetinKuruculari()
         Temizle("J10")
         Sql_Kos("IF EXISTS (SELECT * FROM INFORMATION_SCHEMA.VIEWS WHERE TABLE_NAME = 'SQLTEST_VIEW') DROP VIEW SQLTEST_VIEW" & vbNewLine &
                 "IF EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'SQLTEST_TABLO') DROP TABLE SQLTEST_TABLO" & vbNewLine &
@@ -367,7 +367,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J11_VeritabaniListesi()
+    Public Sub VeritabaniListesi()
         Dim Liste = Sql.SqlIslemleri.DBIslemleri.DbListesi()
         Dim Vt = Liste.Single(Function(d) d.Name = Ortak.Ayar("A3"))
         Assert.True(Vt.ID > 4)
@@ -397,7 +397,7 @@ Public Class SqlTests
     End Sub
 
     <Fact>
-    Public Sub J12_ParametreTablosu()
+    Public Sub ParametreTablosu()
         Sql_Kos("IF EXISTS (SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = 'PARAMETRELER') DROP TABLE PARAMETRELER", False, True)
         ' Tablo yokken okumak hatayı NfBox'ta gösterir ve Nothing döner.
         Dim Metin As New Text.StringBuilder
