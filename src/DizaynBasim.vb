@@ -83,12 +83,12 @@ Partial Public Module Genel
                 End If
                 dll.Datatable = datatable
                 If String.IsNullOrEmpty(ozelKod) = False Then dll.OzelKod = ozelKod
-                If dizaynYokUyariVer IsNot Nothing Then If dizaynYokUyariVer IsNot Nothing Then dll.DizaynYokUyariVer = dizaynYokUyariVer.Value
-                If kopyaSayisi IsNot Nothing Then If kopyaSayisi IsNot Nothing Then dll.KopyaSayisi = kopyaSayisi.Value
-                If onizlemeYap IsNot Nothing Then If onizlemeYap IsNot Nothing Then dll.OnizlemeYap = onizlemeYap.Value
-                If dialogGoster IsNot Nothing Then If dialogGoster IsNot Nothing Then dll.DialogGoster = dialogGoster.Value
-                If ssGoster IsNot Nothing Then If ssGoster IsNot Nothing Then dll.SSGoster = ssGoster.Value
-                If waitCursorGoster IsNot Nothing Then If waitCursorGoster IsNot Nothing Then dll.WaitCursorGoster = waitCursorGoster.Value
+                If dizaynYokUyariVer IsNot Nothing Then dll.DizaynYokUyariVer = dizaynYokUyariVer.Value
+                If kopyaSayisi IsNot Nothing Then dll.KopyaSayisi = kopyaSayisi.Value
+                If onizlemeYap IsNot Nothing Then dll.OnizlemeYap = onizlemeYap.Value
+                If dialogGoster IsNot Nothing Then dll.DialogGoster = dialogGoster.Value
+                If ssGoster IsNot Nothing Then dll.SSGoster = ssGoster.Value
+                If waitCursorGoster IsNot Nothing Then dll.WaitCursorGoster = waitCursorGoster.Value
             End With
 
             ' Parameters are cleared on the report object first so those from an earlier print or

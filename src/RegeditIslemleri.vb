@@ -868,7 +868,7 @@ Public Class RegeditIslemleri
         Public Shared Property SubeKodu As Integer
             Get
                 ' Loaded once per process. Unlike AktifSirketYili, a stored 0 is cached as well.
-                If _SubeKodu.HasValue = False OrElse _SubeKodu.HasValue = False Then
+                If _SubeKodu.HasValue = False Then
                     _SubeKodu = OpsiyonelInt("NetsisSubeKodu", "Netsis", 0)
                 End If
                 Return _SubeKodu.Value
@@ -882,7 +882,7 @@ Public Class RegeditIslemleri
         Private Shared Property _IsletmeKodu As Integer?
         Public Shared Property IsletmeKodu As Integer
             Get
-                If _IsletmeKodu.HasValue = False OrElse _IsletmeKodu.HasValue = False Then
+                If _IsletmeKodu.HasValue = False Then
                     ' The default here is 1, while the other integrations use 0. Saving 1 deletes
                     ' the entry.
                     _IsletmeKodu = OpsiyonelInt("NetsisIsletmeKodu", "Netsis", 1)
@@ -929,7 +929,7 @@ Public Class RegeditIslemleri
         Private Shared Property _SubeKodu As Integer?
         Public Shared Property SubeKodu As Integer
             Get
-                If _SubeKodu.HasValue = False OrElse _SubeKodu.HasValue = False Then
+                If _SubeKodu.HasValue = False Then
                     ' Same value name as in TorriFenERP. The different subfolder keeps the two
                     ' apart.
                     _SubeKodu = OpsiyonelInt("SubeKodu", "Trade", 0)
@@ -945,7 +945,7 @@ Public Class RegeditIslemleri
         Private Shared Property _IsletmeKodu As Integer?
         Public Shared Property IsletmeKodu As Integer
             Get
-                If _IsletmeKodu.HasValue = False OrElse _IsletmeKodu.HasValue = False Then
+                If _IsletmeKodu.HasValue = False Then
                     _IsletmeKodu = OpsiyonelInt("IsletmeKodu", "Trade", 0)
                 End If
                 Return _IsletmeKodu.Value
@@ -962,7 +962,7 @@ Public Class RegeditIslemleri
         Private Shared Property _SubeKodu As Integer?
         Public Shared Property SubeKodu As Integer
             Get
-                If _SubeKodu.HasValue = False OrElse _SubeKodu.HasValue = False Then
+                If _SubeKodu.HasValue = False Then
                     _SubeKodu = OpsiyonelInt("SubeKodu", "TorriFenERP", 0)
                 End If
                 Return _SubeKodu.Value
@@ -976,7 +976,7 @@ Public Class RegeditIslemleri
         Private Shared Property _IsletmeKodu As Integer?
         Public Shared Property IsletmeKodu As Integer
             Get
-                If _IsletmeKodu.HasValue = False OrElse _IsletmeKodu.HasValue = False Then
+                If _IsletmeKodu.HasValue = False Then
                     _IsletmeKodu = OpsiyonelInt("IsletmeKodu", "TorriFenERP", 0)
                 End If
                 Return _IsletmeKodu.Value
@@ -993,7 +993,7 @@ Public Class RegeditIslemleri
         Private Shared Property _SubeKodu As Integer?
         Public Shared Property SubeKodu As Integer
             Get
-                If _SubeKodu.HasValue = False OrElse _SubeKodu.HasValue = False Then
+                If _SubeKodu.HasValue = False Then
                     _SubeKodu = OpsiyonelInt("SubeKodu", "Mikro", 0)
                 End If
                 Return _SubeKodu.Value
@@ -1007,7 +1007,7 @@ Public Class RegeditIslemleri
         Private Shared Property _FirmaKodu As Integer?
         Public Shared Property FirmaKodu As Integer
             Get
-                If _FirmaKodu.HasValue = False OrElse _FirmaKodu.HasValue = False Then
+                If _FirmaKodu.HasValue = False Then
                     _FirmaKodu = OpsiyonelInt("FirmaKodu", "Mikro", 0)
                 End If
                 Return _FirmaKodu.Value
@@ -1122,7 +1122,7 @@ Public Class RegeditIslemleri
                 End If
             End Get
             Set(value As Date?)
-                If value.HasValue AndAlso value.HasValue Then
+                If value.HasValue Then
                     ' Written as day.month.year with literal dots, and the same text is cached.
                     ' Nothing clears the entry, because OpsiyonelStr deletes on an empty string.
                     OpsiyonelStr("DonemBaslangici", "Logo") = String.Format("{0:dd.MM.yyyy}", value)
@@ -1147,7 +1147,7 @@ Public Class RegeditIslemleri
                 End If
             End Get
             Set(value As Date?)
-                If value.HasValue AndAlso value.HasValue Then
+                If value.HasValue Then
                     ' Same format and clearing rules as DonemBaslangici.
                     OpsiyonelStr("DonemBitisi", "Logo") = String.Format("{0:dd.MM.yyyy}", value)
                     _DonemBitisi = String.Format("{0:dd.MM.yyyy}", value)
